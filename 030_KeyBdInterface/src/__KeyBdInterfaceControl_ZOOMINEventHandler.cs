@@ -1,0 +1,12 @@
+using System.Runtime.InteropServices;
+using System.Runtime.CompilerServices;
+
+namespace KeyBdInterface
+{
+    /// <summary>
+    /// Handler for a zoom-in keypress. It takes no arguments.
+    /// </summary>
+    [TypeLibType(TypeLibTypeFlags.FHidden)]
+    [ComVisible(false)]
+    public delegate void __KeyBdInterfaceControl_ZOOMINEventHandler();
+}

@@ -1,0 +1,12 @@
+using System.Runtime.InteropServices;
+using System.Runtime.CompilerServices;
+
+namespace KeyBdInterface
+{
+    /// <summary>
+    /// Handler for a zoom-out keypress. It takes no arguments.
+    /// </summary>
+    [ComVisible(false)]
+    [TypeLibType(TypeLibTypeFlags.FHidden)]
+    public delegate void __KeyBdInterfaceControl_ZOOMOUTEventHandler();
+}

@@ -1,0 +1,43 @@
+using System;
+
+namespace LorlaTra.CamData {
+
+	public enum ServerType {
+		VidZerver,
+		ObjectVideo,
+		AccessControl
+	}
+
+	public enum DeviceType {
+		Camera,
+		DoorReader
+	}
+
+	/// <summary>
+	/// Serializable, so the numeric value of each member may be stored; reordering or inserting
+	/// members changes what stored values mean.
+	/// </summary>
+	[Serializable]
+	public enum DoorReaderMode {
+		Close,
+		Extern_Close,
+		Open,
+		Extern_Open,
+		Card,
+		Access_Granted,
+		Access_Granted_with_Threat,
+		Access_Denied,
+		Access_Denied_Unknown_Badge,
+		Access_Button,
+		Access_User,
+		Access_Button_Denied,
+		Access_Reset
+	}
+
+	[Serializable]
+	public enum DoorReaderState {
+		Online,
+		Offline,
+		NotAvailable
+	}
+}
