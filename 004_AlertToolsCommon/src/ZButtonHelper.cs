@@ -21,7 +21,7 @@ namespace AlertToolsCommon
                 {
                     
                     // Any theme value other than these three leaves the button unchanged.
-                    if (tcColor == ZButton.ZButton.ThemeColor.Normal)
+                    if (tcColor == ZButton.ZButton.ThemeColor.None)
                     {
 
                         ((ZButton.ZButton)ctrlChild).BackgroundGradientTopColor = Color.WhiteSmoke;

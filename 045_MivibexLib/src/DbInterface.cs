@@ -2,8 +2,6 @@ using System;
 using System.Collections.Generic;
 using System.Data;
 using LorlaTra.CamData;
-using MivibexAlertRxControl;
-using LorlaTra.GeneralFunctions;
 
 namespace Mivibex.Lib
 {

@@ -9,7 +9,10 @@ namespace Mivibex.Lib
     {
         String,
         DeviceAlert,
-        AckDeviceAlert
+        AckDeviceAlert,
+        APP_DATA,
+        NET_ERROR,
+        APP_ERROR
     }
 
     public enum enumCmd

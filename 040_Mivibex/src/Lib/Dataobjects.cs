@@ -904,7 +904,7 @@ namespace Mivibex.Lib
 			    /// </returns>
                 public CommonLib.VideoCodec getVideoCodec()
                 {
-                    if (Codec > 0) return Codec; else return CommonLib.VideoCodec.MJPG;
+                    if (Codec > 0) return Codec; else return CommonLib.VideoCodec.MJPEG;
                 }
             //End: public VideoCodec getVideoCodec()
             #endregion

@@ -1,0 +1,7 @@
+Imports Xunit
+
+Public Class ZButtonTests
+    <Fact>
+    Public Sub PlaceholderUntilVBTestsAreWritten()
+    End Sub
+End Class
