@@ -97,7 +97,7 @@ namespace PelneMex
         string mstrCamName, mstrUserName, mstrPassword;
         string mstrNVRIp = "";
         int miCamIndex = -1;
-        CommonLib.EPtzType mPTZType = CommonLib.EPtzType.NONE;
+        CommonLib.EPtzType mPTZType = CommonLib.EPtzType.None;
         JaldeVan.VZCGIControl mObjCgiCtrl = null;
         CameraInfo mobjCamInfo = null;
         bool mbIsCamMoving = false;
@@ -150,7 +150,7 @@ namespace PelneMex
 
 			// A digital preset is used only for the digital PTZ type; for other types the preset
 			// created in the constructor stays.
-			if(PTZType.Equals(CommonLib.EPtzType.PTZ_DIGITAL))
+			if(PTZType.Equals(CommonLib.EPtzType.Digital))
 			{
 				CurrDigPreset = DigPreset;
 				// The thumbnail is one fifth of the control. Example: a 640x480 control gives
@@ -222,7 +222,7 @@ namespace PelneMex
 		public void setDigitalPreset(DigitalPreset DigPreset)
 		{
 			// For non-digital types the supplied preset is ignored.
-			if(mPTZType.Equals(CommonLib.EPtzType.PTZ_DIGITAL))
+			if(mPTZType.Equals(CommonLib.EPtzType.Digital))
 			{
 				CurrDigPreset = DigPreset;
 				ThumNailWidth = (int)CurrDigPreset.mfCtrlWidth / THUMBNAIL_SIZE_RATIO;
@@ -260,72 +260,72 @@ namespace PelneMex
 			bool isDigiPTZCalled = false;
             switch (CurrPTZcmd)
             {
-				case CommonLib.PtzCmd.PTZ_MOVE_LEFT:
+				case CommonLib.PtzCmd.MoveLeft:
 					// The software zoom and pan apply only to a digital PTZ on an MJPEG stream. A
 					// digital PTZ on any other codec ignores these commands.
-					if (CommonLib.EPtzType.PTZ_DIGITAL == mPTZType && CommonLib.VideoCodec.MJPEG == CurrVideoCodec)
+					if (CommonLib.EPtzType.Digital == mPTZType && CommonLib.VideoCodec.MJPEG == CurrVideoCodec)
 					{
 						// The left-edge midpoint is passed as the target, so the view pans left by
 						// half the visible width.
 						doDigitalPTZ(0, (int)(CurrDigPreset.mfCtrlHeight / 2));
 						isDigiPTZCalled = true;
 					}
-					else if (CommonLib.EPtzType.PTZ_CONTINUOUS == mPTZType)
+					else if (CommonLib.EPtzType.Optical == mPTZType)
 					{
 						moveCamera((short)miCamIndex, "", "LEFT");
 					}
 					break;
 
-				case CommonLib.PtzCmd.PTZ_MOVE_RIGHT:
-					if (CommonLib.EPtzType.PTZ_DIGITAL == mPTZType && CommonLib.VideoCodec.MJPEG == CurrVideoCodec)
+				case CommonLib.PtzCmd.MoveRight:
+					if (CommonLib.EPtzType.Digital == mPTZType && CommonLib.VideoCodec.MJPEG == CurrVideoCodec)
 					{
 						doDigitalPTZ((int)CurrDigPreset.mfCtrlWidth, (int)(CurrDigPreset.mfCtrlHeight / 2));
 						isDigiPTZCalled = true;
 					}
-					else if (CommonLib.EPtzType.PTZ_CONTINUOUS == mPTZType)
+					else if (CommonLib.EPtzType.Optical == mPTZType)
 					{
 						moveCamera((short)miCamIndex, "", "RIGHT");
 					}
 					break;
 
-				case CommonLib.PtzCmd.PTZ_MOVE_UP:
-					if (CommonLib.EPtzType.PTZ_DIGITAL == mPTZType && CommonLib.VideoCodec.MJPEG == CurrVideoCodec)
+				case CommonLib.PtzCmd.MoveUp:
+					if (CommonLib.EPtzType.Digital == mPTZType && CommonLib.VideoCodec.MJPEG == CurrVideoCodec)
 					{
 						doDigitalPTZ((int)(CurrDigPreset.mfCtrlWidth / 2), 0);
 						isDigiPTZCalled = true;
 					}
-					else if(CommonLib.EPtzType.PTZ_CONTINUOUS == mPTZType)
+					else if(CommonLib.EPtzType.Optical == mPTZType)
 					{
 						moveCamera((short)miCamIndex, "", "UP");
 					}
 					break;
 
-				case CommonLib.PtzCmd.PTZ_MOVE_DOWN:
-					if (CommonLib.EPtzType.PTZ_DIGITAL == mPTZType && CommonLib.VideoCodec.MJPEG == CurrVideoCodec)
+				case CommonLib.PtzCmd.MoveDown:
+					if (CommonLib.EPtzType.Digital == mPTZType && CommonLib.VideoCodec.MJPEG == CurrVideoCodec)
 					{
 						doDigitalPTZ((int)(CurrDigPreset.mfCtrlWidth / 2), (int)(CurrDigPreset.mfCtrlHeight));
 						isDigiPTZCalled = true;
 					}
-					else if(CommonLib.EPtzType.PTZ_CONTINUOUS == mPTZType)
+					else if(CommonLib.EPtzType.Optical == mPTZType)
 					{
 						moveCamera((short)miCamIndex, "", "DOWN");
 					}
 					break;
 
-				case CommonLib.PtzCmd.PTZ_ZOOM_IN:
-					if (CommonLib.EPtzType.PTZ_DIGITAL == mPTZType && CommonLib.VideoCodec.MJPEG == CurrVideoCodec)
+				case CommonLib.PtzCmd.ZoomIn:
+					if (CommonLib.EPtzType.Digital == mPTZType && CommonLib.VideoCodec.MJPEG == CurrVideoCodec)
 					{
 						increaseDZoom(5);
 						isDigiPTZCalled = true;
 					}
-					else if (CommonLib.EPtzType.PTZ_CONTINUOUS == mPTZType)
+					else if (CommonLib.EPtzType.Optical == mPTZType)
 					{
 						moveCamera((short)miCamIndex, "ZIN", "");
 					}
 					break;
 
-				case CommonLib.PtzCmd.PTZ_ZOOM_OUT:
-					if (CommonLib.EPtzType.PTZ_DIGITAL == mPTZType && CommonLib.VideoCodec.MJPEG == CurrVideoCodec)
+				case CommonLib.PtzCmd.ZoomOut:
+					if (CommonLib.EPtzType.Digital == mPTZType && CommonLib.VideoCodec.MJPEG == CurrVideoCodec)
 					{
 						if (Control.ModifierKeys == Keys.Control)
 						{
@@ -339,7 +339,7 @@ namespace PelneMex
 						}
 						isDigiPTZCalled = true;
 					}
-					else if (CommonLib.EPtzType.PTZ_CONTINUOUS == mPTZType)
+					else if (CommonLib.EPtzType.Optical == mPTZType)
 					{
 						if (Control.ModifierKeys == Keys.Control)
 						{
@@ -352,15 +352,15 @@ namespace PelneMex
 					}
 					break;
 
-				case CommonLib.PtzCmd.PTZ_ZOOM_RESET:
-					if (CommonLib.EPtzType.PTZ_DIGITAL == mPTZType && CommonLib.VideoCodec.MJPEG == CurrVideoCodec)
+				case CommonLib.PtzCmd.ZoomOut100:
+					if (CommonLib.EPtzType.Digital == mPTZType && CommonLib.VideoCodec.MJPEG == CurrVideoCodec)
 					{
 						// Reset subtracts the current zoom, so the sum is 0 and
 						// setDigitalZoomValue restores the full view.
 						increaseDZoom((int)-CurrDigPreset.mfDigPreDZoomValue);
 						isDigiPTZCalled = true;
 					}
-					else if (CommonLib.EPtzType.PTZ_CONTINUOUS == mPTZType)
+					else if (CommonLib.EPtzType.Optical == mPTZType)
 					{
 						// ZOUT100 bypasses the AXIS/VideoEdge continuous-move path in moveCamera
 						// and always goes through the CGI controller.
@@ -368,7 +368,7 @@ namespace PelneMex
 					}
 					break;
 
-                case CommonLib.PtzCmd.PTZ_CMD_STOP:
+                case CommonLib.PtzCmd.StopMoving:
 					StopAll();
 					break;
 			}
@@ -643,7 +643,7 @@ namespace PelneMex
         private void setDZoomCenterAt(int ipCenterX, int ipCenterY)
         {
             // Only digital PTZ moves the zoom rectangle; for other types this call does nothing.
-            if (CommonLib.EPtzType.PTZ_DIGITAL == mPTZType)
+            if (CommonLib.EPtzType.Digital == mPTZType)
             {
                 float positionX, positionY, positionMaxX, positionMaxY;
 
