@@ -92,10 +92,6 @@ namespace Mivibex.Lib
             String channelName = System.Guid.NewGuid().ToString();
             props["name"] = channelName;
             props["typeFilterLevel"] = TypeFilterLevel.Full;
-            // The managers call back through this channel: when they are on this machine, it listens on the loopback only.
-            System.Net.IPAddress managersIp;
-            if (System.Net.IPAddress.TryParse(RemoteDbMgrIp ?? RemoteSvrMgrIp, out managersIp) && System.Net.IPAddress.IsLoopback(managersIp))
-                props["bindTo"] = managersIp.ToString();
            
            
             System.Runtime.Remoting.Channels.Tcp.TcpChannel channel = new System.Runtime.Remoting.Channels.Tcp.TcpChannel(
