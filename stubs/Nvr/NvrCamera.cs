@@ -18,10 +18,13 @@ namespace NvrStandIn
         public int FrameRate = 15;
         public int Resolution = 1;
         public int Width = 352, Height = 240;
+        /// <summary>mjpeg or mpeg4 (the names 052's CodecType reads).</summary>
+        public string Codec;
         public int Pan, Tilt, Zoom = 1;
         /// <summary>The continuous move under way ("" when stopped) and its speed.</summary>
         public string Moving = "";
         public int MoveSpeed = 50;
+        public DateTime MoveStarted;
         public readonly Dictionary<int, int[]> Presets = new Dictionary<int, int[]>();
         /// <summary>Other settings by name (frame rates by kind, unique id, ...).</summary>
         public readonly Dictionary<string, string> Settings = new Dictionary<string, string>(StringComparer.OrdinalIgnoreCase);
@@ -31,6 +34,40 @@ namespace NvrStandIn
             Index = index;
             Name = "Camera " + (index + 1);
             Ptz = index % 2 == 0;
+            Codec = index % 2 == 0 ? "mjpeg" : "mpeg4";
+        }
+
+        /// <summary>One step of camMove: LEFT/RIGHT/UP/DOWN turn by 10 degrees, ZIN/ZOUT zoom by one, ZOUT100 back to 1.</summary>
+        public bool Step(string direction)
+        {
+            switch ((direction ?? "").ToUpperInvariant())
+            {
+                case "LEFT": Pan -= 10; break;
+                case "RIGHT": Pan += 10; break;
+                case "UP": Tilt += 10; break;
+                case "DOWN": Tilt -= 10; break;
+                case "ZIN": case "IN": Zoom++; break;
+                case "ZOUT": case "OUT": Zoom = Math.Max(1, Zoom - 1); break;
+                case "ZOUT100": Zoom = 1; break;
+                default: return false;
+            }
+            return true;
+        }
+
+        /// <summary>Ends a continuous move: speed/10 degrees (or zoom steps) a second, at least one.</summary>
+        public void StopMove()
+        {
+            if (Moving == "") return;
+            int steps = Math.Max(1, (int)((DateTime.Now - MoveStarted).TotalSeconds * MoveSpeed / 10));
+            switch (Moving)
+            {
+                case "left": Pan -= steps; break;
+                case "right": Pan += steps; break;
+                case "up": Tilt += steps; break;
+                case "down": Tilt -= steps; break;
+                default: for (int i = 0; i < steps; i++) Step(Moving); break;
+            }
+            Moving = "";
         }
 
         private static readonly object gdi = new object();

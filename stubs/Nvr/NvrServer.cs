@@ -10,6 +10,10 @@
 // The handler table is filled by reflection from every [Cgi] method (the key is the URL path, any
 // case). A handler that streams writes to r.Output and returns when done; the response is closed after.
 // Methods marked [NvrStart] / [NvrStop] run when the server starts / stops (e.g. an RTSP source beside it).
+// Shared state: Cameras (NvrCamera.DrawFrame draws a camera's JPEG frame for a time), Now (the NVR's clock),
+// RecordedSince (recordings exist from then to Now), LiveUids (live streams by UID: touchLiveUID/killLiveMjpg
+// act on it, a stream ends when its UID is gone). Calls for tests and examples: SendAlert(kind, cam),
+// GoDown() / ComeBack() (the NVR stops answering / answers again on the same port).
 // Start from the command line: mono NvrStandIn.exe [port] [user] [password]
 using System;
 using System.Collections.Generic;
@@ -54,9 +58,15 @@ namespace NvrStandIn
         private readonly HashSet<HttpListenerContext> open = new HashSet<HttpListenerContext>();
         private HttpListener listener;
 
+        /// <summary>The cameras wired to the NVR; discoverCameras brings deleted ones back.</summary>
+        public readonly int Wired;
+        /// <summary>Recordings exist from this time up to Now.</summary>
+        public DateTime RecordedSince;
+
         public NvrServer(int port, string user, string password, int cameras = 4)
         {
-            Port = port; User = user; Password = password;
+            Port = port; User = user; Password = password; Wired = cameras;
+            RecordedSince = DateTime.Now.AddHours(-1);
             for (int i = 0; i < cameras; i++) Cameras.Add(new NvrCamera(i));
             foreach (var m in GetType().GetMethods(BindingFlags.Instance | BindingFlags.Public | BindingFlags.NonPublic))
             {
@@ -171,7 +181,7 @@ namespace NvrStandIn
         /// <summary>The camera with this index, or null.</summary>
         public NvrCamera Camera(int index)
         {
-            return index >= 0 && index < Cameras.Count ? Cameras[index] : null;
+            lock (Cameras) return Cameras.Find(c => c.Index == index);
         }
 
         public static void Main(string[] args)
