@@ -31,9 +31,9 @@ Public Class camGrpRecIVM
     ''' <remarks></remarks>
     Public Function getCameraDetailsBySlotNumAsPosition(ByVal slotNum As Short) As camRecIVM
         Try
-            ' A Short key finds only entries stored under a Short; a missing key returns Nothing
-            ' without throwing.
-            Return CType(mALL_CAMERA_DETAILS.Item(slotNum), camRecIVM)
+            ' addCameraToGroup keys the table by the slot number as a String; a missing key
+            ' returns Nothing without throwing.
+            Return CType(mALL_CAMERA_DETAILS.Item(CStr(slotNum)), camRecIVM)
         Catch ex As Exception
             System.Windows.Forms.MessageBox.Show("Error#: " & Err.Number & "Desc.:" & Err.Description)
         End Try
@@ -66,9 +66,9 @@ Public Class camGrpRecIVM
         Try
             vDataLine = "~"
             For i As Integer = 0 To mNUM_CAMERAS - 1
-                ' Reads Integer keys 0 to mNUM_CAMERAS - 1. A Hashtable key must match in type as
-                ' well as value, so a missing key gives Nothing and the next line throws.
-                vCurrCamRec = mALL_CAMERA_DETAILS.Item(i)
+                ' Reads slots "0" to mNUM_CAMERAS - 1, keyed as addCameraToGroup stores them; a
+                ' missing slot gives Nothing and the next line throws.
+                vCurrCamRec = mALL_CAMERA_DETAILS.Item(CStr(i))
                 ' User name, password and codec are not written to the line.
                 displayRows = vCurrCamRec.mSLOT_NUM & "|" & _
                     vCurrCamRec.mVZ_NAME & "|" & _

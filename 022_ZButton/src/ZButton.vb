@@ -329,7 +329,7 @@ Public Class ZButton
         If Image IsNot Nothing Then
             Dim x As Double = (Me.Bounds.Width - Image.Width) / 2
             Dim y As Double = (Me.Bounds.Height - Image.Height) / 2
-            g.DrawImage(Image, New RectangleF(CSng(x), CSng(y), Bounds.Width - 2, Bounds.Height - 2))
+            g.DrawImage(Image, New RectangleF(CSng(x), CSng(y), Image.Width, Image.Height))
         End If
     End Sub
 
