@@ -184,9 +184,19 @@ namespace NvrStandIn
             lock (Cameras) return Cameras.Find(c => c.Index == index);
         }
 
+        /// <summary>A TCP port of 127.0.0.1 that is free now.</summary>
+        public static int FreePort()
+        {
+            var l = new System.Net.Sockets.TcpListener(IPAddress.Loopback, 0);
+            l.Start();
+            int port = ((IPEndPoint)l.LocalEndpoint).Port;
+            l.Stop();
+            return port;
+        }
+
         public static void Main(string[] args)
         {
-            int port = args.Length > 0 ? int.Parse(args[0]) : 8080;
+            int port = args.Length > 0 ? int.Parse(args[0]) : FreePort();
             using (var s = new NvrServer(port, args.Length > 1 ? args[1] : "admin", args.Length > 2 ? args[2] : "admin").Start())
             {
                 Console.WriteLine("NVR stand-in on http://" + s.Address + "/ (" + s.Cameras.Count + " cameras); Enter stops it.");

@@ -433,7 +433,8 @@ namespace PelneMex
                 // idir is cast straight to the Direction enum, and the enum name in lower case
                 // becomes the CGI direction. An undefined number is sent as its digits.
                 SELRABEX.Interfaces.PTZConsts.Direction desiredDirection = (SELRABEX.Interfaces.PTZConsts.Direction)idir;
-				startAxisMove(miCamIndex, desiredDirection.ToString().ToLower(), (int)speed);
+				CurrMoveDir = desiredDirection.ToString().ToLower();
+				mbIsCamMoving = startAxisMove(miCamIndex, CurrMoveDir, (int)speed);
             }
         }
 
@@ -656,9 +657,8 @@ namespace PelneMex
                 positionMaxX = CurrDigPreset.mfCtrlWidth - CurrDigPreset.mfDigPreZoomRectWidth;
                 positionMaxY = CurrDigPreset.mfCtrlHeight - CurrDigPreset.mfDigPreZoomRectHeight;
 
-                // A value exactly equal to 0 or to the maximum matches none of these branches, so
-                // the previous top-left value stays in place.
-                if (positionX > 0 && positionX < positionMaxX)
+                // A value within 0 and the maximum is taken as it is; outside, it is clamped.
+                if (positionX >= 0 && positionX <= positionMaxX)
                 {
                     setDZoomTLX(positionX);
                 }
@@ -671,7 +671,7 @@ namespace PelneMex
                     setDZoomTLX(positionMaxX);
                 }
 
-                if (positionY > 0 && positionY < positionMaxY)
+                if (positionY >= 0 && positionY <= positionMaxY)
                 {
                     setDZoomTLY(positionY);
                 }
