@@ -98,6 +98,30 @@ namespace cylaZa
 	[TypeLibType(TypeLibTypeFlags.FHidden | TypeLibTypeFlags.FDual | TypeLibTypeFlags.FNonExtensible | TypeLibTypeFlags.FDispatchable)]
 	public interface _Discovery_Ctrl
 	{
+		[DispId(1073938433)]
+		bool LOCAL_DISCOVERY_DONE
+		{
+			[MethodImpl(MethodImplOptions.InternalCall, MethodCodeType = MethodCodeType.Runtime)]
+			[DispId(1073938433)]
+			get;
+			[MethodImpl(MethodImplOptions.InternalCall, MethodCodeType = MethodCodeType.Runtime)]
+			[DispId(1073938433)]
+			[param: In]
+			set;
+		}
+
+		[DispId(1073938434)]
+		bool REMOTE_DISCOVERY_DONE
+		{
+			[MethodImpl(MethodImplOptions.InternalCall, MethodCodeType = MethodCodeType.Runtime)]
+			[DispId(1073938434)]
+			get;
+			[MethodImpl(MethodImplOptions.InternalCall, MethodCodeType = MethodCodeType.Runtime)]
+			[DispId(1073938434)]
+			[param: In]
+			set;
+		}
+
 		/// <summary>
 		/// The DispId values here and in the class must be identical; late-bound calls resolve by
 		/// these numbers.
@@ -147,6 +171,30 @@ namespace cylaZa
 	[TypeLibType(TypeLibTypeFlags.FControl)]
 	public class Discovery_CtrlClass : _Discovery_Ctrl, Discovery_Ctrl, __Discovery_Ctrl_Event
 	{
+		[DispId(1073938433)]
+		public virtual extern bool LOCAL_DISCOVERY_DONE
+		{
+			[MethodImpl(MethodImplOptions.InternalCall, MethodCodeType = MethodCodeType.Runtime)]
+			[DispId(1073938433)]
+			get;
+			[MethodImpl(MethodImplOptions.InternalCall, MethodCodeType = MethodCodeType.Runtime)]
+			[DispId(1073938433)]
+			[param: In]
+			set;
+		}
+
+		[DispId(1073938434)]
+		public virtual extern bool REMOTE_DISCOVERY_DONE
+		{
+			[MethodImpl(MethodImplOptions.InternalCall, MethodCodeType = MethodCodeType.Runtime)]
+			[DispId(1073938434)]
+			get;
+			[MethodImpl(MethodImplOptions.InternalCall, MethodCodeType = MethodCodeType.Runtime)]
+			[DispId(1073938434)]
+			[param: In]
+			set;
+		}
+
 		[DispId(1610809344)]
 		[MethodImpl(MethodImplOptions.InternalCall, MethodCodeType = MethodCodeType.Runtime)]
 		[return: MarshalAs(UnmanagedType.BStr)]
@@ -171,5 +219,11 @@ namespace cylaZa
 		[MethodImpl(MethodImplOptions.InternalCall, MethodCodeType = MethodCodeType.Runtime)]
 		[return: MarshalAs(UnmanagedType.Struct)]
 		public virtual extern object discoverRemoteZervers([In][MarshalAs(UnmanagedType.BStr)] string fileName, [In][MarshalAs(UnmanagedType.BStr)] string IPAddr, [In] short discoveryMode);
+
+		public virtual extern event __Discovery_Ctrl_RemoteDiscoveryDoneEventHandler RemoteDiscoveryDone;
+
+		public virtual extern event __Discovery_Ctrl_LocalDiscoveryDoneEventHandler LocalDiscoveryDone;
+
+		public virtual extern event __Discovery_Ctrl_NewZerverDiscoveredEventHandler NewZerverDiscovered;
 	}
 }

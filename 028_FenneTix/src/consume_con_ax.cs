@@ -398,6 +398,11 @@ namespace FenneTix {
         [System.Runtime.CompilerServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.PreserveSig | System.Runtime.CompilerServices.MethodImplOptions.InternalCall, MethodCodeType=System.Runtime.CompilerServices.MethodCodeType.Runtime)]
         [System.Runtime.InteropServices.DispIdAttribute(38)]
         public virtual extern bool EnableVoiceActivityDetection(int Sensitivity, int SilenceDuration);
+        public virtual extern event _DSelvorixExtendedEvents_OnStatusEventEventHandler OnStatusEvent;
+        public virtual extern event _DSelvorixExtendedEvents_OnTextEventEventHandler OnTextEvent;
+        public virtual extern event _DSelvorixExtendedEvents_OnConnectionEventEventHandler OnConnectionEvent;
+        public virtual extern event _DSelvorixExtendedEvents_OnAddConferenceEventEventHandler OnAddConferenceEvent;
+        public virtual extern event _DSelvorixExtendedEvents_OnWhisperTextEventEventHandler OnWhisperTextEvent;
     }
 }
 #pragma warning restore 1591

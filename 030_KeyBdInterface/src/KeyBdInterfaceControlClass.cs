@@ -140,5 +140,31 @@ namespace KeyBdInterface {
         [System.Runtime.CompilerServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
         [System.Runtime.InteropServices.DispIdAttribute(1610809365)]
         public virtual extern void stopAllPTZTimers();
+        
+        public virtual extern event __KeyBdInterfaceControl_dataReceivedEventHandler dataReceived;
+        
+        public virtual extern event __KeyBdInterfaceControl_monitorSelectedEventHandler monitorSelected;
+        
+        public virtual extern event __KeyBdInterfaceControl_slotSelectedEventHandler slotSelected;
+        
+        public virtual extern event __KeyBdInterfaceControl_cameraSelectedEventHandler cameraSelected;
+        
+        public virtual extern event __KeyBdInterfaceControl_ZOOMINEventHandler ZOOMIN;
+        
+        public virtual extern event __KeyBdInterfaceControl_ZOOMOUTEventHandler ZOOMOUT;
+        
+        public virtual extern event __KeyBdInterfaceControl_panRightEventHandler panRight;
+        
+        public virtual extern event __KeyBdInterfaceControl_tiltUpEventHandler tiltUp;
+        
+        public virtual extern event __KeyBdInterfaceControl_tiltDownEventHandler tiltDown;
+        
+        public virtual extern event __KeyBdInterfaceControl_panLeftEventHandler panLeft;
+        
+        public virtual extern event __KeyBdInterfaceControl_salvoSelectedEventHandler salvoSelected;
+        
+        public virtual extern event __KeyBdInterfaceControl_pelcoAlarmTriggeredEventHandler pelcoAlarmTriggered;
+        
+        public virtual extern event __KeyBdInterfaceControl_pelcoAlarmAcknowledgedEventHandler pelcoAlarmAcknowledged;
     }
 }

@@ -7,6 +7,5 @@ namespace KeyBdInterface
     /// Handler for a zoom-out keypress. It takes no arguments.
     /// </summary>
     [ComVisible(false)]
-    [TypeLibType(TypeLibTypeFlags.FHidden)]
     public delegate void __KeyBdInterfaceControl_ZOOMOUTEventHandler();
 }

@@ -7,7 +7,6 @@ namespace KeyBdInterface
     /// Delegate for a camera choice. The argument order follows the event: monitor, slot, id,
     /// interface.
     /// </summary>
-    [TypeLibType(TypeLibTypeFlags.FHidden)]
     [ComVisible(false)]
     public delegate void __KeyBdInterfaceControl_cameraSelectedEventHandler([In, Out] ref short monitorNo, [In, Out] ref short camSlot, [In, Out][MarshalAs(UnmanagedType.BStr)] ref string cameraId, [In, Out] ref short InterfaceTo);
 }

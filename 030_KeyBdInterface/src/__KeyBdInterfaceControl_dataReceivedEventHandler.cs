@@ -6,7 +6,6 @@ namespace KeyBdInterface
     /// <summary>
     /// Handler for raw data. The string is by ref, so a handler may change it.
     /// </summary>
-    [TypeLibType(TypeLibTypeFlags.FHidden)]
     [ComVisible(false)]
     public delegate void __KeyBdInterfaceControl_dataReceivedEventHandler([In, Out][MarshalAs(UnmanagedType.BStr)] ref string dataStr);
 }

@@ -6,7 +6,6 @@ namespace KeyBdInterface
     /// <summary>
     /// Delegate matching DISPID 2. Both shorts are by-ref, in and out.
     /// </summary>
-    [TypeLibType(TypeLibTypeFlags.FHidden)]
     [ComVisible(false)]
     public delegate void __KeyBdInterfaceControl_monitorSelectedEventHandler([In, Out] ref short monitorNo, [In, Out] ref short InterfaceTo);
 }

@@ -6,7 +6,6 @@ namespace KeyBdInterface
     /// <summary>
     /// Handler for a pan-left key. It takes no arguments.
     /// </summary>
-    [TypeLibType(TypeLibTypeFlags.FHidden)]
     [ComVisible(false)]
     public delegate void __KeyBdInterfaceControl_panLeftEventHandler();
 }

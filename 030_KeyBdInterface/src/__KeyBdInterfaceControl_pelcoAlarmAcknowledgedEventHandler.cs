@@ -7,6 +7,5 @@ namespace KeyBdInterface
     /// Handler for an alarm acknowledgement. Its signature must match DISPID 13.
     /// </summary>
     [ComVisible(false)]
-    [TypeLibType(TypeLibTypeFlags.FHidden)]
     public delegate void __KeyBdInterfaceControl_pelcoAlarmAcknowledgedEventHandler([In, Out] ref short alarmId, [In, Out] ref short InterfaceTo);
 }

@@ -7,6 +7,5 @@ namespace KeyBdInterface
     /// Handler for an alarm trigger. Its signature must match DISPID 12.
     /// </summary>
     [ComVisible(false)]
-    [TypeLibType(TypeLibTypeFlags.FHidden)]
     public delegate void __KeyBdInterfaceControl_pelcoAlarmTriggeredEventHandler([In, Out] ref short alarmId, [In, Out] ref short InterfaceTo);
 }

@@ -6,7 +6,6 @@ namespace KeyBdInterface
     /// <summary>
     /// Handler for a salvo choice. The salvo id is by ref.
     /// </summary>
-    [TypeLibType(TypeLibTypeFlags.FHidden)]
     [ComVisible(false)]
     public delegate void __KeyBdInterfaceControl_salvoSelectedEventHandler([In, Out] ref short salvoId);
 }

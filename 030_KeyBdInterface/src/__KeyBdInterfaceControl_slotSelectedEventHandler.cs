@@ -6,7 +6,6 @@ namespace KeyBdInterface
     /// <summary>
     /// Delegate for a slot choice. Its signature must match slotSelected.
     /// </summary>
-    [TypeLibType(TypeLibTypeFlags.FHidden)]
     [ComVisible(false)]
     public delegate void __KeyBdInterfaceControl_slotSelectedEventHandler([In, Out] ref short camSlot, [In, Out] ref short InterfaceTo);
 }

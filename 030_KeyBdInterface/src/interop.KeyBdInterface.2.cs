@@ -10,7 +10,7 @@ namespace KeyBdInterface
     /// its own sink helper and its own Advise cookie, and all events share one connection point.
     /// The list holds one helper per live subscription.
     /// </summary>
-    internal sealed class __KeyBdInterfaceControl_EventProvider : __KeyBdInterfaceControl_Event,IDisposable
+    internal sealed partial class __KeyBdInterfaceControl_EventProvider : __KeyBdInterfaceControl_Event,IDisposable
     {
         private UCOMIConnectionPointContainer m_ConnectionPointContainer;
         private ArrayList m_aEventSinkHelpers;
