@@ -829,7 +829,8 @@ Public Class VZCGIControl
 
             Try
                 Dim lstrmStream As Stream
-                lstrmStream = request.GetResponse().GetResponseStream()
+                response = CType(request.GetResponse(), HttpWebResponse)
+                lstrmStream = response.GetResponseStream()
                 ' Read the bytes incoming from the web server.
                 Dim myStreamReader As New StreamReader(lstrmStream)
                 Dim lstrResponse As String = myStreamReader.ReadToEnd()
