@@ -8,7 +8,7 @@
 //         void MyCgi(NvrRequest r) { r.Reply("TRUE"); }          // r.Camera, r.Query("x"), r.Int("x", 0)
 //     }
 // The handler table is filled by reflection from every [Cgi] method (the key is the URL path, any
-// case). A handler that streams writes to r.Output and returns when done; the response is closed after.
+// case; a path claimed twice throws at construction). A handler that streams writes to r.Output and returns when done; the response is closed after.
 // Methods marked [NvrStart] / [NvrStop] run when the server starts / stops (e.g. an RTSP source beside it).
 // Shared state: Cameras (NvrCamera.DrawFrame draws a camera's JPEG frame for a time), Now (the NVR's clock),
 // RecordedSince (recordings exist from then to Now), LiveUids (live streams by UID: touchLiveUID/killLiveMjpg
@@ -71,7 +71,7 @@ namespace NvrStandIn
             foreach (var m in GetType().GetMethods(BindingFlags.Instance | BindingFlags.Public | BindingFlags.NonPublic))
             {
                 foreach (CgiAttribute a in m.GetCustomAttributes(typeof(CgiAttribute), false))
-                    handlers[a.Path] = (Action<NvrRequest>)Delegate.CreateDelegate(typeof(Action<NvrRequest>), this, m);
+                    handlers.Add(a.Path, (Action<NvrRequest>)Delegate.CreateDelegate(typeof(Action<NvrRequest>), this, m));
                 if (m.IsDefined(typeof(NvrStartAttribute), false)) startHooks.Add(m);
                 if (m.IsDefined(typeof(NvrStopAttribute), false)) stopHooks.Add(m);
             }
