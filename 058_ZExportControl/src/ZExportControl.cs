@@ -3,7 +3,7 @@ using System.Drawing;
 using System.Windows.Forms;
 using System.IO;
 using System.Resources;
-using Mivibex.Lib.CommonLib;
+using static PelneMex.CommonLib;
 
 namespace ZExportControl
 {
@@ -840,7 +840,7 @@ namespace ZExportControl
                 }
                 else
                 {
-                    expCtrlArray[pnSlotNo].Encrypted = true;
+                    expCtrlArray[pnSlotNo].Encrypted = false;
 
                 }
             }
@@ -1095,7 +1095,7 @@ namespace ZExportControl
         }
         //CON_EVENTS_STARTS
         public void init(int psiSlotNo, String pstrZerverIP, String piCamIndex, String psVZName, String psVZMacAddr, String pstrCameraName, String psCamMacAddr,
-           String pstrCameraBrand, String psFolderDir, String pstrUserName, String pstrPassword, Mivibex.Lib.CommonLib.VideoCodec recordingCodecType, bool isEncrypted)
+           String pstrCameraBrand, String psFolderDir, String pstrUserName, String pstrPassword, PelneMex.CommonLib.VideoCodec recordingCodecType, bool isEncrypted)
         {
             //PB_C5_Changes_Starts_13422410
             if (psiSlotNo < (short)enumTotalCamera)
