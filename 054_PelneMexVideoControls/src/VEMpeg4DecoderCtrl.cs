@@ -17,8 +17,6 @@ using System.Media;
 using System.Timers;
 
 using AvDn;
-using PelneMex.CommonUtils;
-using PelneMex.NetworkingUtils;
 
 namespace PelneMex.VideoControls
 {
@@ -934,7 +932,10 @@ namespace PelneMex.VideoControls
         
         public void pauseDecoding()
         {
-            if (mIsPaused == false)
+            // Toggled first: a thread woken by Interrupt checks mIsPaused and would sleep again
+            // while it still reads true.
+            mIsPaused = !mIsPaused;
+            if (mIsPaused == true)
             {
                 // The sleep flags are set only once a frame has been finished. mIsPaused still
                 // toggles, and the threads set their own sleep flags after their next pass.
@@ -950,8 +951,6 @@ namespace PelneMex.VideoControls
                 mDecodeThread.Interrupt();
                 mDisplayThread.Interrupt();
             }
-
-            mIsPaused = !mIsPaused;
         }
 
         /// <summary>
@@ -1289,6 +1288,15 @@ namespace PelneMex.VideoControls
                         if (mVideoFrameQueue.Count < VIDEO_FRAME_QUEUE_MAX_FRAMES)
                         {
                             mVideoFrameQueue.Enqueue(videoFrame);
+                        }
+                        if (bDisplayVideo)
+                        {
+                            lock (mLocker)
+                            {
+                                mDisplayFrameBitmap = frmBmp.Clone() as Bitmap;
+                                mIsDisplayFrameAvailable = true;
+                                Monitor.PulseAll(mLocker);
+                            }
                         }
                     }
                 }
