@@ -380,6 +380,7 @@ namespace com.mivibex.SoldeRen
                     response = (HttpWebResponse)request.GetResponse();
                     var stream = new BufferedStream(response.GetResponseStream());
                     byte[] imageBytes;
+                    bool bFirstFrame = true;
                     while (!live.Stop && (imageBytes = readFrame(stream)) != null)
                     {
                         Bitmap frame;
@@ -387,7 +388,8 @@ namespace com.mivibex.SoldeRen
                         using (var img = Image.FromStream(ms))
                             frame = new Bitmap(img);
                         if (live.Stop) { frame.Dispose(); break; }
-                        if (iAttempts > 0 || mLblStatus.Visible) showStatus("", false);
+                        if (bFirstFrame) showStatus("", false);
+                        bFirstFrame = false;
                         iAttempts = 0;
                         setFrame(frame);
                     }
