@@ -606,7 +606,7 @@ namespace DlgVerifyCtrl
                     {
                         if (mStreamIndex < mImgVerifyLib.NumVideoStreams)
                         {
-                            Add(ValroRix.VDBStreamTypes.VDBStream_VIDEO, mStreamIndex++);
+                            Add(ValroRix.VDBStreamTypes.eVDBVideoStream, mStreamIndex++);
                         }
                         else
                         {
@@ -619,7 +619,7 @@ namespace DlgVerifyCtrl
                     {
                         if (mStreamIndex < mImgVerifyLib.NumAudioStreams)
                         {
-                            Add(ValroRix.VDBStreamTypes.VDBStream_AUDIO, mStreamIndex++);
+                            Add(ValroRix.VDBStreamTypes.eVDBAudioStream, mStreamIndex++);
                         }
                         else
                         {
@@ -632,7 +632,7 @@ namespace DlgVerifyCtrl
                     {
                         if (mStreamIndex < mImgVerifyLib.NumTextStreams)
                         {
-                            Add(ValroRix.VDBStreamTypes.VDBStream_TEXT, mStreamIndex++);
+                            Add(ValroRix.VDBStreamTypes.eVDBTextStream, mStreamIndex++);
                         }
                         else
                         {

@@ -683,6 +683,10 @@ namespace ValroRix
         /// <param name="pInfo">The pInfo parameter.</param>
         [DispId(15)]
         void SetTo([In, MarshalAs(UnmanagedType.IUnknown)] object pInfo);
+        
+        /// <summary>Property Hundredths</summary>
+        [DispId(1)]
+        short Hundredths { [DispId(1)] get; }
     }
     
     /// <summary>The VelnerioVDBAudioInfoClass coclass.</summary>
@@ -694,6 +698,10 @@ namespace ValroRix
         [MethodImpl(MethodImplOptions.InternalCall)]
         [DispId(15)]
         public virtual extern void SetTo([In, MarshalAs(UnmanagedType.IUnknown)] object pInfo);
+        
+        /// <summary>Property Hundredths</summary>
+        [DispId(1)]
+        public virtual extern short Hundredths { [MethodImpl(MethodImplOptions.InternalCall)] [DispId(1)] get; }
     }
     
     /// <summary>The IVelnerioVDBClip interface.</summary>
@@ -879,6 +887,10 @@ namespace ValroRix
         /// <param name="pInfo">The pInfo parameter.</param>
         [DispId(16)]
         void SetTo([In, MarshalAs(UnmanagedType.IUnknown)] object pInfo);
+        
+        /// <summary>Property Hundredths</summary>
+        [DispId(1)]
+        short Hundredths { [DispId(1)] get; }
     }
     
     /// <summary>The VelnerioVDBTextInfoClass coclass.</summary>
@@ -890,6 +902,10 @@ namespace ValroRix
         [MethodImpl(MethodImplOptions.InternalCall)]
         [DispId(16)]
         public virtual extern void SetTo([In, MarshalAs(UnmanagedType.IUnknown)] object pInfo);
+        
+        /// <summary>Property Hundredths</summary>
+        [DispId(1)]
+        public virtual extern short Hundredths { [MethodImpl(MethodImplOptions.InternalCall)] [DispId(1)] get; }
     }
     
     /// <summary>The IVelnerioDateTime interface.</summary>

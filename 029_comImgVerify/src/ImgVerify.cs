@@ -73,9 +73,9 @@ namespace com.ImgVerify
 
 					if (mVDBStream.IsOpen > 0)
 					{
-						iNumVideoStreams_ = mVDBStream.GetNumStreams(Convert.ToInt32(VDBStreamTypes.VELNERIO_STREAM_IMAGE));
-						iNumAudioStreams_ = mVDBStream.GetNumStreams(Convert.ToInt32(VDBStreamTypes.VELNERIO_STREAM_AUDIO));
-						iNumTextStreams_  = mVDBStream.GetNumStreams(Convert.ToInt32(VDBStreamTypes.VELNERIO_STREAM_TEXT));
+						iNumVideoStreams_ = mVDBStream.GetNumStreams(Convert.ToInt32(VDBStreamTypes.eVDBVideoStream));
+						iNumAudioStreams_ = mVDBStream.GetNumStreams(Convert.ToInt32(VDBStreamTypes.eVDBAudioStream));
+						iNumTextStreams_  = mVDBStream.GetNumStreams(Convert.ToInt32(VDBStreamTypes.eVDBTextStream));
 						mVDBStream.GetSiteName( ref csSitename_);
 						result = true;
 					}
@@ -212,7 +212,9 @@ namespace com.ImgVerify
 					position++;
 					firstPos.SetTo(posSave);
 					mVDBStream.IncrementPos(posSave);
-					if (firstPos.Frame==posSave.Frame) break;
+					firstPos.GetPosition(out _, out _, out _, out _, out int firstFrame);
+					posSave.GetPosition(out _, out _, out _, out _, out int nextFrame);
+					if (firstFrame==nextFrame) break;
 				}
 			}
 			catch(System.Runtime.InteropServices.COMException)
@@ -225,11 +227,11 @@ namespace com.ImgVerify
 	
 			if (lTimeZoneoffset_ == -2)
 			{
-				if (eType == VDBStreamTypes.VELNERIO_STREAM_IMAGE)
+				if (eType == VDBStreamTypes.eVDBVideoStream)
 				{
 					VelnerioVDBImageInfoClass imageinfo = new VelnerioVDBImageInfoClass();
 					mVDBStream.GetInfo(lastPos, imageinfo);
-					lTimeZoneoffset_ = imageinfo.TimeZoneOffset;
+					imageinfo.GetInfo(out _, out _, out _, out _, out lTimeZoneoffset_, out _);
 				}
 			}
 
@@ -250,25 +252,25 @@ namespace com.ImgVerify
 			}
 
 			var dt = new VelnerioDateTimeClass();
-			dt.FormatRemote24HourDateTime(StartDate, lTimeZoneoffset_, ref csDate);
+			dt.FormatRemote24HourDateTime(StartDate, lTimeZoneoffset_, out csDate);
 			
 			item.StartDate = DateTime.Parse(csDate);
 			item.StartDate = item.StartDate.AddMilliseconds(GetHundreds(eType, lastPos) * 10);
 
-			dt.FormatRemote24HourDateTime(EndDate, lTimeZoneoffset_, ref csDate);
+			dt.FormatRemote24HourDateTime(EndDate, lTimeZoneoffset_, out csDate);
 
 			item.EndDate = DateTime.Parse(csDate);
 			item.EndDate = item.EndDate.AddMilliseconds(GetHundreds(eType, firstPos) * 10);
 
-			if (eType == VDBStreamTypes.VELNERIO_STREAM_IMAGE)
+			if (eType == VDBStreamTypes.eVDBVideoStream)
 			{
 				item.Type = csVideo_;
 			}
-			else if (eType == VDBStreamTypes.VELNERIO_STREAM_AUDIO)
+			else if (eType == VDBStreamTypes.eVDBAudioStream)
 			{
 				item.Type = csAudio_;
 			}
-			else if (eType == VDBStreamTypes.VELNERIO_STREAM_TEXT)
+			else if (eType == VDBStreamTypes.eVDBTextStream)
 			{
 				item.Type = csText_;
 			}
@@ -289,17 +291,17 @@ namespace com.ImgVerify
 			short hundreds = 0;
 			switch (eType)
 			{
-				case VDBStreamTypes.VELNERIO_STREAM_IMAGE:
+				case VDBStreamTypes.eVDBVideoStream:
 					VelnerioVDBImageInfoClass vinfo = new VelnerioVDBImageInfoClass();
 					mVDBStream.GetInfo(pos, vinfo);
-					hundreds = vinfo.Hundredths;
+					vinfo.GetInfo(out _, out _, out _, out hundreds, out _, out _);
 					break;
-				case VDBStreamTypes.VELNERIO_STREAM_AUDIO:
+				case VDBStreamTypes.eVDBAudioStream:
 					VelnerioVDBAudioInfoClass ainfo = new VelnerioVDBAudioInfoClass();
 					mVDBStream.GetInfo(pos, ainfo);
 					hundreds = ainfo.Hundredths;
 					break;
-				case VDBStreamTypes.VELNERIO_STREAM_TEXT:
+				case VDBStreamTypes.eVDBTextStream:
 					VelnerioVDBTextInfoClass tinfo = new VelnerioVDBTextInfoClass();
 					mVDBStream.GetInfo(pos, tinfo);
 					hundreds = tinfo.Hundredths;
