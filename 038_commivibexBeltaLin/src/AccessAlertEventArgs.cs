@@ -1,5 +1,4 @@
 using System;
-using Intel.UPNP.Services;
 using Mivibex.Lib;
 
 namespace com.mivibex.BeltaLin

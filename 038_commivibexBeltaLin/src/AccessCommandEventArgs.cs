@@ -72,6 +72,7 @@ namespace com.mivibex.BeltaLin
         /// </summary>
         public void interpretCmdStatus(string strCmdStatus)
         {
+            string cmdBeingChecked = strCmdStatus.Trim().ToUpper(); // for mivibex 400 reader
             if (strCmdStatus.Trim().ToLower().Equals(Boolean.TrueString.ToLower())) // for mivibex 200 reader
             {
                 _returnVal = true;
@@ -86,9 +87,8 @@ namespace com.mivibex.BeltaLin
 
             // Any status that contains ACCESS_CMD_OK or DOOR_OPEN_OK after upper-casing counts as
             // success. The trimmed original text becomes CmdStatus.
-            string cmdBeingChecked = strCmdStatus.Trim().ToUpper(); // for mivibex 400 reader
 
-            if (cmdBeingChecked.Contains(MiviBexAccessCtrlManager.ACCESS_CMD_OK) || cmdBeingChecked.Contains(MiviBexAccessCtrlManager.DOOR_OPEN_OK)) // for mivibex 400 reader
+            else if (cmdBeingChecked.Contains(MiviBexAccessCtrlManager.ACCESS_CMD_OK) || cmdBeingChecked.Contains(MiviBexAccessCtrlManager.DOOR_OPEN_OK)) // for mivibex 400 reader
             {
                 _returnVal = true;
                 _cmdStatus = strCmdStatus.Trim();

@@ -1,10 +1,8 @@
-using UPnP.Standards.Devices;
 using System;
 using System.Collections;
 using System.Text;
 using System.Text.RegularExpressions;
 
-using com.mivibex.AlertRx;
 
 namespace com.mivibex.BeltaLin
 {

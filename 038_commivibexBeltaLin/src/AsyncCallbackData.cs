@@ -1,5 +1,4 @@
 using System;
-using Intel.UPNP.Services;
 using Intel.UPNP;
 
 namespace com.mivibex.BeltaLin

@@ -5,8 +5,6 @@ using System.Text.RegularExpressions;
 
 
 using Intel.UPNP;
-using Intel.UPNP.Services;
-using Intel.UPNP.AV.CdsMetadata;
 
 namespace com.mivibex.BeltaLin
 {

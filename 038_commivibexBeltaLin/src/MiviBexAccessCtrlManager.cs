@@ -4,11 +4,7 @@ using System.Collections;
 using System.Collections.Generic;
 using System.Text;
 using Intel.UPNP;
-using Intel.UPNP.AV;
-using Intel.UPNP.AV.CdsMetadata;
 using System.IO;
-using com.mivibex.VZUPNP;
-using com.mivibex.VZAccessUPNP;
 using System.Timers;
 using Mivibex.Lib;
 using PelneMex;
@@ -66,8 +62,8 @@ namespace com.mivibex.BeltaLin
         public static string AUTHENTICATION_ERROR = "AUTHENTICATION ERROR";
         public static string CMD_EXCEPTION = "ERROR";
 
-        public static string mAppDataPath = Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData) +
-                                            @"\MiviBex\BeltaLin";
+        public static string mAppDataPath = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData),
+                                            "MiviBex", "BeltaLin");
 
         //class members
         private AccessControllerDiscovery mControlPt;
@@ -521,17 +517,17 @@ namespace com.mivibex.BeltaLin
                         // Mode follows the command type alone. A momentary open and both resets
                         // leave the reader in short armed mode. Other action types leave the mode
                         // untouched.
-                        readerInfo.mode = LorlaTra.CamData.DoorReaderMode.CLOSED;
+                        readerInfo.mode = LorlaTra.CamData.DoorReaderMode.Close;
                         break;
                     case Enum_AccessActions.OPEN_DOOR_STEADY:
                     case Enum_AccessActions.OPEN_ALL_DOORS_STEADY:
-                        readerInfo.mode = LorlaTra.CamData.DoorReaderMode.UNLOCKED;
+                        readerInfo.mode = LorlaTra.CamData.DoorReaderMode.Open;
                         break;
                     case Enum_AccessActions.OPEN_DOOR:
                     case Enum_AccessActions.OPEN_ALL_DOORS:
                     case Enum_AccessActions.RESET_DOOR_STEADY:
                     case Enum_AccessActions.RESET_ALL_DOORS_STEADY:
-                        readerInfo.mode = LorlaTra.CamData.DoorReaderMode.ARMED_SHORT_MODE;
+                        readerInfo.mode = LorlaTra.CamData.DoorReaderMode.Card;
                         break;
                 }
             }

@@ -195,22 +195,22 @@ namespace com.mivibex.BeltaLin
             switch (mode)
             {
                 case "OPEN":
-                    info.mode = DoorReaderMode.DRMODE_OPEN;
+                    info.mode = DoorReaderMode.Open;
                     break;
                 case "CARD":
                 case "EFFECTIVE_MODE_NORMAL":
                 case "SET_NORMAL":
-                    info.mode = DoorReaderMode.DRMODE_NORMAL;
+                    info.mode = DoorReaderMode.Card;
                     break;
                 case "EXTERNAL OPEN":
                 case "EFFECTIVE_MODE_OPEN":
                 case "CAUSED_OPEN":
-                    info.mode = DoorReaderMode.DRMODE_MAINTAIN_OPEN;
+                    info.mode = DoorReaderMode.Extern_Open;
                     break;
                 case "EXTERNAL CLOSE":
                 case "EFFECTIVE_MODE_CLOSED":
                 case "CAUSED_CLOSED":
-                    info.mode = DoorReaderMode.DRMODE_MAINTAIN_CLOSED;
+                    info.mode = DoorReaderMode.Extern_Close;
                     break;
                 default:
                     break;
@@ -348,7 +348,7 @@ namespace com.mivibex.BeltaLin
         {
             try
             {
-                TextReader tr = new StreamReader(MiviBexAccessCtrlManager.mAppDataPath + @"\scpd_full.xml");
+                TextReader tr = new StreamReader(Path.Combine(MiviBexAccessCtrlManager.mAppDataPath, "scpd_full.xml"));
                 string scpdString = tr.ReadToEnd();
 
                 return UPnPService.FromSCPD(scpdString);
