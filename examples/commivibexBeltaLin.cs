@@ -51,6 +51,8 @@ namespace Examples
             c400.SendEvent("allDoorUnitAndReaderStates", "DUS-1-1AUS-0RS-1-1RM-5-5DS-0-0RA-0-1-0-0-0-0-0-0SNO-" + c400.Serial.Replace("-", ""));
             c400.SendEvent("event", "<device>" + c400.Serial + "</device><type>201</type><timestamp>x " + DateTime.Now.ToString("yyyy-MM-dd HH:mm:ss")
                 + "</timestamp><reason>Front 1</reason><address>0.0.0</address><reference>4711</reference><persno>J.Doe</persno><message>12</message>");
+            c400.SendEvent("event", "<device>" + c400.Serial + "</device><type>304</type><timestamp>x " + DateTime.Now.ToString("yyyy-MM-dd HH:mm:ss")
+                + "</timestamp><reason>Garage</reason><address>0.1.0</address><reference></reference><persno></persno><message></message>");
             Thread.Sleep(1000);
 
             Console.WriteLine("client message DISCOVER:");

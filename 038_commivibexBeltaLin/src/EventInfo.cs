@@ -291,6 +291,7 @@ namespace com.mivibex.BeltaLin
                                                                                      accEvt.DoorReaderNumber.ToString(), "true",
                                                                                      accEvt.Type);
                             args.dtAccessAction = accEvt.Timestamp;
+                            args.interpretCmdStatus("true");
 
                             OnEventParsingCompleted(null, args);
                         }
