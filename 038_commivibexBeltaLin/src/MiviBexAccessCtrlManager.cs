@@ -842,7 +842,7 @@ namespace com.mivibex.BeltaLin
                     oAlert.sDeviceName = item.DoorReaderName;
                     oAlert.sAlertDescription = getAlertDescription(item.Type, item);
                     oAlert.sAlertCategory = "ACCESS_CARD";
-                    oAlert.AlertType = DeviceAlert.Enum_AlertType.ALERT;
+                    oAlert.AlertType = DeviceAlert.Enum_AlertType.Ax;
 
                     CommonLib.logDebugInfo(APPNAME, LOG_DIR_NAME, "sendDeviceAlert()", "Sending alert to client");
                     AccessAlertEventArgs args = new AccessAlertEventArgs(oAlert);
@@ -888,7 +888,7 @@ namespace com.mivibex.BeltaLin
                     oAlert.sAlertDescription = "SORRY! ACTION FAILED [ " + oAlert.sAlertDescription + " ]";
                 }
                 oAlert.sAlertCategory = "ACCESS_COMMAND";
-                oAlert.AlertType = DeviceAlert.Enum_AlertType.ALERT;
+                oAlert.AlertType = DeviceAlert.Enum_AlertType.Ax;
 
                 AccessAlertEventArgs args = new AccessAlertEventArgs(oAlert);
                 //send event to registered client

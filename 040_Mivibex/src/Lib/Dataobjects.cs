@@ -120,7 +120,7 @@ namespace Mivibex.Lib
             /// The type of device raising the alert
             /// </summary>
             [Serializable]
-            public enum Enum_AlertType { VZ, Ax, ALERT };
+            public enum Enum_AlertType { VZ, Ax };
         #endregion
 
         #region Serialible Implementation
