@@ -944,6 +944,12 @@ namespace PelneMex.VideoControls
                     mIsDecodeThreadSleeping = true;
                     mIsDisplayThreadSleeping = true;
                 }
+                // A display thread still waiting for a live frame is woken to go to sleep, so the
+                // frames that Step decodes are drawn by Step.
+                if (mDisplayThread != null)
+                {
+                    mDisplayThread.Interrupt();
+                }
             }
             else
             {

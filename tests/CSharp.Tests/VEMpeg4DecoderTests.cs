@@ -207,7 +207,7 @@ namespace CSharp.Tests
         }
 
         [Fact]
-        public void PauseHoldsLiveDecodingUntilResumed()
+        public void PauseHoldsLiveDecodingAndStepUntilResumed()
         {
             using (Form host = new Form())
             {
@@ -223,6 +223,9 @@ namespace CSharp.Tests
                 int held = d.DecodedFrameCtr;
                 Thread.Sleep(500);
                 Assert.Equal(held, d.DecodedFrameCtr);
+                // Step decodes the next frame and draws it itself, the display thread asleep.
+                ((Button)d.Controls["btnStep"]).PerformClick();
+                Assert.False(d.mIsDisplayFrameAvailable);
                 d.pauseDecoding();
                 Assert.True(RtspNvr.WaitFor(() => d.DecodedFrameCtr > held + 3));
                 d.stopDecoding();
