@@ -208,6 +208,8 @@ namespace AvDn
         {
             url = filename.Trim();
             live = url.StartsWith("rtsp://", StringComparison.OrdinalIgnoreCase);
+            // ffmpeg is a native program, out of MONO_IOMAP's reach: a Windows-style relative path is passed with '/'.
+            if (!live && url.IndexOf('\\') >= 0 && File.Exists(url.Replace('\\', '/'))) url = url.Replace('\\', '/');
             bool opened;
             if (live)
             {
