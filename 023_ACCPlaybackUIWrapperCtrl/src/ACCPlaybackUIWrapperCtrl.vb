@@ -1,7 +1,7 @@
 Imports Microsoft.Win32
 Imports System.IO
 Imports Mivibex
-Imports Mivibex.Lib
+Imports PelneMex
 
 ''' <summary>
 ''' Wraps the ActiveX player and the downloader. Downloaded files become ACCPlayListItem tracks, and
@@ -228,7 +228,7 @@ Public Class ACCPlaybackUIWrapperCtrl
         End Get
     End Property
 
-    Private Sub ACCPlaybackUIWrapperCtrl_Load(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub ACCPlaybackUIWrapperCtrl_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Try
             InitCtrl()
         Catch ex As Exception
@@ -254,6 +254,7 @@ Public Class ACCPlaybackUIWrapperCtrl
         ResizeComponents()
         mbSetOnFinishedPlayingTime = True
         mPlayList = New VxPlayListLib.VxPlayList()
+        mTmrStopPlayback = New Timers.Timer(100)
     End Sub
 
     Public Sub ShowControls(ByVal isVisible As Boolean)
@@ -261,7 +262,7 @@ Public Class ACCPlaybackUIWrapperCtrl
     End Sub
 
 
-    Private Sub ACCPlaybackUIWrapperCtrl_Disposed(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub ACCPlaybackUIWrapperCtrl_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
         Try
             Me.VelnerioPlaybackInteropCtrl.Dispose()
         Catch ex As Exception
@@ -347,6 +348,32 @@ Public Class ACCPlaybackUIWrapperCtrl
     End Sub
 
     Private Delegate Function CreateFileInfoDelegate() As Boolean
+
+    ''' <summary>
+    ''' Reads msFileName's stream counts, and its first video stream's start and end time and frame
+    ''' count, through the export verifier. False when the file can't be read as an export.
+    ''' </summary>
+    Private Function CreateFileInfo() As Boolean
+        Dim oVerify As com.ImgVerify.ImgVerify = Nothing
+        Try
+            oVerify = New com.ImgVerify.ImgVerify()
+            If Not oVerify.Open(msFileName) OrElse oVerify.NumVideoStreams = 0 Then Return False
+            mNumOfVideo = oVerify.NumVideoStreams
+            mNumOfAudio = oVerify.NumAudioStreams
+            mNumText = oVerify.NumTextStreams
+            Dim oItem As New com.ImgVerify.IncVerifyItem()
+            If Not oVerify.FillItem(oItem, ValroRix.VDBStreamTypes.eVDBVideoStream, 0) Then Return False
+            mClipStartTime = oItem.StartDate
+            mClipEndTime = oItem.EndDate
+            mNumFrames = Integer.Parse(oItem.Frames)
+            Return True
+        Catch ex As Exception
+            CommonLib.logError(ModuleName, AppStartupPath, "CreateFileInfo", ex)
+            Return False
+        Finally
+            If oVerify IsNot Nothing Then oVerify.Close()
+        End Try
+    End Function
 
     Public Sub StartPlayFile(ByVal strFileName As String)
         msFileName = strFileName
@@ -586,7 +613,7 @@ Public Class ACCPlaybackUIWrapperCtrl
             Return False
         End If
 
-        ACCDownloader.recordingInit(strServerIP, strCamIndex, strVZName, strVZMac, strCamName, strCamMacAddr, strCamCompanyName, strDownloadDestFlder, strUsrName, strPassword, CType(3, Mivibex.Lib.CommonLib.VideoCodec))
+        ACCDownloader.recordingInit(strServerIP, strCamIndex, strVZName, strVZMac, strCamName, strCamMacAddr, strCamCompanyName, strDownloadDestFlder, strUsrName, strPassword, CType(3, PelneMex.CommonLib.VideoCodec))
         Return True
     End Function
 
@@ -674,7 +701,7 @@ Public Class ACCPlaybackUIWrapperCtrl
                 Return
             End If
 
-            ACCDownloader.recordingInit(strServerIP, strCamIndex, strServerName, strServerMac, strCamName, strCamMacAddr, strCamCompanyName, strDownloadDestFlder, strUsrName, strPassword, CType(3, Mivibex.Lib.CommonLib.VideoCodec))
+            ACCDownloader.recordingInit(strServerIP, strCamIndex, strServerName, strServerMac, strCamName, strCamMacAddr, strCamCompanyName, strDownloadDestFlder, strUsrName, strPassword, CType(3, PelneMex.CommonLib.VideoCodec))
 
             ' The range is passed both as dates and as separate hour, minute and second parts, all
             ' taken from the offset-adjusted values.

@@ -2,7 +2,9 @@
 // camera's recording from startSec to endSec (inclusive) of one minute, cut to what is recorded (RecordedSince
 // to Now): an MJPEG camera's as a multipart JPEG stream (a part each frame with Content-Length and
 // Pragma "time;sequence;copies", ended by "--theboundary"), an MPEG-4 camera's as an MP4 clip that ffmpeg
-// encodes from the frames the camera draws. fpsLimit lowers the frame rate. No recording in the range: 404.
+// encodes from the frames the camera draws, an ACC camera's (Codec "acc", set by a test or example) as an
+// export in the stand-in export format of stubs/ComStandIns (all key frames), which the ACC player stand-in
+// plays. fpsLimit lowers the frame rate. No recording in the range: 404.
 using System;
 using System.Diagnostics;
 using System.Globalization;
@@ -48,6 +50,15 @@ namespace NvrStandIn
                 }
                 byte[] end = Encoding.ASCII.GetBytes("--theboundary\r\n\r\n");
                 r.Output.Write(end, 0, end.Length);
+                return;
+            }
+            if (cam.Codec == "acc")
+            {
+                int zone = (int)TimeZoneInfo.Local.GetUtcOffset(from).TotalMinutes;
+                var export = new StringBuilder("VELNERIO EXPORT\nSITE StandIn site\nTIMEZONE " + zone + "\nSTREAM VIDEO " + cam.Index + " " + cam.Name + "\n");
+                for (int i = 0; i < frames; i++)
+                    export.Append("FRAME " + from.AddSeconds((double)i / fps).AddMinutes(-zone).ToString("yyyy-MM-ddTHH:mm:ss.ff", CultureInfo.InvariantCulture) + " K\n");
+                r.Reply(Encoding.ASCII.GetBytes(export.ToString()), "application/octet-stream");
                 return;
             }
             string clip = Path.Combine(Path.GetTempPath(), "nvr-" + Guid.NewGuid().ToString("N") + ".mp4");
