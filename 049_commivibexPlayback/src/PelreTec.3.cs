@@ -10,10 +10,8 @@ namespace com.mivibex.Playback
         using System.Windows.Forms;
         using System.Collections;
         using System.Data;
-        using PelneMex.CommonLib;
+        using static PelneMex.CommonLib;
         using System.Runtime.InteropServices;
-        using com.mivibex.Licensing;
-        using com.mivibex.Model;
         using JaldeVan;
     #endregion references
 
@@ -413,8 +411,8 @@ namespace com.mivibex.Playback
 
                         for (int i = 0; i < BUFFERSIZE; i++)
                         {
-                            secondData objSecondData = new secondData();
-                            alFetchBuffer.Add(objSecondData);
+                            secondData objNewSecondData = new secondData();
+                            alFetchBuffer.Add(objNewSecondData);
                         }
 
                         int iDownsmaple = (true == IsDownsample) ? 1 : 0;
@@ -829,32 +827,32 @@ namespace com.mivibex.Playback
                 switch (keyData)
                 {
                     case Keys.Left:
-                        strPTZcmd = PtzCmd.FOCAL_MINUS;
+                        strPTZcmd = PtzCmd.MoveLeft;
                         doPTZOperation();
                         TimerPTZ.Start();
                         break;
                     case Keys.Right:
-                        strPTZcmd = PtzCmd.FOCAL_PLUS;
+                        strPTZcmd = PtzCmd.MoveRight;
                         doPTZOperation();
                         TimerPTZ.Start();
                         break;
                     case Keys.Up:
-                        strPTZcmd = PtzCmd.IRIS_MINUS;
+                        strPTZcmd = PtzCmd.MoveUp;
                         doPTZOperation();
                         TimerPTZ.Start();
                         break;
                     case Keys.Down:
-                        strPTZcmd = PtzCmd.IRIS_PLUS;
+                        strPTZcmd = PtzCmd.MoveDown;
                         doPTZOperation();
                         TimerPTZ.Start();
                         break;
                     case Keys.Add:
-                        strPTZcmd = PtzCmd.UP;
+                        strPTZcmd = PtzCmd.ZoomIn;
                         doPTZOperation();
                         TimerPTZ.Start();
                         break;
                     case Keys.Subtract:
-                        strPTZcmd = PtzCmd.DOWN;
+                        strPTZcmd = PtzCmd.ZoomOut;
                         doPTZOperation();
                         TimerPTZ.Start();
                         break;

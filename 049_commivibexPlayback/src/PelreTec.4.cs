@@ -2,7 +2,7 @@ using System;
 using System.Drawing;
 using System.Runtime.InteropServices;
 using System.Windows.Forms;
-using PelneMex.CommonLib;
+using static PelneMex.CommonLib;
 
 using System.Security.Principal;
 

@@ -8,7 +8,7 @@ using System.Drawing;
 using System.Windows.Forms;
 using System.Runtime.InteropServices;
 using Microsoft.Win32;
-using PelneMex.CommonLib;
+using static PelneMex.CommonLib;
 using JaldeVan;
 
 namespace com.mivibex.Playback

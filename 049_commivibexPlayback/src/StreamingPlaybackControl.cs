@@ -5,9 +5,7 @@ using System.Threading;
 using System.Drawing;
 using System.Drawing.Imaging;
 using System.Windows.Forms;
-using com.mivibex.playback;
 using System.Runtime.InteropServices;
-using cv.vz.wb.commonlib;
 
 namespace com.mivibex.Playback
 {
@@ -1100,7 +1098,7 @@ namespace com.mivibex.Playback
 			resizeComponents();
 		}
 
-		private void logError(string sError)
+		internal void logError(string sError)
 		{
 			try
 			{

@@ -1,0 +1,320 @@
+using System;
+using System.Collections.Generic;
+using System.Drawing;
+using System.Reflection;
+using System.Threading;
+using System.Windows.Forms;
+using com.mivibex.Playback;
+using NvrStandIn;
+using PelneMex;
+using Xunit;
+
+namespace CSharp.Tests
+{
+    public class PelreTecTests
+    {
+        /// <summary>The control on a shown form, set up as 039 sets it up for camera 0 of the stand-in NVR.</summary>
+        private static PelreTec Show(Form form, NvrServer nvr, bool sync = false)
+        {
+            CommonLib.Encrypted(false);
+            var ctl = new PelreTec { Size = new Size(352, 288) };
+            form.ClientSize = ctl.Size;
+            form.Controls.Add(ctl);
+            form.Show();
+            ctl.init(nvr.Address, 0, "Camera 1", "", "admin", "pw", sync, false, false, 0, false);
+            return ctl;
+        }
+
+        private static void WaitFor(Func<bool> condition, int ms = 15000)
+        {
+            var end = DateTime.Now.AddMilliseconds(ms);
+            while (!condition() && DateTime.Now < end) Pump(20);
+            Assert.True(condition());
+        }
+
+        private static void Pump(int ms)
+        {
+            var end = DateTime.Now.AddMilliseconds(ms);
+            while (DateTime.Now < end) { Application.DoEvents(); Thread.Sleep(10); }
+        }
+
+        /// <summary>A whole second some time ago.</summary>
+        private static DateTime SecondsAgo(int seconds)
+        {
+            DateTime t = DateTime.Now.AddSeconds(-seconds);
+            return new DateTime(t.Year, t.Month, t.Day, t.Hour, t.Minute, t.Second);
+        }
+
+        private static void Play(PelreTec ctl, DateTime t)
+        {
+            ctl.showVideo(t.Year, t.Month, t.Day, t.Hour, t.Minute, t.Second);
+        }
+
+        private static Control Find(PelreTec ctl, string name) { return ctl.Controls.Find(name, true)[0]; }
+
+        private static T Field<T>(PelreTec ctl, string name)
+        {
+            return (T)typeof(PelreTec).GetField(name, BindingFlags.NonPublic | BindingFlags.Instance).GetValue(ctl);
+        }
+
+        /// <summary>Raises a control's event as WinForms does when the user acts on it.</summary>
+        private static void Fire(Control c, string handler, EventArgs e = null)
+        {
+            typeof(Control).GetMethod(handler, BindingFlags.NonPublic | BindingFlags.Instance)
+                .Invoke(c, new object[] { e ?? new MouseEventArgs(MouseButtons.Left, 1, 2, 2, 0) });
+        }
+
+        private static int CountRed(Bitmap b, Rectangle r)
+        {
+            int n = 0;
+            for (int y = r.Top; y < r.Bottom; y++)
+                for (int x = r.Left; x < r.Right; x++)
+                {
+                    Color c = b.GetPixel(x, y);
+                    if (c.R > 180 && c.G < 80 && c.B < 80) n++;
+                }
+            return n;
+        }
+
+        [Fact]
+        public void PlaysFromTheStartTimeAndStopsAtTheEndTime()
+        {
+            using (var nvr = new NvrServer(NvrServer.FreePort(), "admin", "pw").Start())
+            using (var form = new Form())
+            {
+                var ctl = Show(form, nvr);
+                DateTime start = SecondsAgo(30);
+                var shown = new List<DateTime>();
+                bool ended = false;
+                ctl.setRaiseEventForEverySecond(true);
+                ctl.FinDisplayingSec += (s, v) => shown.Add(ctl.CURR_DISP_TIME);
+                ctl.PbThread_End += () => { ctl.stopPlayback(); ended = true; };
+                ctl.setEndTime(start.AddSeconds(3));
+                Play(ctl, start);
+                Assert.True(ctl.PlayingVideo);
+                WaitFor(() => ended);
+                Assert.Equal(new[] { start, start.AddSeconds(1), start.AddSeconds(2), start.AddSeconds(3) }, shown);
+                Assert.False(ctl.PlayingVideo);
+                Assert.Equal("End Time Reached", Find(ctl, "mLblStatus").Text);
+            }
+        }
+
+        [Fact]
+        public void PauseStepSpeedAndDirectionFromTheToolbar()
+        {
+            using (var nvr = new NvrServer(NvrServer.FreePort(), "admin", "pw").Start())
+            using (var form = new Form())
+            {
+                nvr.Cameras[0].FrameRate = 30;
+                var ctl = Show(form, nvr);
+                DateTime start = SecondsAgo(40);
+                Play(ctl, start);
+                WaitFor(() => ctl.CURR_DISP_TIME >= start.AddSeconds(1));
+
+                Fire(Find(ctl, "btnPause"), "OnClick", EventArgs.Empty);
+                Control bar = Find(ctl, "lblTime");
+                WaitFor(() => bar.Text.Contains("Paused: "));
+                string paused = bar.Text;
+                DateTime at = ctl.CURR_DISP_TIME;
+                Pump(1200);
+                Assert.Equal(paused, bar.Text);
+                Assert.Equal(at, ctl.CURR_DISP_TIME);
+
+                // At 2X one step shows a frame and skips one.
+                ((ComboBox)Find(ctl, "cmbSpeed")).SelectedIndex = 2;
+                Assert.Equal(1, ctl.CURRSPEED);
+                int frame = int.Parse(paused.Substring(paused.LastIndexOf('-') + 1));
+                ctl.ShowNextFrame = true;
+                WaitFor(() => bar.Text != paused && bar.Text.Contains("Paused: "));
+                int next = int.Parse(bar.Text.Substring(bar.Text.LastIndexOf('-') + 1));
+                Assert.True(next == frame + 2 || (ctl.CURR_DISP_TIME == at.AddSeconds(1) && next == 0), paused + " -> " + bar.Text);
+
+                ((ComboBox)Find(ctl, "cmbSpeed")).SelectedIndex = 1;
+                Fire(Find(ctl, "btnReverse"), "OnClick", EventArgs.Empty);
+                Assert.False(ctl.FORWARD);
+                WaitFor(() => ctl.CURR_DISP_TIME <= at.AddSeconds(-2));
+                Assert.StartsWith("Camera 1 - Reverse: ", bar.Text);
+                Fire(Find(ctl, "btnForward"), "OnClick", EventArgs.Empty);
+                DateTime back = ctl.CURR_DISP_TIME;
+                WaitFor(() => ctl.CURR_DISP_TIME >= back.AddSeconds(2));
+                Fire(Find(ctl, "btnStop"), "OnClick", EventArgs.Empty);
+                Assert.False(ctl.PlayingVideo);
+            }
+        }
+
+        [Fact]
+        public void SyncPlaybackWaitsForTheHostEverySecond()
+        {
+            using (var nvr = new NvrServer(NvrServer.FreePort(), "admin", "pw").Start())
+            using (var form = new Form())
+            {
+                var ctl = Show(form, nvr, true);
+                DateTime start = SecondsAgo(70);
+                start = start.AddSeconds(-start.Second);
+                int finished = 0;
+                ctl.FinDisplayingSec += (s, v) => finished++;
+                Play(ctl, start);
+                WaitFor(() => finished == 1);
+                Pump(1500);
+                Assert.Equal(1, finished);
+                ctl.CANDISPSEC = true;
+                WaitFor(() => finished == 2);
+                Assert.Equal(start, ctl.CURR_DISP_TIME);
+                ctl.CANDISPSEC = true;
+                WaitFor(() => finished == 3);
+                Assert.Equal(start.AddSeconds(1), ctl.CURR_DISP_TIME);
+                ctl.stopPlayback();
+            }
+        }
+
+        [Fact]
+        public void LiveThumbnailShowsTheLiveStreamUntilStopped()
+        {
+            using (var nvr = new NvrServer(NvrServer.FreePort(), "admin", "pw").Start())
+            using (var form = new Form())
+            {
+                var ctl = Show(form, nvr);
+                ctl.SHOWLIVEVIDEO = true;
+                ctl.startLiveVideoInThumbnail();
+                WaitFor(() => Field<Image>(ctl, "mBMLiveImageBuffer") != null);
+                Assert.Equal(new Size(352, 240), Field<Image>(ctl, "mBMLiveImageBuffer").Size);
+                Assert.True(Find(ctl, "mPicThumbNail").Visible);
+                Assert.Single(nvr.LiveUids);
+                ctl.stopPlayback();
+                Assert.Empty(nvr.LiveUids);
+                Assert.False(Find(ctl, "mPicThumbNail").Visible);
+            }
+        }
+
+        [Fact]
+        public void DigitalPtzZoomsAndPansByCommandAndKeys()
+        {
+            using (var nvr = new NvrServer(NvrServer.FreePort(), "admin", "pw").Start())
+            using (var form = new Form())
+            {
+                var ctl = Show(form, nvr);
+                ctl.setPTZCmd(CommonLib.PtzCmd.ZoomIn);
+                ctl.doPTZOperation();
+                Assert.Equal(5f, Field<float>(ctl, "mfDZoomValue"));
+                Assert.Equal(352 / 1.05f, Field<float>(ctl, "mfDZoomRectWidth"), 2);
+                Assert.True(Find(ctl, "mPicThumbNail").Visible);
+                ctl.setPTZCmd(CommonLib.PtzCmd.MoveLeft);
+                ctl.doPTZOperation();
+                Assert.Equal(0f, Field<float>(ctl, "mfDZoomRectTLX"));
+                ctl.setPTZCmd(CommonLib.PtzCmd.MoveRight);
+                ctl.doPTZOperation();
+                Assert.Equal(352 - 352 / 1.05f, Field<float>(ctl, "mfDZoomRectTLX"), 2);
+
+                // The + key zooms in, the arrow keys pan (PelreTec.3.cs ProcessCmdKey).
+                MethodInfo key = typeof(PelreTec).GetMethod("ProcessCmdKey", BindingFlags.NonPublic | BindingFlags.Instance);
+                MethodInfo keyUp = typeof(PelreTec).GetMethod("ProcessKeyPreview", BindingFlags.NonPublic | BindingFlags.Instance);
+                foreach (Keys k in new[] { Keys.Add, Keys.Up })
+                {
+                    key.Invoke(ctl, new object[] { Message.Create(IntPtr.Zero, 0x100, IntPtr.Zero, IntPtr.Zero), k });
+                    keyUp.Invoke(ctl, new object[] { Message.Create(IntPtr.Zero, 0x101, IntPtr.Zero, IntPtr.Zero) });
+                }
+                Assert.Equal(10f, Field<float>(ctl, "mfDZoomValue"));
+                Assert.Equal(0f, Field<float>(ctl, "mfDZoomRectTLY"));
+                ctl.setPTZCmd(CommonLib.PtzCmd.ZoomOut100);
+                ctl.doPTZOperation();
+                Assert.Equal(0f, Field<float>(ctl, "mfDZoomValue"));
+            }
+        }
+
+        [Fact]
+        public void CurrentFrameCarriesTheCameraAndTimeAndTheAlertShowsOnTheVideo()
+        {
+            using (var nvr = new NvrServer(NvrServer.FreePort(), "admin", "pw").Start())
+            using (var form = new Form())
+            {
+                var ctl = Show(form, nvr);
+                DateTime t = DateTime.MinValue;
+                Assert.Null(ctl.getCurrentDispFrame(ref t));
+                DateTime start = SecondsAgo(30);
+                Play(ctl, start);
+                WaitFor(() => ctl.CURR_DISP_TIME >= start.AddSeconds(1));
+                ctl.PAUSE = true;
+                Pump(300);
+                using (Bitmap frame = ctl.getCurrentDispFrame(ref t))
+                {
+                    Assert.Equal(new Size(352, 240), frame.Size);
+                    Assert.Equal(ctl.CURR_DISP_TIME, t);
+                    Assert.True(CountRed(frame, new Rectangle(0, 190, 200, 50)) > 20);
+                }
+
+                Func<int> redOnScreen = () =>
+                {
+                    Point p = ctl.PointToScreen(Point.Empty);
+                    using (var shot = new Bitmap(120, 40))
+                    using (Graphics g = Graphics.FromImage(shot))
+                    {
+                        g.CopyFromScreen(p.X, p.Y + 50, 0, 0, shot.Size);
+                        return CountRed(shot, new Rectangle(0, 0, 120, 40));
+                    }
+                };
+                ctl.PAUSE = false;
+                Pump(500);
+                Assert.Equal(0, redOnScreen());
+                ctl.setAlertText("ALERT");
+                ctl.setAlertTextVisible(true);
+                Pump(500);
+                Assert.True(redOnScreen() > 20);
+                ctl.stopPlayback();
+            }
+        }
+
+        [Fact]
+        public void ThemesButtonsAndClicksReachTheHost()
+        {
+            using (var nvr = new NvrServer(NvrServer.FreePort(), "admin", "pw").Start())
+            using (var form = new Form())
+            {
+                var ctl = Show(form, nvr);
+                Control status = Find(ctl, "panelStatusBar"), toolbar = Find(ctl, "panelToolBar");
+                ctl.THEME = 1;
+                Assert.Equal(Color.LightGray, status.BackColor);
+                Assert.NotNull(status.BackgroundImage);
+                ctl.THEME = 2;
+                Assert.Equal(Color.Navy, toolbar.BackColor);
+                ctl.SELECTED = true;
+                Assert.NotNull(status.BackgroundImage);
+
+                toolbar.Visible = true;
+                ctl.showButtons(true, true, false, true, false, true, false);
+                Assert.False(Find(ctl, "btnLiveVideo").Visible);
+                Assert.True(Find(ctl, "panelSearch").Visible);
+                Assert.False(Find(ctl, "panelPlayControls").Visible);
+                Assert.False(Find(ctl, "btnPrint").Visible);
+
+                var buttons = new List<CommonLib.BtnType>();
+                int clicks = 0;
+                ctl.Button_MouseDown += (s, type, e) => buttons.Add(type);
+                ctl.StreamingPbControl_MouseDown += (s, e) => clicks++;
+                Fire(Find(ctl, "btnLiveVideo"), "OnMouseDown");
+                Fire(Find(ctl, "btnSync"), "OnMouseDown");
+                Fire(Find(ctl, "btnPrint"), "OnMouseDown");
+                Assert.Equal("Live Synchronize Print", string.Join(" ", buttons));
+                Fire(ctl, "OnMouseDown");
+                Fire(Find(ctl, "mLblStatus"), "OnMouseDown");
+                Assert.Equal(2, clicks);
+            }
+        }
+
+        [Fact]
+        public void RefusesAStartAfterTheNvrClockAndAnNvrItCannotReach()
+        {
+            using (var nvr = new NvrServer(NvrServer.FreePort(), "admin", "pw").Start())
+            using (var form = new Form())
+            {
+                var ctl = Show(form, nvr);
+                Play(ctl, SecondsAgo(-3600));
+                Assert.False(ctl.PlayingVideo);
+                Assert.StartsWith("Playback Start time should be less than the Current Nvr time", Find(ctl, "mLblStatus").Text);
+                nvr.GoDown();
+                Play(ctl, SecondsAgo(30));
+                Assert.False(ctl.PlayingVideo);
+                Assert.StartsWith("Unable to contact Nvr: " + nvr.Address, Find(ctl, "mLblStatus").Text);
+            }
+        }
+    }
+}
