@@ -54,10 +54,10 @@ namespace NvrStandIn
             }
             if (cam.Codec == "acc")
             {
-                int zone = (int)TimeZoneInfo.Local.GetUtcOffset(from).TotalMinutes;
-                var export = new StringBuilder("VELNERIO EXPORT\nSITE StandIn site\nTIMEZONE " + zone + "\nSTREAM VIDEO " + cam.Index + " " + cam.Name + "\n");
+                // The frame times are the NVR's clock, written with time zone 0.
+                var export = new StringBuilder("VELNERIO EXPORT\nSITE StandIn site\nTIMEZONE 0\nSTREAM VIDEO " + cam.Index + " " + cam.Name + "\n");
                 for (int i = 0; i < frames; i++)
-                    export.Append("FRAME " + from.AddSeconds((double)i / fps).AddMinutes(-zone).ToString("yyyy-MM-ddTHH:mm:ss.ff", CultureInfo.InvariantCulture) + " K\n");
+                    export.Append("FRAME " + from.AddSeconds((double)i / fps).ToString("yyyy-MM-ddTHH:mm:ss.ff", CultureInfo.InvariantCulture) + " K\n");
                 r.Reply(Encoding.ASCII.GetBytes(export.ToString()), "application/octet-stream");
                 return;
             }
