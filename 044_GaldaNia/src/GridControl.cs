@@ -18,7 +18,8 @@ namespace GaldaNia {
 	/// </summary>
 	public enum GaldaNiaMode{
 		INTELLIVISION=0,
-		INVESTIGATOR=1	
+		INVESTIGATOR=1,
+		Search=2
 	}
 
 	/// <summary>

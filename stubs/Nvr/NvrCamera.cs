@@ -7,7 +7,7 @@ using System.IO;
 
 namespace NvrStandIn
 {
-    public class NvrCamera
+    public partial class NvrCamera
     {
         public readonly int Index;
         public string Name;
@@ -86,6 +86,7 @@ namespace NvrStandIn
                     g.Clear(Color.FromArgb(40 + Index * 40 % 160, 60, 90));
                     int x = (int)(time.TimeOfDay.TotalSeconds * 20 % width);
                     g.FillRectangle(Brushes.Orange, x, height / 2, width / 10, height / 10);
+                    DrawMotion(g, time, width, height);
                     g.DrawString(Name + "  pan " + Pan + " tilt " + Tilt + " zoom " + Zoom, font, Brushes.White, 4, 4);
                     g.DrawString(time.ToString("yyyy-MM-dd HH:mm:ss.fff"), font, Brushes.Yellow, 4, height - font.Height - 4);
                     bmp.Save(ms, ImageFormat.Jpeg);
