@@ -6,7 +6,7 @@ using System.Windows.Forms;
 using System.Threading;
 using System.Runtime.InteropServices;
 using System.Diagnostics;
-using PelneMex.CommonLib;
+using static PelneMex.CommonLib;
 using com.mivibex.Playback;
 using ValroRia;
 using JaldeVan;
@@ -842,7 +842,7 @@ namespace ObreTor
 			this.gridSelect.AllowDrop = true;
 			this.gridSelect.Anchor = System.Windows.Forms.AnchorStyles.Top;
 			this.gridSelect.BackgroundImage = ((System.Drawing.Image)(resources.GetObject("gridSelect.BackgroundImage")));
-			this.gridSelect.gridSelectionMode = GaldaNia.GridSelectionMode.None;
+			this.gridSelect.gridSelectionMode = GaldaNia.GridSelectionMode.SELECT;
 			this.gridSelect.GridSizeX = 20;
 			this.gridSelect.GridSizeY = 20;
 			this.gridSelect.Location = new System.Drawing.Point(24, 8);
@@ -978,9 +978,9 @@ namespace ObreTor
 
             mVideoCodec = codec;
 
-            // For any codec but IPCamJpeg, the IP is set to "". btnSearch_Click and
+            // For any codec but MJPEG, the IP is set to "". btnSearch_Click and
             // btnGetSnapshot_Click then treat the control as uninitialized.
-            if (codec != VideoCodec.IPCamJpeg)
+            if (codec != VideoCodec.MJPEG)
             {
 				this.mstrZerverIP = "";
 				System.Windows.Forms.MessageBox.Show("Only MJPEG cameras are supported at present", "Advanced Search", MessageBoxButtons.OK, MessageBoxIcon.Asterisk);
