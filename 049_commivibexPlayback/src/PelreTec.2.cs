@@ -436,7 +436,6 @@ namespace com.mivibex.Playback {
 					dtCurrDispTime = CURR_DISP_TIME;
 					bmpDispImage = new Bitmap(oImageDisplayBuffer);
 					g.Dispose();
-					oImageDisplayBuffer.Dispose();
 
 				}
 			} catch (Exception excep) {

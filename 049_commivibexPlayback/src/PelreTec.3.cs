@@ -419,6 +419,8 @@ namespace com.mivibex.Playback
 
                         if(true == bFirstBufferRead)
                         {
+                            // The first buffer holds seconds 0-4 of the minute, so its seconds are counted from second 0.
+                            mdtCurrFetchTime = mdtCurrFetchTime.AddSeconds(-mdtCurrFetchTime.Second);
                             sGetCommand = msUrl + "&useRLE=1";
                             sGetCommand += "&year=" + mdtCurrFetchTime.Year;
                             sGetCommand += "&month=" + mdtCurrFetchTime.Month;

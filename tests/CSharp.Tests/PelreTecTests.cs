@@ -149,8 +149,9 @@ namespace CSharp.Tests
             using (var form = new Form())
             {
                 var ctl = Show(form, nvr, true);
+                // The first buffer is the minute's seconds 0-4; play starts at second 3 of it.
                 DateTime start = SecondsAgo(70);
-                start = start.AddSeconds(-start.Second);
+                start = start.AddSeconds(3 - start.Second);
                 int finished = 0;
                 ctl.FinDisplayingSec += (s, v) => finished++;
                 Play(ctl, start);
@@ -162,7 +163,7 @@ namespace CSharp.Tests
                 Assert.Equal(start, ctl.CURR_DISP_TIME);
                 ctl.CANDISPSEC = true;
                 WaitFor(() => finished == 3);
-                Assert.Equal(start.AddSeconds(1), ctl.CURR_DISP_TIME);
+                Assert.Equal("Camera 1 - Playing back: " + start.AddSeconds(1), Find(ctl, "lblTime").Text);
                 ctl.stopPlayback();
             }
         }
@@ -241,6 +242,9 @@ namespace CSharp.Tests
                     Assert.Equal(ctl.CURR_DISP_TIME, t);
                     Assert.True(CountRed(frame, new Rectangle(0, 190, 200, 50)) > 20);
                 }
+                // Printed again while still paused, the same frame comes back.
+                using (Bitmap again = ctl.getCurrentDispFrame(ref t))
+                    Assert.Equal(new Size(352, 240), again.Size);
 
                 Func<int> redOnScreen = () =>
                 {
