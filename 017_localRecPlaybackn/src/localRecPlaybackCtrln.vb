@@ -287,7 +287,7 @@ Partial Public Class localRecPlaybackCtrln
         cmdPlay.Enabled = True
     End Sub
     Sub clearVideoPanel()
-        System.Drawing.Image.FromFile(formatFolderPath(Application.StartupPath & BLANK_IMAGE))
+        jpegVideo_Picture.Image = System.Drawing.Image.FromFile((formatFolderPath(Application.StartupPath) & BLANK_IMAGE).Replace("\", IO.Path.DirectorySeparatorChar))
     End Sub
     Private Sub cmdSearchPlayback_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdSearchPlayback.Click
         doSearchPlayBack()

@@ -1,0 +1,237 @@
+Imports System.Drawing
+Imports System.IO
+Imports System.Reflection
+Imports System.Windows.Forms
+Imports Xunit
+
+''' <summary>
+''' A local recording tree root\yyyy\mm\dd\hh\mm\ss\c1-MM-DD-YYYY-HH_mm_ss_fff.jpg in a temporary folder, with
+''' blank.jpg in the program folder (the test host's) while it lives. A message box that the controls show is
+''' closed and its text kept in Messages, so that an error path fails the test instead of waiting.
+''' </summary>
+Public Class RecordingTree
+    Implements IDisposable
+
+    Public ReadOnly Root As String = Path.Combine(Path.GetTempPath(), "localrec-" & Guid.NewGuid().ToString("N"))
+    Public ReadOnly Messages As New List(Of String)
+    Private ReadOnly mBlank As String = Path.Combine(Application.StartupPath, "blank.jpg")
+    Private ReadOnly mCopiedBlank As Boolean = Not File.Exists(mBlank)
+    Private WithEvents mCloser As New Timer With {.Interval = 100, .Enabled = True}
+
+    ''' <summary>Frames at these times (one JPEG each, its grey level 20 times its place in the list).</summary>
+    Public Sub New(ByVal ParamArray frames() As DateTime)
+        If mCopiedBlank Then File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "blank.jpg"), mBlank)
+        For i As Integer = 0 To frames.Length - 1
+            Dim t As DateTime = frames(i)
+            Dim dir As String = Path.Combine(Root, t.ToString("yyyy"), t.ToString("MM"), t.ToString("dd"), t.ToString("HH"), t.ToString("mm"), t.ToString("ss"))
+            Directory.CreateDirectory(dir)
+            Using bmp As New Bitmap(32, 24)
+                Using g As Graphics = Graphics.FromImage(bmp)
+                    g.Clear(Color.FromArgb(20 * i, 20 * i, 20 * i))
+                End Using
+                bmp.Save(Path.Combine(dir, "c1-" & t.ToString("MM-dd-yyyy-HH_mm_ss_fff") & ".jpg"), Imaging.ImageFormat.Jpeg)
+            End Using
+        Next
+    End Sub
+
+    Private Sub mCloser_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles mCloser.Tick
+        For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
+            If f.Modal Then
+                Messages.Add(f.Text & ": " & String.Join(" ", f.Controls.Cast(Of Control).Select(Function(c) c.Text)))
+                f.Close()
+            End If
+        Next
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        mCloser.Dispose()
+        If mCopiedBlank Then File.Delete(mBlank)
+        Directory.Delete(Root, True)
+    End Sub
+End Class
+
+''' <summary>Reads and calls the controls' private members, and finds their child controls by name.</summary>
+Public Module ControlAccess
+    Public Function Field(ByVal obj As Object, ByVal name As String) As Object
+        Return obj.GetType().GetField(name, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(obj)
+    End Function
+
+    Public Function Child(ByVal parent As Control, ByVal name As String) As Control
+        Return parent.Controls.Find(name, True)(0)
+    End Function
+
+    Public Sub Invoke(ByVal obj As Object, ByVal name As String, ByVal ParamArray args() As Object)
+        obj.GetType().GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(obj, args)
+    End Sub
+
+    ''' <summary>Sets the search's start and end (date and time pickers).</summary>
+    Public Sub SetRange(ByVal ctrl As Control, ByVal startT As DateTime, ByVal endT As DateTime)
+        CType(Child(ctrl, "startDate_DT"), DateTimePicker).Value = startT.Date
+        CType(Child(ctrl, "startTime_DT"), DateTimePicker).Value = startT
+        CType(Child(ctrl, "endDate_DT"), DateTimePicker).Value = endT.Date
+        CType(Child(ctrl, "endTime_DT"), DateTimePicker).Value = endT
+    End Sub
+
+    ''' <summary>Clicks a button once the running play loop has shown the given frame of the slider.</summary>
+    Public Function ClickAtFrame(ByVal ctrl As Control, ByVal button As String, ByVal frame As Integer) As Timer
+        Dim tmr As New Timer With {.Interval = 10}
+        AddHandler tmr.Tick, Sub()
+                                 If CType(Child(ctrl, "frames_Slider"), TrackBar).Value = frame Then
+                                     tmr.Stop()
+                                     CType(Child(ctrl, button), Button).PerformClick()
+                                 End If
+                             End Sub
+        tmr.Start()
+        Return tmr
+    End Function
+End Module
+
+Public Class localRecPlaybacknTests
+    Private Shared ReadOnly T0 As New DateTime(2026, 12, 15, 10, 0, 0)
+
+    Private Shared Function Show(ByVal ctrl As Control) As Form
+        Dim form As New Form With {.ClientSize = ctrl.Size}
+        form.Controls.Add(ctrl)
+        form.Show()
+        Application.DoEvents()
+        Return form
+    End Function
+
+    Private Shared Function Frames(ByVal ctrl As localRecPlaybackn.localRecPlaybackCtrln) As Collection
+        Return CType(Field(ctrl, "SEARCH_RESULTS_COLLECTION"), Collection)
+    End Function
+
+    <Fact>
+    Public Sub SearchFindsTheFramesBetweenStartAndEndAndTellsWhenThereAreNone()
+        Using tree As New RecordingTree(T0, T0.AddMilliseconds(500), T0.AddSeconds(1), T0.AddMinutes(1).AddSeconds(5), T0.AddMinutes(2), T0.AddHours(1)),
+              form As Form = Show(New localRecPlaybackn.localRecPlaybackCtrln())
+            Dim ctrl = CType(form.Controls(0), localRecPlaybackn.localRecPlaybackCtrln)
+            ctrl.init()
+            ctrl.VIDEO_PATH = tree.Root
+            SetRange(ctrl, T0, T0.AddMinutes(1).AddSeconds(59))
+            ctrl.doSearchPlayBack()
+            Assert.Equal("Searching done..recordings found!", Child(ctrl, "timeStamp_Txt").Text)
+            Assert.Equal(4, Frames(ctrl).Count)  ' 10:00:00.000 to 10:01:05; not 10:02 nor 11:00
+            Assert.EndsWith("c1-12-15-2026-10_01_05_000.jpg", CStr(Frames(ctrl)(4)))
+            Assert.True(Child(ctrl, "cmdPlay").Enabled)
+
+            SetRange(ctrl, T0.AddMinutes(3), T0.AddMinutes(50))
+            ctrl.doSearchPlayBack()
+            Assert.Equal("No recordings found in the given time period", Child(ctrl, "timeStamp_Txt").Text)
+            Assert.False(Child(ctrl, "cmdPlay").Enabled)
+
+            ctrl.VIDEO_PATH = Path.Combine(tree.Root, "absent")
+            ctrl.doSearchPlayBack()
+            Assert.Equal("Folder not found - No recording found for this camera", Child(ctrl, "timeStamp_Txt").Text)
+            Assert.Empty(tree.Messages)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub PlaysForwardAndBackWithPauseSpeedAndStepping()
+        Using tree As New RecordingTree(T0, T0.AddSeconds(1), T0.AddSeconds(2), T0.AddSeconds(3), T0.AddSeconds(4), T0.AddSeconds(5)),
+              form As Form = Show(New localRecPlaybackn.localRecPlaybackCtrln())
+            Dim ctrl = CType(form.Controls(0), localRecPlaybackn.localRecPlaybackCtrln)
+            ctrl.init()
+            ctrl.VIDEO_PATH = tree.Root
+            SetRange(ctrl, T0, T0.AddSeconds(59))
+            ctrl.doSearchPlayBack()
+            Dim slider = CType(Child(ctrl, "frames_Slider"), TrackBar)
+            Dim picture = CType(Child(ctrl, "jpegVideo_Picture"), PictureBox)
+            Dim label As Control = Child(ctrl, "timeStamp_Txt")
+
+            ' Speed: the frame-rate slider sets the frames a second.
+            CType(Child(ctrl, "frameRate_Slider"), TrackBar).Value = 5
+            Assert.Equal("5", ctrl.INITIAL_FRAMES_PER_SEC)
+            Dim watch = Diagnostics.Stopwatch.StartNew()
+            CType(Child(ctrl, "cmdPlay"), Button).PerformClick()
+            Assert.InRange(watch.ElapsedMilliseconds, 1100, 5000)  ' six frames at 5 a second
+            Assert.Equal(" >>>   Date: 12-15-2026 Time: 10:00:05-000 [C1]", label.Text)
+            Assert.Equal(6, slider.Value)
+            Assert.InRange(CType(picture.Image, Bitmap).GetPixel(5, 5).R, 92, 108)  ' the sixth frame's grey
+
+            ' Pause at the third frame; Play goes on from there to the end.
+            CType(Child(ctrl, "frameRate_Slider"), TrackBar).Value = 30
+            Using ClickAtFrame(ctrl, "cmdPause", 3)
+                CType(Child(ctrl, "cmdPlay"), Button).PerformClick()
+            End Using
+            Assert.Equal(4, Field(ctrl, "START_FRAME"))
+            Assert.Contains("10:00:02", label.Text)
+            CType(Child(ctrl, "cmdFwd"), Button).PerformClick()
+            Assert.Contains("10:00:05", label.Text)
+
+            ' Back from the frame the slider shows, stopped after the fourth; Back again goes on to the first.
+            Using ClickAtFrame(ctrl, "cmdStop", 4)
+                CType(Child(ctrl, "cmdBack"), Button).PerformClick()
+            End Using
+            Assert.Contains(" <<< ", label.Text)
+            Assert.Contains("10:00:03", label.Text)
+            CType(Child(ctrl, "cmdBack"), Button).PerformClick()
+            Assert.Contains("10:00:00", label.Text)
+
+            ' Stepping: moving the frame slider shows that frame.
+            slider.Value = 2
+            Invoke(slider, "OnScroll", EventArgs.Empty)
+            Assert.Contains("10:00:01", label.Text)
+            Assert.InRange(CType(picture.Image, Bitmap).GetPixel(5, 5).R, 12, 28)
+            Assert.Empty(tree.Messages)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub PrintsTheFrameClearsThePanelAndAsksTheHostToCopy()
+        Using tree As New RecordingTree(T0),
+              form As Form = Show(New localRecPlaybackn.localRecPlaybackCtrln())
+            Dim ctrl = CType(form.Controls(0), localRecPlaybackn.localRecPlaybackCtrln)
+            ctrl.init()
+            ctrl.VIDEO_PATH = tree.Root
+            SetRange(ctrl, T0, T0.AddSeconds(1))
+            ctrl.doSearchPlayBack()
+            Dim picture = CType(Child(ctrl, "jpegVideo_Picture"), PictureBox)
+            Dim frame As Image = picture.Image
+
+            ' Mono prints through a CUPS printer (none here: Print throws InvalidPrinterException), so the page is
+            ' handed to the document's PrintPage handlers on a bitmap.
+            Dim doc = CType(ctrl.GetType().GetProperty("img_prnt", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(ctrl), Printing.PrintDocument)
+            Using page As New Bitmap(200, 200), g As Graphics = Graphics.FromImage(page)
+                g.Clear(Color.White)
+                Invoke(doc, "OnPrintPage", New Printing.PrintPageEventArgs(g, New Rectangle(0, 0, 200, 200), New Rectangle(0, 0, 200, 200), New Printing.PageSettings()))
+                Assert.InRange(page.GetPixel(20, 20).R, 0, 10)  ' the black frame from (10, 10)
+                Assert.Equal(Color.White.ToArgb(), page.GetPixel(5, 5).ToArgb())
+            End Using
+
+            CType(Child(ctrl, "cmdClearPicture"), Button).PerformClick()
+            Assert.NotSame(frame, picture.Image)
+            Assert.Equal(352, picture.Image.Width)  ' blank.jpg from the program folder
+            Assert.Equal("", Child(ctrl, "timeStamp_Txt").Text)
+
+            Dim asked As Integer = 0
+            AddHandler ctrl.cpToClipBtnClick, Sub(s, e) asked += 1
+            Invoke(ctrl, "OnClick", EventArgs.Empty)
+            Assert.Equal(1, asked)
+            Assert.Empty(tree.Messages)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub EachPropertyRaisesItsChangeEvent()
+        Using ctrl As New localRecPlaybackn.localRecPlaybackCtrln()
+            Dim raised As New List(Of String)
+            AddHandler ctrl.VIDEO_PATHChange, Sub() raised.Add("VIDEO_PATH")
+            AddHandler ctrl.VZ_NAMEChange, Sub() raised.Add("VZ_NAME")
+            AddHandler ctrl.CAMERA_INDEXChange, Sub() raised.Add("CAMERA_INDEX")
+            AddHandler ctrl.VZ_MAC_ADDRESSChange, Sub() raised.Add("VZ_MAC_ADDRESS")
+            AddHandler ctrl.INITIAL_FRAMES_PER_SECChange, Sub() raised.Add("INITIAL_FRAMES_PER_SEC")
+            AddHandler ctrl.BackColorChange, Sub() raised.Add("BackColor")
+            ctrl.VIDEO_PATH = "rec"
+            ctrl.VZ_NAME = "nvr1"
+            ctrl.CAMERA_INDEX = "3"
+            ctrl.VZ_MAC_ADDRESS = "00:11"
+            ctrl.INITIAL_FRAMES_PER_SEC = "12"
+            ctrl.BackColor = Color.Black
+            Assert.Equal({"VIDEO_PATH", "VZ_NAME", "CAMERA_INDEX", "VZ_MAC_ADDRESS", "INITIAL_FRAMES_PER_SEC", "BackColor"}, raised)
+            Assert.Equal("12", ctrl.INITIAL_FRAMES_PER_SEC)
+            Assert.Throws(Of InvalidCastException)(Sub() ctrl.INITIAL_FRAMES_PER_SEC = "fast")
+        End Using
+    End Sub
+End Class
