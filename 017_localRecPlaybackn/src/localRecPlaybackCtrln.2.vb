@@ -159,9 +159,15 @@ errHandler:
             SEARCH_END_TIME = CDate(ENDTIME_HOUR & ":" & ENDTIME_MINS & ":" & ENDTIME_SECS)
 
             compareStartEndDates_Cond = DateDiff(DateInterval.Day, CDate(SEARCH_START_DATE), SEARCH_END_DATE) >= 0 And DateDiff(DateInterval.Month, CDate(SEARCH_START_DATE), SEARCH_END_DATE) <= 1
+            If Not compareStartEndDates_Cond Then
+                MessageBox.Show("Start date must be less than end date and the difference cannot be more than one month")
+            End If
             If CDate(SEARCH_START_DATE) = SEARCH_END_DATE Then
-                ' On one day the start time must not be after the end time.
-                compareStartEndTimes_Cond = DateDiff(DateInterval.Second, CDate(SEARCH_START_TIME), SEARCH_END_TIME) >= 0
+                ' On one day the start hour must not be after the end hour.
+                If DateDiff(DateInterval.Hour, CDate(SEARCH_START_TIME), SEARCH_END_TIME) < 0 Then
+                    compareStartEndTimes_Cond = False
+                    MessageBox.Show("Start time must be less than end time")
+                End If
             End If
             compareStartEndDates = compareStartEndDates_Cond And compareStartEndTimes_Cond
         Catch ex As Exception

@@ -21,6 +21,7 @@ Public Class RecordingTree
     ''' <summary>Frames at these times (one JPEG each, its grey level 20 times its place in the list).</summary>
     Public Sub New(ByVal ParamArray frames() As DateTime)
         If mCopiedBlank Then File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "blank.jpg"), mBlank)
+        Directory.CreateDirectory(Root)
         For i As Integer = 0 To frames.Length - 1
             Dim t As DateTime = frames(i)
             Dim dir As String = Path.Combine(Root, t.ToString("yyyy"), t.ToString("MM"), t.ToString("dd"), t.ToString("HH"), t.ToString("mm"), t.ToString("ss"))
@@ -37,7 +38,7 @@ Public Class RecordingTree
     Private Sub mCloser_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles mCloser.Tick
         For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
             If f.Modal Then
-                Messages.Add(f.Text & ": " & String.Join(" ", f.Controls.Cast(Of Control).Select(Function(c) c.Text)))
+                Messages.Add(String.Join(" ", f.GetType().GetFields(BindingFlags.NonPublic Or BindingFlags.Instance).Where(Function(x) x.FieldType Is GetType(String)).Select(Function(x) x.GetValue(f))))
                 f.Close()
             End If
         Next
@@ -124,6 +125,12 @@ Public Class localRecPlaybacknTests
             ctrl.doSearchPlayBack()
             Assert.Equal("Folder not found - No recording found for this camera", Child(ctrl, "timeStamp_Txt").Text)
             Assert.Empty(tree.Messages)
+
+            ' An end before the start is refused before the folder is looked at.
+            SetRange(ctrl, T0, T0.AddHours(-2))
+            ctrl.doSearchPlayBack()
+            Assert.Equal("Start and End dates are not compatible", Child(ctrl, "timeStamp_Txt").Text)
+            Assert.Equal(1, tree.Messages.Count)
         End Using
     End Sub
 
