@@ -61,7 +61,7 @@ namespace com.mivibex.Controls.VideoJoiner
         private string msDestFileDir = null;
 
         private Thread mCombinerThread = null;
-        private Mivibex.Lib.CommonLib.VideoCodec mRecordingVideoCodec = Mivibex.Lib.CommonLib.VideoCodec.VIDEO_CODEC_FORMAT_ACC;
+        private PelneMex.CommonLib.VideoCodec mRecordingVideoCodec = PelneMex.CommonLib.VideoCodec.ACC;
         private bool mbConversionInProgress = false;
 
         /// <summary>
@@ -108,6 +108,8 @@ namespace com.mivibex.Controls.VideoJoiner
         public VideoJoinerUsrCtrl()
         {
             InitializeComponent();
+            moACCAVI = new VelnerioAVIExport();
+            moACCAVI.ProcessEvent += new _IVelnerioAVIExportEvents_ProcessEventEventHandler(moACCAVI_ProcessEvent);
         }
 
         protected override void Dispose(bool disposing)
@@ -263,7 +265,7 @@ namespace com.mivibex.Controls.VideoJoiner
             msDestFilePath = embedStringInQuotes(sFilePath);
         }
 
-        public void StartCombiningMpeg4ACC(string[] sFilePathArr, string sFilePath, Mivibex.Lib.CommonLib.VideoCodec recordingCodecType)
+        public void StartCombiningMpeg4ACC(string[] sFilePathArr, string sFilePath, PelneMex.CommonLib.VideoCodec recordingCodecType)
         {
             Init();
 
@@ -293,7 +295,7 @@ namespace com.mivibex.Controls.VideoJoiner
                     // The caller's array is changed in place: each path is wrapped in quotes.
                     msFilePathsArr[iChk] = embedStringInQuotes(msFilePathsArr[iChk]);
                 }
-                Thread thrd = new Thread(new ThreadStart(CombineMpeg4Files));
+                Thread thrd = mCombinerThread = new Thread(new ThreadStart(CombineMpeg4Files));
                 // A background thread does not keep the application alive if the form closes
                 // during a run.
                 thrd.IsBackground = true;
@@ -323,7 +325,7 @@ namespace com.mivibex.Controls.VideoJoiner
             {
                 File.Delete(msDestFilePath.Trim('"'));
             }
-            Thread thrd = new Thread(new ThreadStart(CombineMpeg4Files));
+            Thread thrd = mCombinerThread = new Thread(new ThreadStart(CombineMpeg4Files));
             thrd.IsBackground = true;
             thrd.Start();
 
@@ -414,11 +416,11 @@ namespace com.mivibex.Controls.VideoJoiner
 
                 switch (mRecordingVideoCodec)
                 {
-                    case Mivibex.Lib.CommonLib.VideoCodec.VIDEO_CODEC_FORMAT_ACC:
-                        psInfo.FileName = Application.StartupPath + @"\"+ksACCCombinerExecutable;
+                    case PelneMex.CommonLib.VideoCodec.ACC:
+                        psInfo.FileName = Path.Combine(Application.StartupPath, ksACCCombinerExecutable);
                         break;
-                    case Mivibex.Lib.CommonLib.VideoCodec.VIDEO_CODEC_FORMAT_H264:
-                        psInfo.FileName = Application.StartupPath + @"\"+ksMp4CombinerExecutable;
+                    case PelneMex.CommonLib.VideoCodec.H264:
+                        psInfo.FileName = Path.Combine(Application.StartupPath, ksMp4CombinerExecutable);
                         break;
                     // Any other codec leaves FileName unset.
                     default:
@@ -494,12 +496,12 @@ namespace com.mivibex.Controls.VideoJoiner
                             SetLabelTxt(ksProgress + progressVal + ksPercent);
                             switch (mRecordingVideoCodec)
                             {
-                                case Mivibex.Lib.CommonLib.VideoCodec.VIDEO_CODEC_FORMAT_ACC:
+                                case PelneMex.CommonLib.VideoCodec.ACC:
                                     // For ACC the run is not over yet. IsConverting is cleared
                                     // later by the AVI export events.
                                     StartExpToAvi();
                                     break;
-                                case Mivibex.Lib.CommonLib.VideoCodec.VIDEO_CODEC_FORMAT_H264:
+                                case PelneMex.CommonLib.VideoCodec.H264:
                                     SetDestFilenameOnLinkLabel();
                                     if (CompleteHandler != null)
                                     {
