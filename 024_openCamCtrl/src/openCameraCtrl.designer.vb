@@ -249,7 +249,7 @@ Partial Class openCameraCtrl
         Me.MJPGLiveVideoCtrl.Name = "MJPGLiveVideoCtrl"
         Me.MJPGLiveVideoCtrl.NvrIP = Nothing
         Me.MJPGLiveVideoCtrl.Password = Nothing
-        Me.MJPGLiveVideoCtrl.PTZType = PelneMex.CommonLib.EPtzType.PELCO
+        Me.MJPGLiveVideoCtrl.PTZType = PelneMex.CommonLib.EPtzType.Optical
         Me.MJPGLiveVideoCtrl.Size = New System.Drawing.Size(288, 200)
         Me.MJPGLiveVideoCtrl.StatusLblBackColor = System.Drawing.Color.FromArgb(CType(CType(224, Byte), Integer), CType(CType(224, Byte), Integer), CType(CType(224, Byte), Integer))
         Me.MJPGLiveVideoCtrl.StatusLblBorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
@@ -446,7 +446,7 @@ Partial Class openCameraCtrl
         Me.MPEGACCCtrl.Name = "MPEGACCCtrl"
         Me.MPEGACCCtrl.NVRIP = Nothing
         Me.MPEGACCCtrl.Password = Nothing
-        Me.MPEGACCCtrl.PTZType = PelneMex.CommonLib.EPtzType.PELCO
+        Me.MPEGACCCtrl.PTZType = PelneMex.CommonLib.EPtzType.Optical
         Me.MPEGACCCtrl.RaiseEventForEverySecond = False
         Me.MPEGACCCtrl.Size = New System.Drawing.Size(277, 182)
         Me.MPEGACCCtrl.StatusLblBackColor = System.Drawing.Color.FromArgb(CType(CType(224, Byte), Integer), CType(CType(224, Byte), Integer), CType(CType(224, Byte), Integer))

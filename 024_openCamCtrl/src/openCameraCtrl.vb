@@ -1,5 +1,4 @@
 Imports AxSHDocVw
-Imports VECommonLib
 Imports JaldeVan.VZCGIControl
 Imports VB6 = Microsoft.VisualBasic.Compatibility.VB6
 
@@ -156,7 +155,7 @@ Public Class openCameraCtrl
     Private mDisposeUsed As Boolean
     Private mCamPTZType As PelneMex.CommonLib.EPtzType
     Private mbUseIpp As Boolean
-    Private mCamCodec As PelneMex.CommonLib.VideoCodec = PelneMex.CommonLib.VideoCodec.TRIDENT
+    Private mCamCodec As PelneMex.CommonLib.VideoCodec = PelneMex.CommonLib.VideoCodec.MJPEG
     Private mBorderColor As System.Drawing.Color
 
     Private mAlertImage As String
@@ -432,7 +431,7 @@ Public Class openCameraCtrl
         End Get
         Set(ByVal startTime As Date)
             mPbStartTime = startTime
-            If CurrVideoCodec = PelneMex.CommonLib.VideoCodec.TRIDENT Then
+            If CurrVideoCodec = PelneMex.CommonLib.VideoCodec.MJPEG Then
                 ' The time is rebuilt from its parts to drop fractions of a second: 10:15:30.750
                 ' becomes 10:15:30.000. Only the TRIDENT playback control gets this.
                 MJPGPlaybackCtrl.CURR_DISP_TIME = _
@@ -461,7 +460,7 @@ Public Class openCameraCtrl
     End Property
     Public ReadOnly Property PlayBackSpeed() As PelneMex.CommonLib.PlaybackSpeed
         Get
-            If CurrVideoCodec = PelneMex.CommonLib.VideoCodec.TRIDENT Then
+            If CurrVideoCodec = PelneMex.CommonLib.VideoCodec.MJPEG Then
                 PlayBackSpeed = MJPGPlaybackCtrl.CURRSPEED
             Else
                 PlayBackSpeed = MPEGACCCtrl.CurrPlayBackSpeed
@@ -470,7 +469,7 @@ Public Class openCameraCtrl
     End Property
     Public ReadOnly Property PlayBackIsForward() As Boolean
         Get
-            If CurrVideoCodec = PelneMex.CommonLib.VideoCodec.TRIDENT Then
+            If CurrVideoCodec = PelneMex.CommonLib.VideoCodec.MJPEG Then
                 PlayBackIsForward = MJPGPlaybackCtrl.FORWARD
             Else
                 PlayBackIsForward = MPEGACCCtrl.IsForward
@@ -608,17 +607,17 @@ Public Class openCameraCtrl
             ' The codec and mode choose the viewer: TRIDENT live uses the MJPG live control,
             ' TRIDENT recorded uses MJPG playback, and MPEG4 or HX4 use AD video. TRIDENT in FILE
             ' mode selects no viewer.
-            If CurrVideoCodec = PelneMex.CommonLib.VideoCodec.TRIDENT Then
+            If CurrVideoCodec = PelneMex.CommonLib.VideoCodec.MJPEG Then
 
                 If (CurrPlayerMode = PelneMex.CommonLib.PlayerMode.LIVE) Then
                     setViewerType(TRIDENT_VIEWER_INDEX)
-                ElseIf CurrPlayerMode = PelneMex.CommonLib.PlayerMode.RECORDED Then
+                ElseIf CurrPlayerMode = PelneMex.CommonLib.PlayerMode.RecVideo Then
                     setViewerType(PLAYBACK_VIEWER_INDEX)
                     MJPGPlaybackCtrl.FPSLimit = CAM_FPS
                 End If
 
-            ElseIf CurrVideoCodec = PelneMex.CommonLib.VideoCodec.MPEG4 _
-                Or CurrVideoCodec = PelneMex.CommonLib.VideoCodec.HX4 Then
+            ElseIf CurrVideoCodec = PelneMex.CommonLib.VideoCodec.MPEG _
+                Or CurrVideoCodec = PelneMex.CommonLib.VideoCodec.ACC Then
                 setViewerType(BELMETRA_VIEWER_INDEX)
             End If
 
@@ -755,6 +754,17 @@ Public Class openCameraCtrl
         End If
     End Sub
 
+    ''' <summary>
+    ''' Reads the NVR's clock into mCurrNvrTime, which the timer then shows and advances. A reply
+    ''' that is not a time leaves the clock as it was.
+    ''' </summary>
+    Private Sub updateTimeFromNvr()
+        Dim dtNvrTime As Date
+        If Date.TryParse(mVZCGICtrl.getZerverTime(VZ_TIME_FORMAT), dtNvrTime) Then
+            mCurrNvrTime = dtNvrTime
+        End If
+    End Sub
+
     Private Sub UserControl_Initialize()
         Try
             ' The browser is created here, not in the designer. It is added and then sent to the
@@ -808,7 +818,7 @@ Public Class openCameraCtrl
     ''' TRIDENT always writes to the live control, even during playback.
     ''' </summary>
     Public Sub setVideoStatusText(ByVal strMessage As String)
-        If CurrVideoCodec = PelneMex.CommonLib.VideoCodec.TRIDENT Then
+        If CurrVideoCodec = PelneMex.CommonLib.VideoCodec.MJPEG Then
             MJPGLiveVideoCtrl.showStatus(strMessage, True)
         Else
             MPEGACCCtrl.showStatus(strMessage, True)
@@ -826,7 +836,7 @@ Public Class openCameraCtrl
     Private Sub showVideoOnBelmeTra(ByVal Mode As PelneMex.CommonLib.PlayerMode)
 
         MPEGACCCtrl.Visible = True
-        If Mode = PelneMex.CommonLib.PlayerMode.RECORDED Then
+        If Mode = PelneMex.CommonLib.PlayerMode.RecVideo Then
             MPEGACCCtrl.setSearchParams(PLAYBK_STARTTIME, PLAYBK_ENDTIME, mPbRecordDest)
         End If
         MPEGACCCtrl.SyncPlayback = SyncPlayback
@@ -847,6 +857,15 @@ Public Class openCameraCtrl
     End Sub
 
     ''' <summary>
+    ''' The browser shows the NVR's live page of the camera at the browser's size.
+    ''' </summary>
+    Private Sub showVideoOnBrowser()
+        CamBrowser.Visible = True
+        CamBrowser.Navigate(mVZCGICtrl.getLiveVideoUrl(CShort(CAM_INDEX), mFPS, getBrowserWidth(), getBrowserHeight(), 1, 1))
+        SHOWING_VIDEO = True
+    End Sub
+
+    ''' <summary>
     ''' Rnd is in [0, 1), so the result covers LOW to HIGH inclusive. For example, Rand(1, 6) takes
     ''' Int(6 * Rnd) in 0..5 and adds 1.
     ''' </summary>
@@ -859,7 +878,7 @@ Public Class openCameraCtrl
     ''' </summary>
     Public Sub openFile(ByVal strFileName As String)
         If MPEGACCCtrl.openFile(strFileName) Then
-            Me.CurrPlayerMode = PelneMex.CommonLib.PlayerMode.FILE
+            Me.CurrPlayerMode = PelneMex.CommonLib.PlayerMode.FromFile
         End If
     End Sub
 
@@ -874,18 +893,18 @@ Public Class openCameraCtrl
                 numAvailable = CInt(Me.GetAvailMemory / (1024 * 1024))
                 Debug.WriteLine("Available Memory MB: " & numAvailable)
                 If (numAvailable > 400) Then
-                    If CurrVideoCodec = PelneMex.CommonLib.VideoCodec.TRIDENT Then
+                    If CurrVideoCodec = PelneMex.CommonLib.VideoCodec.MJPEG Then
                         If CurrPlayerMode = PelneMex.CommonLib.PlayerMode.LIVE Then
                             If mCurrViewerType = TRIDENT_VIEWER_INDEX Then
                                 showVideoOnMJPGActivex()
                             ElseIf mCurrViewerType = BROWSER_VIEWER_INDEX Then 'Annoying browser
                                 showVideoOnBrowser()
                             End If
-                        ElseIf CurrPlayerMode = PelneMex.CommonLib.PlayerMode.RECORDED Then
+                        ElseIf CurrPlayerMode = PelneMex.CommonLib.PlayerMode.RecVideo Then
                             showVideoOnPlayback()
                         End If
-                    ElseIf CurrVideoCodec = PelneMex.CommonLib.VideoCodec.MPEG4 _
-                        Or CurrVideoCodec = PelneMex.CommonLib.VideoCodec.HX4 Then
+                    ElseIf CurrVideoCodec = PelneMex.CommonLib.VideoCodec.MPEG _
+                        Or CurrVideoCodec = PelneMex.CommonLib.VideoCodec.ACC Then
                         showVideoOnBelmeTra(CurrPlayerMode)
                     End If
 
@@ -975,6 +994,16 @@ Public Class openCameraCtrl
     End Sub
 
     ''' <summary>
+    ''' Shows the "not logged in" picture from the program folder in the browser viewer.
+    ''' </summary>
+    Public Sub showNotLoggedInMsg()
+        setBrowserVisible()
+        CamBrowser.BringToFront()
+        CamBrowser.Navigate(formatFolderPath(Application.StartupPath) & NOT_LOGGED_IMAGE)
+        bringCamSettingsCtrlsToFront()
+    End Sub
+
+    ''' <summary>
     ''' Video is stopped while the codec and mode are still set, since stopVideo chooses the viewer
     ''' from them. Only after that are the connection values blanked and the control marked
     ''' uninitialized.
@@ -1008,7 +1037,7 @@ Public Class openCameraCtrl
     ''' </summary>
     Public Sub stopVideo()
         Select Case Me.CurrVideoCodec
-            Case PelneMex.CommonLib.VideoCodec.TRIDENT
+            Case PelneMex.CommonLib.VideoCodec.MJPEG
                 If CurrPlayerMode = PelneMex.CommonLib.PlayerMode.LIVE Then
                     clearBrowser()
                     clearMJPGLiveActivexControl()
@@ -1017,8 +1046,8 @@ Public Class openCameraCtrl
                     clearPlaybackControl()
 
                 End If
-            Case PelneMex.CommonLib.VideoCodec.MPEG4, _
-                PelneMex.CommonLib.VideoCodec.HX4
+            Case PelneMex.CommonLib.VideoCodec.MPEG, _
+                PelneMex.CommonLib.VideoCodec.ACC
                 clearBelmeTraControl()
         End Select
         SHOWING_VIDEO = False
@@ -1168,7 +1197,7 @@ Public Class openCameraCtrl
         Try
             Select Case viewerType
                 Case BROWSER_VIEWER_INDEX
-                    If CurrVideoCodec = PelneMex.CommonLib.VideoCodec.TRIDENT Then
+                    If CurrVideoCodec = PelneMex.CommonLib.VideoCodec.MJPEG Then
 
                         CamBrowser.BringToFront()
                         setBrowserVisible()
@@ -1177,7 +1206,7 @@ Public Class openCameraCtrl
 
                 Case TRIDENT_VIEWER_INDEX
 
-                    If CurrVideoCodec = PelneMex.CommonLib.VideoCodec.TRIDENT Then
+                    If CurrVideoCodec = PelneMex.CommonLib.VideoCodec.MJPEG Then
 
                         MJPGLiveVideoCtrl.BringToFront()
                         setTridentActivexVisible()
@@ -1191,7 +1220,7 @@ Public Class openCameraCtrl
 
 
                 Case PLAYBACK_VIEWER_INDEX
-                    If CurrVideoCodec = PelneMex.CommonLib.VideoCodec.TRIDENT Then
+                    If CurrVideoCodec = PelneMex.CommonLib.VideoCodec.MJPEG Then
 
                         MJPGPlaybackCtrl.BringToFront()
                         setPlaybackControlVisible()
@@ -1207,8 +1236,8 @@ Public Class openCameraCtrl
 
 
                 Case BELMETRA_VIEWER_INDEX
-                    If CurrVideoCodec = PelneMex.CommonLib.VideoCodec.MPEG4 _
-                        Or CurrVideoCodec = PelneMex.CommonLib.VideoCodec.HX4 Then
+                    If CurrVideoCodec = PelneMex.CommonLib.VideoCodec.MPEG _
+                        Or CurrVideoCodec = PelneMex.CommonLib.VideoCodec.ACC Then
                         Me.MPEGACCCtrl.BringToFront()
                         setBelmeTraVisible()
 
@@ -1229,7 +1258,7 @@ Public Class openCameraCtrl
 
             ' In playback the overlays are hidden without touching their stored flags. The Else
             ' branch brings them back from those flags when live mode returns.
-            If mCurrViewerType = PLAYBACK_VIEWER_INDEX Or CurrPlayerMode = PelneMex.CommonLib.PlayerMode.RECORDED Then
+            If mCurrViewerType = PLAYBACK_VIEWER_INDEX Or CurrPlayerMode = PelneMex.CommonLib.PlayerMode.RecVideo Then
                 PanelcurrTimeTxt.Visible = NOT_OK_TO_SHOW
                 currRecStatus_Txt.Visible = NOT_OK_TO_SHOW
                 recStatus_Pic.Visible = NOT_OK_TO_SHOW
@@ -1282,6 +1311,20 @@ Public Class openCameraCtrl
 
 #Region "Private Methods"
     ''' <summary>
+    ''' As for the other viewers, the others are stopped only on a switch while video is running.
+    ''' </summary>
+    Private Sub setBrowserVisible()
+        Dim viewerVisible As Boolean
+        viewerVisible = CamBrowser.Visible
+        showHideViewers(BROWSER_VIEWER_INDEX)
+        If (SHOWING_VIDEO = True) And viewerVisible = False Then
+            clearMJPGLiveActivexControl()
+            clearPlaybackControl()
+            clearBelmeTraControl()
+        End If
+    End Sub
+
+    ''' <summary>
     ''' Visibility is read before showHideViewers changes it, so the code can tell whether this is a
     ''' switch from another viewer. Other viewers are stopped only on such a switch while video is
     ''' running.
@@ -1291,8 +1334,8 @@ Public Class openCameraCtrl
         viewerVisible = MPEGACCCtrl.Visible
         showHideViewers(BELMETRA_VIEWER_INDEX)
         If (SHOWING_VIDEO = True) AndAlso _
-       ((CurrVideoCodec = PelneMex.CommonLib.VideoCodec.MPEG4 _
-        Or CurrVideoCodec = PelneMex.CommonLib.VideoCodec.HX4) And _
+       ((CurrVideoCodec = PelneMex.CommonLib.VideoCodec.MPEG _
+        Or CurrVideoCodec = PelneMex.CommonLib.VideoCodec.ACC) And _
             viewerVisible = False) Then
             clearBrowser()
             clearPlaybackControl()
@@ -1537,13 +1580,13 @@ Public Class openCameraCtrl
         Dim pbCurrTime As Date
 
         Try
-            If CurrVideoCodec.Equals(PelneMex.CommonLib.VideoCodec.TRIDENT) And mCurrViewerType.Equals(BROWSER_VIEWER_INDEX) Then
+            If CurrVideoCodec.Equals(PelneMex.CommonLib.VideoCodec.MJPEG) And mCurrViewerType.Equals(BROWSER_VIEWER_INDEX) Then
                 CamBrowser.ExecWB(SHDocVw.OLECMDID.OLECMDID_PRINT, SHDocVw.OLECMDEXECOPT.OLECMDEXECOPT_DODEFAULT)
                 Exit Sub
             End If
 
             Select Case CurrVideoCodec
-                Case PelneMex.CommonLib.VideoCodec.TRIDENT
+                Case PelneMex.CommonLib.VideoCodec.MJPEG
                     If CurrPlayerMode = PelneMex.CommonLib.PlayerMode.LIVE Then
                         dtCurrTime = Date.Now
                         bmpLiveFrame = MJPGLiveVideoCtrl.getCurrentDispFrame(dtCurrTime)
@@ -1561,7 +1604,7 @@ Public Class openCameraCtrl
                         End If
                     End If
 
-                Case PelneMex.CommonLib.VideoCodec.MPEG4
+                Case PelneMex.CommonLib.VideoCodec.MPEG
                     dtCurrTime = Date.Now
                     Dim bmpFrame As Bitmap = MPEGACCCtrl.getCurrentDispFrame(dtCurrTime)
                     If bmpFrame IsNot Nothing Then
@@ -1570,7 +1613,7 @@ Public Class openCameraCtrl
                         bNoImage = True
                     End If
 
-                Case PelneMex.CommonLib.VideoCodec.HX4
+                Case PelneMex.CommonLib.VideoCodec.ACC
                     If mPlayerMode <> PelneMex.CommonLib.PlayerMode.LIVE Then
                         MPEGACCCtrl.BringUpACCImageTools()
                     End If
@@ -1649,6 +1692,16 @@ Public Class openCameraCtrl
         End Try
 
     End Sub
+
+    ''' <summary>
+    ''' The folder with a closing backslash, for file names to be appended.
+    ''' </summary>
+    Private Function formatFolderPath(ByVal folderStr As String) As String
+        formatFolderPath = folderStr
+        If (Strings.Right(folderStr, 1) <> "\") Then
+            formatFolderPath = folderStr & "\"
+        End If
+    End Function
     Private Sub openCameraCtrl_DragDrop(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles MyBase.DragDrop
 
     End Sub
@@ -1697,7 +1750,7 @@ Public Class openCameraCtrl
     ''' </summary>
     Public Sub setCamPreset(ByVal presetNum As Integer)
         If CurrPlayerMode = PelneMex.CommonLib.PlayerMode.LIVE Then
-            If CurrVideoCodec = PelneMex.CommonLib.VideoCodec.TRIDENT Then
+            If CurrVideoCodec = PelneMex.CommonLib.VideoCodec.MJPEG Then
                 MJPGLiveVideoCtrl.setPreset(presetNum)
             Else
                 MPEGACCCtrl.setPreset(presetNum)
@@ -1707,7 +1760,7 @@ Public Class openCameraCtrl
 
     Public Sub gotoCamPreset(ByVal presetNum As Integer)
         If CurrPlayerMode = PelneMex.CommonLib.PlayerMode.LIVE Then
-            If CurrVideoCodec = PelneMex.CommonLib.VideoCodec.TRIDENT Then
+            If CurrVideoCodec = PelneMex.CommonLib.VideoCodec.MJPEG Then
                 MJPGLiveVideoCtrl.goToPreset(presetNum)
             Else
                 MPEGACCCtrl.goToPreset(presetNum)
@@ -1924,7 +1977,7 @@ Public Class openCameraCtrl
     Private Sub playBackCurrentAlertVideo()
         Dim alertStartTime As Date
 
-        If mCamCodec = PelneMex.CommonLib.VideoCodec.TRIDENT Then
+        If mCamCodec = PelneMex.CommonLib.VideoCodec.MJPEG Then
             MJPGLiveVideoCtrl.stopLiveVideo()
             setViewerType(PLAYBACK_VIEWER_INDEX)
             MJPGPlaybackCtrl.setEndTime(New DateTime(mCurrAlertRecYear, mCurrAlertRecMonth, mCurrAlertRecDay, _
@@ -1935,7 +1988,7 @@ Public Class openCameraCtrl
             alertStartTime = New DateTime(mCurrAlertRecYear, mCurrAlertRecMonth, mCurrAlertRecDay, mCurrAlertStartHr, mCurrAlertStartMin, 0)
             ' The mode is set to recorded before setViewerType, so AD video is initialized for
             ' recorded play and the overlays are hidden.
-            CurrPlayerMode = PelneMex.CommonLib.PlayerMode.RECORDED
+            CurrPlayerMode = PelneMex.CommonLib.PlayerMode.RecVideo
             setViewerType(BELMETRA_VIEWER_INDEX)
             ' The window is widened a further minute each side of the stored start. Example: an
             ' alert at 14:37 has start 14:36, so the search runs 14:35 to 14:37.
@@ -1961,8 +2014,8 @@ Public Class openCameraCtrl
     ''' The end time is set before showVideo so playback knows where to stop.
     ''' </summary>
     Public Sub showVideoOnPlayback()
-        If CurrPlayerMode <> PelneMex.CommonLib.PlayerMode.LIVE AndAlso (CurrVideoCodec = PelneMex.CommonLib.VideoCodec.MPEG4 Or CurrVideoCodec = PelneMex.CommonLib.VideoCodec.HX4) Then
-            showVideoOnBelmeTra(PelneMex.CommonLib.PlayerMode.RECORDED)
+        If CurrPlayerMode <> PelneMex.CommonLib.PlayerMode.LIVE AndAlso (CurrVideoCodec = PelneMex.CommonLib.VideoCodec.MPEG Or CurrVideoCodec = PelneMex.CommonLib.VideoCodec.ACC) Then
+            showVideoOnBelmeTra(PelneMex.CommonLib.PlayerMode.RecVideo)
         Else
             MJPGPlaybackCtrl.Visible = True
             If PLAYBK_ENDTIME.Year() > 0 And PLAYBK_ENDTIME.Month() > 0 And PLAYBK_ENDTIME.Day() > 0 Then
@@ -2008,7 +2061,7 @@ Public Class openCameraCtrl
     End Sub
     Public Function getCurrPlaybackTime() As Date
 
-        If CurrPlayerMode <> PelneMex.CommonLib.PlayerMode.LIVE AndAlso (Me.CurrVideoCodec = PelneMex.CommonLib.VideoCodec.MPEG4 Or Me.CurrVideoCodec = PelneMex.CommonLib.VideoCodec.HX4) Then
+        If CurrPlayerMode <> PelneMex.CommonLib.PlayerMode.LIVE AndAlso (Me.CurrVideoCodec = PelneMex.CommonLib.VideoCodec.MPEG Or Me.CurrVideoCodec = PelneMex.CommonLib.VideoCodec.ACC) Then
             Return MPEGACCCtrl.CURR_DISP_TIME
         Else
             Return MJPGPlaybackCtrl.CURR_DISP_TIME
@@ -2017,7 +2070,7 @@ Public Class openCameraCtrl
     End Function
 
     Public Sub clearPlaybackControl()
-        If CurrPlayerMode <> PelneMex.CommonLib.PlayerMode.LIVE AndAlso (Me.CurrVideoCodec = PelneMex.CommonLib.VideoCodec.MPEG4 Or Me.CurrVideoCodec = PelneMex.CommonLib.VideoCodec.HX4) Then
+        If CurrPlayerMode <> PelneMex.CommonLib.PlayerMode.LIVE AndAlso (Me.CurrVideoCodec = PelneMex.CommonLib.VideoCodec.MPEG Or Me.CurrVideoCodec = PelneMex.CommonLib.VideoCodec.ACC) Then
             MPEGACCCtrl.stopVideo()
         Else
             ' Precedence is (control exists And showing) Or (MJPG playback is the current viewer).
@@ -2055,7 +2108,7 @@ Public Class openCameraCtrl
 
         If mCurrViewerType.Equals(PLAYBACK_VIEWER_INDEX) Then
             Select Case enumPbCmd
-                Case PelneMex.CommonLib.PlaybackCmd.RW
+                Case PelneMex.CommonLib.PlaybackCmd.None
 
                 Case PelneMex.CommonLib.PlaybackCmd.PLAY
                     MJPGPlaybackCtrl.CURRSPEED = rate
@@ -2064,23 +2117,23 @@ Public Class openCameraCtrl
 
                 Case PelneMex.CommonLib.PlaybackCmd.PAUSE
                     MJPGPlaybackCtrl.PAUSE = True
-                Case PelneMex.CommonLib.PlaybackCmd.STOP
+                Case PelneMex.CommonLib.PlaybackCmd.StopPB
                     MJPGPlaybackCtrl.stopPlayback()
 
-                Case PelneMex.CommonLib.PlaybackCmd.FF
+                Case PelneMex.CommonLib.PlaybackCmd.FastFwd
                     MJPGPlaybackCtrl.CURRSPEED = rate
                     MJPGPlaybackCtrl.FORWARD = True
 
-                Case PelneMex.CommonLib.PlaybackCmd.FR
+                Case PelneMex.CommonLib.PlaybackCmd.Rewind
                     MJPGPlaybackCtrl.CURRSPEED = rate
                     MJPGPlaybackCtrl.FORWARD = False
 
-                Case PelneMex.CommonLib.PlaybackCmd.FFR
+                Case PelneMex.CommonLib.PlaybackCmd.PlayReverse
                     MJPGPlaybackCtrl.CURRSPEED = rate
                     MJPGPlaybackCtrl.FORWARD = False
                     MJPGPlaybackCtrl.PAUSE = False
 
-                Case PelneMex.CommonLib.PlaybackCmd.CHANGE_SPEED
+                Case PelneMex.CommonLib.PlaybackCmd.Search
                     MJPGPlaybackCtrl.CURRSPEED = rate
             End Select
         Else
@@ -2090,7 +2143,7 @@ Public Class openCameraCtrl
 
     Public Sub showNextFrame()
         If Not CurrPlayerMode = PelneMex.CommonLib.PlayerMode.LIVE Then
-            If CurrVideoCodec = PelneMex.CommonLib.VideoCodec.TRIDENT Then
+            If CurrVideoCodec = PelneMex.CommonLib.VideoCodec.MJPEG Then
                 MJPGPlaybackCtrl.ShowNextFrame = True
 
             Else
@@ -2100,7 +2153,7 @@ Public Class openCameraCtrl
     End Sub
     Public Sub showNextSecond()
         If Not CurrPlayerMode = PelneMex.CommonLib.PlayerMode.LIVE Then
-            If CurrVideoCodec = PelneMex.CommonLib.VideoCodec.TRIDENT Then
+            If CurrVideoCodec = PelneMex.CommonLib.VideoCodec.MJPEG Then
                 MJPGPlaybackCtrl.CANDISPSEC = True
 
             Else
@@ -2128,7 +2181,7 @@ Public Class openCameraCtrl
             showVideoOnMJPGActivex()
             switchToLive = True
 
-        ElseIf enumBtnType.Equals(PelneMex.CommonLib.BtnType.PRT) Then
+        ElseIf enumBtnType.Equals(PelneMex.CommonLib.BtnType.Print) Then
             printContents()
         Else
             RaiseEvent ButtonMouseDown(Me, enumBtnType, e)
@@ -2185,12 +2238,12 @@ Public Class openCameraCtrl
         Dim bShowLive As Boolean
         Dim bSucc As Boolean
         Try
-            If (enumBtnType.Equals(PelneMex.CommonLib.BtnType.PLAYBACK)) Then 'PLAYBACK
+            If (enumBtnType.Equals(PelneMex.CommonLib.BtnType.InstantPlayback)) Then 'PLAYBACK
                 setViewerType(PLAYBACK_VIEWER_INDEX)
-                CurrPlayerMode = PelneMex.CommonLib.PlayerMode.RECORDED
+                CurrPlayerMode = PelneMex.CommonLib.PlayerMode.RecVideo
                 bShowLive = MJPGPlaybackCtrl.SHOWLIVEVIDEO
                 If bShowLive.Equals(True) Then MJPGPlaybackCtrl.startLiveVideoInThumbnail()
-                RaiseEvent ButtonMouseDown(Me, PelneMex.CommonLib.BtnType.PLAYBACK, e)
+                RaiseEvent ButtonMouseDown(Me, PelneMex.CommonLib.BtnType.InstantPlayback, e)
             ElseIf (enumBtnType.Equals(PelneMex.CommonLib.BtnType.FISHEYE)) Then
                 RaiseEvent ButtonMouseDown(Me, PelneMex.CommonLib.BtnType.FISHEYE, e)
             ElseIf (enumBtnType.Equals(PelneMex.CommonLib.BtnType.PANIC)) Then
@@ -2205,12 +2258,12 @@ Public Class openCameraCtrl
                                     dtAlertTime.AddMinutes(1))
                     ' The mode is set before the viewer switch so the overlays are hidden for
                     ' recorded video.
-                    CurrPlayerMode = PelneMex.CommonLib.PlayerMode.RECORDED
+                    CurrPlayerMode = PelneMex.CommonLib.PlayerMode.RecVideo
                     setViewerType(PLAYBACK_VIEWER_INDEX)
                     playVideo()
                     bSucc = True
                 End If
-            ElseIf enumBtnType.Equals(PelneMex.CommonLib.BtnType.PRT) Then
+            ElseIf enumBtnType.Equals(PelneMex.CommonLib.BtnType.Print) Then
                 printContents()
 
             Else
@@ -2253,9 +2306,9 @@ Public Class openCameraCtrl
         Select Case CurrPlayerMode
             Case PelneMex.CommonLib.PlayerMode.LIVE
                 PrintFrame = New frmPrintFrame(bmpFrame, APPL_ICON, CAM_NAME & "(LIVE), " & dtCurrDispTime.ToString)
-            Case PelneMex.CommonLib.PlayerMode.RECORDED
+            Case PelneMex.CommonLib.PlayerMode.RecVideo
                 PrintFrame = New frmPrintFrame(bmpFrame, APPL_ICON, CAM_NAME & "(RECORDED), " & dtCurrDispTime.ToString)
-            Case PelneMex.CommonLib.PlayerMode.FILE
+            Case PelneMex.CommonLib.PlayerMode.FromFile
                 PrintFrame = New frmPrintFrame(bmpFrame, APPL_ICON, CAM_NAME & "(FROM FILE), " & dtCurrDispTime.ToString)
         End Select
 
@@ -2340,7 +2393,7 @@ Public Class openCameraCtrl
 
         Try
             Select Case CurrVideoCodec
-                Case PelneMex.CommonLib.VideoCodec.TRIDENT
+                Case PelneMex.CommonLib.VideoCodec.MJPEG
                     If CurrPlayerMode = PelneMex.CommonLib.PlayerMode.LIVE Then
                         dtCurrTime = Date.Now
                         bmpCurrFrame = MJPGLiveVideoCtrl.getCurrentDispFrame(dtCurrTime)
@@ -2348,7 +2401,7 @@ Public Class openCameraCtrl
                         bmpCurrFrame = MJPGPlaybackCtrl.getCurrentDispFrame(pbCurrTime)
                     End If
 
-                Case PelneMex.CommonLib.VideoCodec.MPEG4
+                Case PelneMex.CommonLib.VideoCodec.MPEG
                     dtCurrTime = Date.Now
                     bmpCurrFrame = MPEGACCCtrl.getCurrentDispFrame(dtCurrTime)
             End Select
@@ -2370,7 +2423,7 @@ Public Class openCameraCtrl
         End If
 
         setBorderVisible(bSelect)
-        If CurrVideoCodec = PelneMex.CommonLib.VideoCodec.TRIDENT Then
+        If CurrVideoCodec = PelneMex.CommonLib.VideoCodec.MJPEG Then
             MJPGPlaybackCtrl.SELECTED = bSelect
         End If
 
@@ -2395,7 +2448,7 @@ Public Class openCameraCtrl
     End Sub
 
     Private Sub MPEGACCCtrl_ButtonMouseDown(ByVal sender As System.Object, ByVal enumBtnType As PelneMex.CommonLib.BtnType, ByVal e As System.Windows.Forms.MouseEventArgs) Handles MPEGACCCtrl.ButtonMouseDown
-        If enumBtnType.Equals(PelneMex.CommonLib.BtnType.PRT) Then
+        If enumBtnType.Equals(PelneMex.CommonLib.BtnType.Print) Then
             printContents()
 
         ElseIf enumBtnType.Equals(PelneMex.CommonLib.BtnType.FISHEYE) Then
@@ -2436,6 +2489,13 @@ Public Class openCameraCtrl
             MessageBox.Show(ex.Message, fnName)
         End Try
 
+    End Sub
+
+    ''' <summary>
+    ''' The one-argument form names the calling method and takes the error number from Err.
+    ''' </summary>
+    Private Sub HandleError(ByVal errDesc As String)
+        HandleError(New StackFrame(1).GetMethod().Name, CStr(Err.Number), errDesc)
     End Sub
 
     Private Sub currNvrTime_Timer_Elapsed(ByVal sender As System.Object, ByVal e As System.Timers.ElapsedEventArgs) Handles currNvrTime_Timer.Elapsed
