@@ -462,7 +462,7 @@ namespace PelneMex.VideoControls
                                 // cmbSyncSpeed_SelectedIndexChanged, which sends NORMAL speed to
                                 // every view.
                                 cmbSyncSpeed.SelectedIndex = NORMAL + 1;
-                                camViewArray[i].issuePlaybackCommand(CommonLib.PlaybackCmd.PLAY, CommonLib.PlaybackSpeed.NORMAL);
+                                camViewArray[i].issuePlaybackCommand(CommonLib.PlaybackCmd.Play, CommonLib.PlaybackSpeed.SpeedNormal);
                             }
                             if (IsSyncPlayback)
                             {
@@ -482,7 +482,7 @@ namespace PelneMex.VideoControls
                             }
                             for (short i = FIRSTCAM; i < (short)TotalCameras; i++)
                             {
-                                camViewArray[i].issuePlaybackCommand(CommonLib.PlaybackCmd.PAUSE, CommonLib.PlaybackSpeed.NORMAL);
+                                camViewArray[i].issuePlaybackCommand(CommonLib.PlaybackCmd.Pause, CommonLib.PlaybackSpeed.SpeedNormal);
                             }
                         }
                         break;
@@ -530,7 +530,7 @@ namespace PelneMex.VideoControls
                         // The cmbSpeed change fires changeSpeed, which sets NORMAL speed on every
                         // view, not just this slot.
                         cmbSpeed.SelectedIndex = NORMAL + 1;
-                        camViewArray[index].issuePlaybackCommand(CommonLib.PlaybackCmd.PLAY, CommonLib.PlaybackSpeed.NORMAL);
+                        camViewArray[index].issuePlaybackCommand(CommonLib.PlaybackCmd.Play, CommonLib.PlaybackSpeed.SpeedNormal);
                         if (IsSyncPlayback)
                         {
                             btnSyncPause.Enabled = true;
@@ -557,7 +557,7 @@ namespace PelneMex.VideoControls
                             btnPause.Enabled = false;
                             btnPlay.Enabled = true;
                         }
-                        camViewArray[index].issuePlaybackCommand(CommonLib.PlaybackCmd.PAUSE, CommonLib.PlaybackSpeed.NORMAL);
+                        camViewArray[index].issuePlaybackCommand(CommonLib.PlaybackCmd.Pause, CommonLib.PlaybackSpeed.SpeedNormal);
                     }
                     break;
 
@@ -586,7 +586,7 @@ namespace PelneMex.VideoControls
                         {
                             for (short i = FIRSTCAM; i < (short)TotalCameras; i++)
                             {
-                                camViewArray[i].issuePlaybackCommand(CommonLib.PlaybackCmd.PLAY, (CommonLib.PlaybackSpeed)SPEED);
+                                camViewArray[i].issuePlaybackCommand(CommonLib.PlaybackCmd.Play, (CommonLib.PlaybackSpeed)SPEED);
                             }
                             btnSyncForward.Enabled = false;
                             btnSyncReverse.Enabled = true;
@@ -600,7 +600,7 @@ namespace PelneMex.VideoControls
                         {
                             for (short i = FIRSTCAM; i < (short)TotalCameras; i++)
                             {
-                                camViewArray[i].issuePlaybackCommand(CommonLib.PlaybackCmd.REVERSE, (CommonLib.PlaybackSpeed)SPEED);
+                                camViewArray[i].issuePlaybackCommand(CommonLib.PlaybackCmd.PlayReverse, (CommonLib.PlaybackSpeed)SPEED);
                             }
                             btnSyncReverse.Enabled = false;
                             btnSyncForward.Enabled = true;
@@ -2432,7 +2432,7 @@ namespace PelneMex.VideoControls
                 {
                     for (short i = FIRSTCAM; i < (short)enumTotalCamera; i++)
                     {
-                        camViewArray[i].issuePlaybackCommand(CommonLib.PlaybackCmd.DONTCARE, CommonLib.PlaybackSpeed.NORMAL);
+                        camViewArray[i].issuePlaybackCommand(CommonLib.PlaybackCmd.Search, CommonLib.PlaybackSpeed.SpeedNormal);
                     }
                     // Sync mode always keeps four request flags, matching the at most four views
                     // it lays out.
@@ -2459,7 +2459,7 @@ namespace PelneMex.VideoControls
 
                     for (short i = FIRSTCAM; i < (short)enumTotalCamera; i++)
                     {
-                        camViewArray[i].issuePlaybackCommand(CommonLib.PlaybackCmd.DONTCARE, CommonLib.PlaybackSpeed.NORMAL);
+                        camViewArray[i].issuePlaybackCommand(CommonLib.PlaybackCmd.Search, CommonLib.PlaybackSpeed.SpeedNormal);
                         camViewArray[i].THEME = (short)THEME;
                     }
                     // enumPlayMode is allocated only here, so GetPlayMode and SetPlayMode need a
@@ -2929,7 +2929,7 @@ namespace PelneMex.VideoControls
             if (psiSlotNo < (short)enumTotalCamera)
             {
                 camViewArray[psiSlotNo].init(mbEncrypted, pstrUserName, pstrPassword, pstrNvrIP, piCamIndex.ToString(),
-                pstrCameraName,pstrCameraBrand,NvrName, "", 30, CommonLib.EPtzType.REGULARPTZ, pbUseIpp, pbMegaPixelCamera, piFishEyeCam,Codec, CommonLib.PlayerMode.VIEWSDKPLAYER);
+                pstrCameraName,pstrCameraBrand,NvrName, "", 30, CommonLib.EPtzType.Optical, pbUseIpp, pbMegaPixelCamera, piFishEyeCam,Codec, CommonLib.PlayerMode.RecVideo);
                 if (IsSyncPlayback.Equals(true))
                 {
                     lbSyncCameras.Items[psiSlotNo] = pstrCameraName;
@@ -3371,7 +3371,7 @@ namespace PelneMex.VideoControls
         {
             for (short i = FIRSTCAM; i < (short)enumTotalCamera; i++)
             {
-                camViewArray[i].issuePlaybackCommand(CommonLib.PlaybackCmd.DONTCARE, CommonLib.PlaybackSpeed.SLOW);
+                camViewArray[i].issuePlaybackCommand(CommonLib.PlaybackCmd.Search, CommonLib.PlaybackSpeed.SpeedSlow);
             }
             SPEED = SLOW;
             lblSyncSpeed.Text = "Speed:(Slow)";
@@ -3380,7 +3380,7 @@ namespace PelneMex.VideoControls
         {
             for (short i = FIRSTCAM; i < (short)enumTotalCamera; i++)
             {
-                camViewArray[i].issuePlaybackCommand(CommonLib.PlaybackCmd.DONTCARE, CommonLib.PlaybackSpeed.NORMAL);
+                camViewArray[i].issuePlaybackCommand(CommonLib.PlaybackCmd.Search, CommonLib.PlaybackSpeed.SpeedNormal);
             }
             SPEED = NORMAL;
             lblSyncSpeed.Text = "Speed:(Normal)";
@@ -3390,7 +3390,7 @@ namespace PelneMex.VideoControls
         {
             for (short i = FIRSTCAM; i < (short)enumTotalCamera; i++)
             {
-                camViewArray[i].issuePlaybackCommand(CommonLib.PlaybackCmd.DONTCARE, CommonLib.PlaybackSpeed.SPEED2X);
+                camViewArray[i].issuePlaybackCommand(CommonLib.PlaybackCmd.Search, CommonLib.PlaybackSpeed.Speed2x);
             }
             SPEED = SPEED2X;
             lblSyncSpeed.Text = "Speed:(2X)";
@@ -3400,7 +3400,7 @@ namespace PelneMex.VideoControls
         {
             for (short i = FIRSTCAM; i < (short)enumTotalCamera; i++)
             {
-                camViewArray[i].issuePlaybackCommand(CommonLib.PlaybackCmd.DONTCARE, CommonLib.PlaybackSpeed.SPEED3X);
+                camViewArray[i].issuePlaybackCommand(CommonLib.PlaybackCmd.Search, CommonLib.PlaybackSpeed.Speed3x);
             }
             SPEED = SPEED3X;
             lblSyncSpeed.Text = "Speed:(3X)";
@@ -3797,7 +3797,7 @@ namespace PelneMex.VideoControls
             }
             for (short i = FIRSTCAM; i < (short)enumTotalCamera; i++)
             {
-                camViewArray[i].issuePlaybackCommand(CommonLib.PlaybackCmd.DONTCARE, (CommonLib.PlaybackSpeed)SPEED);
+                camViewArray[i].issuePlaybackCommand(CommonLib.PlaybackCmd.Search, (CommonLib.PlaybackSpeed)SPEED);
             }
         }
 

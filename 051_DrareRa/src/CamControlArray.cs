@@ -5,7 +5,7 @@ using System.Windows.Forms;
 using System.Runtime.CompilerServices;
 using System.Runtime.Remoting.Contexts;
 using openCamCtrl;
-using PelneMex.CommonLib;
+using static PelneMex.CommonLib;
 namespace DrareRa
 {
     /// <summary>
@@ -298,18 +298,18 @@ namespace DrareRa
         {
             switch (CurrBtnType)
             {
-                case BtnType.LIVE_BTN:
+                case BtnType.Live:
                     mButtonMouseDown.Invoke(Int16.Parse(((openCamCtrl.openCameraCtrl)sender).Tag.ToString()), true, false, false, false, e);
                     break;
-                case BtnType.SYN_BTN:
+                case BtnType.Synchronize:
                     mButtonMouseDown.Invoke(Int16.Parse(((openCamCtrl.openCameraCtrl)sender).Tag.ToString()), false, true, false, false, e);
                     break;
-                case BtnType.PLAYBACK_BTN:
+                case BtnType.InstantPlayback:
                     // Playback goes to CamControlBtn_MouseDown rather than Button_MouseDown, so
                     // the bShowPlayback flag of Button_MouseDownHandler is never set to true here.
                     mCamControlBtnMouseDown.Invoke(((openCamCtrl.openCameraCtrl)sender).Tag.ToString(), e);
                     break;
-                case BtnType.PANIC_BTN:
+                case BtnType.Panic:
                     mButtonMouseDown.Invoke(Int16.Parse(((openCamCtrl.openCameraCtrl)sender).Tag.ToString()), false, false, false, true, e);
                     break;
                 case BtnType.PTZ_DIRECTIONPAD_AUTO:
@@ -322,7 +322,7 @@ namespace DrareRa
                     // the host; other button types not listed also fall through with no action.
                     break;
 
-                case BtnType.PTZ_DIRECTIONPAD_FULLSCREEN:
+                case BtnType.FullScreen:
 
                     mFullScreenBtnMouseDown.Invoke(((openCamCtrl.openCameraCtrl)sender).Tag.ToString(), e);
 

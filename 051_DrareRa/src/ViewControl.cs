@@ -112,8 +112,8 @@ namespace DrareRa
 
         private ThemeColor enumTheme = ThemeColor.SteelGray;
         private Viewer enumDefaultViewer = Viewer.Mivibex;
-        private CommonLib.PlayerMode CurrPlayerMode = CommonLib.PlayerMode.REGULAR_PLAYER;
-        private CommonLib.VideoCodec CurrCodec = CommonLib.VideoCodec.REGULAR_CAMERA_CODEC;
+        private CommonLib.PlayerMode CurrPlayerMode = CommonLib.PlayerMode.Live;
+        private CommonLib.VideoCodec CurrCodec = CommonLib.VideoCodec.MJPEG;
         private NoOfCam enumTotalCamera = NoOfCam.Zero;
         private ViewLayout enumCurrLayout = ViewLayout.NoCamera;
         private RemotingInfoCls mRemotingInfo = null;
@@ -274,7 +274,7 @@ namespace DrareRa
                     // that have a queried event list. In every other case the bar stays cleared by
                     // resetTrackBar above.
                     if (camViewArray[this.miCurrSlotNo].getViewerType() == PLAYBACK_VIEWER &&
-                        camViewArray[this.miCurrSlotNo].CurrVideoCodec == CommonLib.VideoCodec.REGULAR_CAMERA_CODEC &&
+                        camViewArray[this.miCurrSlotNo].CurrVideoCodec == CommonLib.VideoCodec.MJPEG &&
                         mSlotEventsList[this.miCurrSlotNo] != null)
                     {
                         EventsColorTrackBar.setEventPoints(mEventPtValuesList[this.miCurrSlotNo].ToArray(), Color.Orange);
@@ -535,13 +535,13 @@ namespace DrareRa
                     camViewArray[CurrSlotNo].showPlayerSelection(true);
                 }
 
-                if (camViewArray[CurrSlotNo].CurrPlayerMode.Equals(CommonLib.PlayerMode.REGULAR_PLAYER))
+                if (camViewArray[CurrSlotNo].CurrPlayerMode.Equals(CommonLib.PlayerMode.Live))
                 {
                     remoteCtrlVideo.setViewMode(camViewArray[CurrSlotNo].CurrVideoCodec, camViewArray[CurrSlotNo].IsInitialized ? MivibexRemoteControl.RemoteControl.ViewMode.Live : MivibexRemoteControl.RemoteControl.ViewMode.Blank);
                     EventsColorTrackBar.Visible = false;
                     resetTrackBar();
                 }
-                else if(camViewArray[CurrSlotNo].CurrPlayerMode.Equals(CommonLib.PlayerMode.VIDEO_PLAYER))
+                else if(camViewArray[CurrSlotNo].CurrPlayerMode.Equals(CommonLib.PlayerMode.RecVideo))
                 {
                     remoteCtrlVideo.setViewMode(camViewArray[CurrSlotNo].CurrVideoCodec, camViewArray[CurrSlotNo].IsInitialized ? MivibexRemoteControl.RemoteControl.ViewMode.Playback : MivibexRemoteControl.RemoteControl.ViewMode.Blank);
                     remoteCtrlVideo.initPlayBackMode(camViewArray[CurrSlotNo].PLAYBK_STARTTIME,
@@ -552,7 +552,7 @@ namespace DrareRa
                     // Only regular-codec playback gets the event track bar. Every slot's
                     // per-second playback event is turned off before the current slot's is turned
                     // back on, so that only the current slot drives the bar and the time labels.
-                    if (camViewArray[CurrSlotNo].CurrVideoCodec == CommonLib.VideoCodec.REGULAR_CAMERA_CODEC)
+                    if (camViewArray[CurrSlotNo].CurrVideoCodec == CommonLib.VideoCodec.MJPEG)
                     {
                         EventsColorTrackBar.Visible = true;
                         EventsColorTrackBar.Enabled = true;
@@ -1246,10 +1246,10 @@ namespace DrareRa
             this.openCameraCtrl1.CAM_LOCAL_REC_STATUS = null;
             this.openCameraCtrl1.CAM_MODEL_NAME = null;
             this.openCameraCtrl1.CAM_NAME = null;
-            this.openCameraCtrl1.CAM_PTZ_TYPE = PelneMex.CommonLib.EPtzType.Unknown;
+            this.openCameraCtrl1.CAM_PTZ_TYPE = PelneMex.CommonLib.EPtzType.None;
             this.openCameraCtrl1.CAM_REC_STATUS = null;
             this.openCameraCtrl1.CAM_URL = null;
-            this.openCameraCtrl1.CurrPlayerMode = PelneMex.CommonLib.PlayerMode.REGULAR_PLAYER;
+            this.openCameraCtrl1.CurrPlayerMode = PelneMex.CommonLib.PlayerMode.Live;
             this.openCameraCtrl1.FISHEYECAM = 0;
             this.openCameraCtrl1.Font = new System.Drawing.Font("Arial", 8F, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, ((System.Byte)(0)));
             this.openCameraCtrl1.Location = new System.Drawing.Point(212, 56);
@@ -2557,7 +2557,7 @@ namespace DrareRa
                                              vzNameStr,
                                              camModelStr,
                                              (int)camFPS,
-                                             (bPTZ) ? PelneMex.CommonLib.EPtzType.PTZ : PelneMex.CommonLib.EPtzType.NoPTZ,
+                                             (bPTZ) ? PelneMex.CommonLib.EPtzType.Optical : PelneMex.CommonLib.EPtzType.None,
                                              pbUseImgAccl,
                                              pbMegaPixelCamera,
 											 piFishEyeCam,
@@ -2724,7 +2724,7 @@ namespace DrareRa
         public void setViewerType(short pnSlotNo, short pnViewerType)
         {
             if (pnSlotNo < (int)enumTotalCamera &&
-                camViewArray[pnSlotNo].CurrVideoCodec == CommonLib.VideoCodec.REGULAR_CAMERA_CODEC)
+                camViewArray[pnSlotNo].CurrVideoCodec == CommonLib.VideoCodec.MJPEG)
             {
                 camViewArray[pnSlotNo].setViewerType(pnViewerType);
             }
@@ -2814,11 +2814,11 @@ namespace DrareRa
             {
                 if(bPTZ.Equals(true))
                 {
-                    camViewArray[pnSlotNo].CAM_PTZ_TYPE = PelneMex.CommonLib.EPtzType.PTZ;
+                    camViewArray[pnSlotNo].CAM_PTZ_TYPE = PelneMex.CommonLib.EPtzType.Optical;
                 }
                 else
                 {
-                    camViewArray[pnSlotNo].CAM_PTZ_TYPE = PelneMex.CommonLib.EPtzType.NoPTZ;
+                    camViewArray[pnSlotNo].CAM_PTZ_TYPE = PelneMex.CommonLib.EPtzType.None;
                 }
             }
         }
@@ -3254,14 +3254,14 @@ namespace DrareRa
                     // always stop.
                     switch (camViewArray[pnSlotNo].CurrPlayerMode)
                     {
-                        case CommonLib.PlayerMode.ACTIVE_X_PLAYER:
-                        case CommonLib.PlayerMode.VIDEO_PLAYER:
-                        case CommonLib.PlayerMode.AD_VIDEO_PLAYER:
+                        case CommonLib.PlayerMode.FromPlaylist:
+                        case CommonLib.PlayerMode.RecVideo:
+                        case CommonLib.PlayerMode.FromFile:
                             {
                                 if (pbPausePlayback.Equals(true))
                                 {
-                                    camViewArray[pnSlotNo].issuePlaybackCommand(PelneMex.CommonLib.PlaybackCmd.PAUSE,
-                                                                                PelneMex.CommonLib.PlaybackSpeed.NORMAL_SPEED);
+                                    camViewArray[pnSlotNo].issuePlaybackCommand(PelneMex.CommonLib.PlaybackCmd.Pause,
+                                                                                PelneMex.CommonLib.PlaybackSpeed.SpeedNormal);
                                 }
                                 else
                                 {
@@ -3269,7 +3269,7 @@ namespace DrareRa
                                 }
                                 break;
                             }
-                        case CommonLib.PlayerMode.REGULAR_PLAYER:
+                        case CommonLib.PlayerMode.Live:
                             {
                                 this.camViewArray[pnSlotNo].stopVideo();
                                 break;
@@ -3887,12 +3887,12 @@ namespace DrareRa
                 if (zVal > 50)
                 {
                     direction = "ZIN";
-                    camViewArray[this.mCurrentJoystickSelectedSlot].setPTZCmd(CommonLib.PtzCmd.ZOOM_IN);
+                    camViewArray[this.mCurrentJoystickSelectedSlot].setPTZCmd(CommonLib.PtzCmd.ZoomIn);
                 }
                 else
                 {
                     direction = "ZOUT";
-                    camViewArray[this.mCurrentJoystickSelectedSlot].setPTZCmd(CommonLib.PtzCmd.ZOOM_OUT);
+                    camViewArray[this.mCurrentJoystickSelectedSlot].setPTZCmd(CommonLib.PtzCmd.ZoomOut);
                 }
 
                 camViewArray[this.mCurrentJoystickSelectedSlot].JoystickRotated(zVal, direction);
@@ -4003,19 +4003,19 @@ namespace DrareRa
                     // centred reading.
                     if (xVal <= lowerLimit)
                     {
-                        camViewArray[this.mCurrentJoystickSelectedSlot].setPTZCmd(CommonLib.PtzCmd.RIGHT);
+                        camViewArray[this.mCurrentJoystickSelectedSlot].setPTZCmd(CommonLib.PtzCmd.MoveRight);
                     }
                     else if (yVal <= lowerLimit)
                     {
-                        camViewArray[this.mCurrentJoystickSelectedSlot].setPTZCmd(CommonLib.PtzCmd.DOWN);
+                        camViewArray[this.mCurrentJoystickSelectedSlot].setPTZCmd(CommonLib.PtzCmd.MoveDown);
                     }
                     else if (xVal >= upperLimit)
                     {
-                        camViewArray[this.mCurrentJoystickSelectedSlot].setPTZCmd(CommonLib.PtzCmd.LEFT);
+                        camViewArray[this.mCurrentJoystickSelectedSlot].setPTZCmd(CommonLib.PtzCmd.MoveLeft);
                     }
                     else if (yVal >= upperLimit)
                     {
-                        camViewArray[this.mCurrentJoystickSelectedSlot].setPTZCmd(CommonLib.PtzCmd.UP);
+                        camViewArray[this.mCurrentJoystickSelectedSlot].setPTZCmd(CommonLib.PtzCmd.MoveUp);
                     }
 
                     camViewArray[this.mCurrentJoystickSelectedSlot].doPTZOperation();
@@ -4123,7 +4123,7 @@ namespace DrareRa
                     remoteCtrlVideo.setDateLabelText(currentSecondsTimestamp.ToString("ddd, MMM d yyyy", DateTimeFormatInfo.InvariantInfo));
                     // NVR playback shows the timestamp as it is. Other codecs show it moved one
                     // second in the playback direction, +1 forward and -1 reverse.
-                    if (this.CurrCodec.Equals(CommonLib.VideoCodec.NVR_PLAYBACK_CODEC))
+                    if (this.CurrCodec.Equals(CommonLib.VideoCodec.ACC))
                     {
                         remoteCtrlVideo.setTimeLabelText(currentSecondsTimestamp.ToLongTimeString());
                     }

@@ -129,7 +129,8 @@ namespace PelneMex
             MJPEG = 1,	//MJPEG
             MPEG = 2,  //MPEG-4  ver1
             ACC = 3,  //ACC
-            H264 = 4  //H.264           
+            H264 = 4,  //H.264           
+            FlashVideo = 5
         };
 
         /// <summary>
@@ -156,7 +157,10 @@ namespace PelneMex
             Fisheye = 5,
             Snapshot = 6,
             FullScreen = 7,
-            Print = 8
+            Print = 8,
+            PTZ_DIRECTIONPAD_AUTO = 9,
+            PTZ_DIRECTIONPAD_PRESETS = 10,
+            PTZ_DIRECTIONPAD_APERTURE = 11
         }
 
         /// <summary>
