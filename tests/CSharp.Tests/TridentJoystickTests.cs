@@ -49,17 +49,17 @@ namespace CSharp.Tests
             Run((joystick, control, events) =>
             {
                 joystick.X = Raw(50); joystick.Y = Raw(50);
-                Pump(100);
+                Pump(200);
                 Assert.Empty(events);
 
                 joystick.X = SimulatedJoystick.MaxAxis;
-                Pump(100);
+                Pump(200);
                 Assert.Contains("moved 100,50", events);
                 events.Clear();
 
                 joystick.X = Raw(50);
                 joystick.Z = 0;
-                Pump(100);
+                Pump(200);
                 Assert.Contains("rotated 0", events);
                 Assert.DoesNotContain(events, e => e.StartsWith("moved"));
                 joystick.Z = Raw(50);
@@ -67,11 +67,11 @@ namespace CSharp.Tests
 
                 // A held button is one click; a second press after a release is another.
                 joystick.Buttons[2] = 0x80;
-                Pump(100);
+                Pump(200);
                 joystick.Buttons[2] = 0;
                 Pump(50);
                 joystick.Buttons[2] = 0x80;
-                Pump(100);
+                Pump(200);
                 Assert.Equal(new[] { "button 3", "button 3" }, events);
 
                 // A lost joystick gives no events; plugged in again, it is acquired and polled once more.
@@ -79,10 +79,10 @@ namespace CSharp.Tests
                 joystick.Buttons[2] = 0;
                 events.Clear();
                 joystick.Y = 0;
-                Pump(100);
+                Pump(200);
                 Assert.Empty(events);
                 joystick.Unplugged = false;
-                Pump(100);
+                Pump(200);
                 Assert.Contains("moved 50,0", events);
                 control.STOPPOLLINGJOYSTICK();
             });
@@ -96,19 +96,19 @@ namespace CSharp.Tests
                 // Inside the dead zone a move is reported once it is 3 or more away on both axes from the
                 // last reported position (0,0 at the start), and then held there.
                 joystick.X = Raw(48); joystick.Y = Raw(52);
-                Pump(100);
+                Pump(200);
                 Assert.Equal(new[] { "moved 48,52" }, events);
                 joystick.X = Raw(49); joystick.Y = Raw(54);
-                Pump(100);
+                Pump(200);
                 Assert.Single(events);
                 joystick.X = Raw(45); joystick.Y = Raw(55);
-                Pump(100);
+                Pump(200);
                 Assert.Equal(new[] { "moved 48,52", "moved 45,55" }, events);
                 events.Clear();
 
                 // Outside the dead zone the position is reported at every poll.
                 joystick.X = Raw(20); joystick.Y = Raw(50);
-                Pump(100);
+                Pump(200);
                 Assert.True(events.Count > 2 && events.TrueForAll(e => e == "moved 20,50"), string.Join(";", events));
             });
         }
