@@ -301,7 +301,7 @@ namespace PelneMex.VideoControls
 				try
 				{
 					pEPTZType = value;
-					if(value == EPtzType.DIGITAL)
+					if(value == EPtzType.Digital)
 					{
 						//digital presets can be set by the user
 						btnSetPreset.Visible = true;
@@ -1688,7 +1688,7 @@ namespace PelneMex.VideoControls
 
                 CurrPlayerMode = Mode;
                 //live
-                if (Mode.Equals(PlayerMode.CONTROL))
+                if (Mode.Equals(PlayerMode.Live))
                 {
                     if (CurrVideoCodec.Equals(VideoCodec.ACC))
                     {
@@ -1705,7 +1705,7 @@ namespace PelneMex.VideoControls
                     mTPlayLiveVideoThread.IsBackground = true;
                     mTPlayLiveVideoThread.Start();
                 }//playback or search
-                else if (Mode.Equals(PlayerMode.PLAYBACK_OR_SEARCH))
+                else if (Mode.Equals(PlayerMode.RecVideo))
                 {
                     // CompareTo returns a value below 1 when the end time is earlier than or equal
                     // to the start time. This rejects zero-length ranges as well as reversed ones.
@@ -1766,7 +1766,7 @@ namespace PelneMex.VideoControls
                     }
                     showStatus("", false);
                 }//open file
-                else if (Mode.Equals(PlayerMode.PLAYBACK_FROM_FILE))
+                else if (Mode.Equals(PlayerMode.FromFile))
                 {
                     switch (CurrVideoCodec)
                     {
@@ -1937,7 +1937,7 @@ namespace PelneMex.VideoControls
         {
             // Search parameters are ignored in live mode. The destination must already exist as a
             // directory, and false is returned otherwise.
-            if (!CurrPlayerMode.Equals(PlayerMode.CONTROL) )
+            if (!CurrPlayerMode.Equals(PlayerMode.Live) )
             {
                 Playback_StartTime = StartTime;
                 Playback_EndTime = EndTime;
@@ -2006,7 +2006,7 @@ namespace PelneMex.VideoControls
 					case VideoCodec.MPEG:
 						adMpegCtrl.stopVideo();
 						//turn it to FORWARD = true for next playback
-						if(!CurrPlayerMode.Equals(PlayerMode.CONTROL))
+						if(!CurrPlayerMode.Equals(PlayerMode.Live))
 						{
 							adMpegCtrl.FORWARD = true;
 							adMpegCtrl.CURRSPEED = 0;
@@ -2014,7 +2014,7 @@ namespace PelneMex.VideoControls
 						adMpegCtrl.SendToBack();
 						break;
 					case VideoCodec.ACC:
-						if (CurrPlayerMode.Equals(PlayerMode.CONTROL))
+						if (CurrPlayerMode.Equals(PlayerMode.Live))
 						{
 							this.BackColor = Color.LightGray;
 							if (ACCLiveVideoCtrl != null)
@@ -2082,7 +2082,7 @@ namespace PelneMex.VideoControls
 				ModifierKeys == 0)
 			{
 				// The drag is ignored when the PTZ type is digital.
-				if (EPtzType.DIGITAL == PTZType)
+				if (EPtzType.Digital == PTZType)
 					return;
 				if(sender.Equals(this))
 				{
@@ -2242,7 +2242,7 @@ namespace PelneMex.VideoControls
             /// <param name="pstrUserName">NVR User Name</param>
             /// <param name="pstrPassword">NVR Password</param>
             /// <param name="piCamFps">Viewing frame rate</param>
-            /// <param name="pePtzType">Type of camera - whether it is analog or not - EPtzType.ANALOG</param>
+            /// <param name="pePtzType">Type of camera - whether it is analog or not - EPtzType.Optical</param>
             /// <param name="pbMegaPixelCamera">Set this value to true if the camera is a megapixel camera to buffer the display size</param>
             /// <param name="piFisheyeCam">Fisheye mode of the camera</param>
             /// <param name="pbLoadFisheyeLib">Set this value to true if the camera is a fisheye PTZ camera to load the fisheye panel specific xml and corresponding inbuilt jpeg bitmaps are loaded.</param>
@@ -2274,9 +2274,9 @@ namespace PelneMex.VideoControls
                 CurrPlayerMode = Mode;
                 // Playback always connects the PTZ controller as digital, whatever the camera's
                 // PTZ type.
-                if (CurrPlayerMode == PlayerMode.PLAYBACK_OR_SEARCH)
+                if (CurrPlayerMode == PlayerMode.RecVideo)
                 {
-                    this.mobjPTZControl.ConnectPTZ(NVRIP, CamIndex, CameraBrand, EPtzType.DIGITAL,
+                    this.mobjPTZControl.ConnectPTZ(NVRIP, CamIndex, CameraBrand, EPtzType.Digital,
                                                    UserName, Password, CurrVideoCodec,
                                                    new DigitalPreset(adMpegCtrl.Width, adMpegCtrl.Height),
                                                    Encrypted);
@@ -2318,12 +2318,12 @@ namespace PelneMex.VideoControls
 
                         this.adMpegCtrl.init(NVRIP, CamIndex, CameraName, CameraBrand,
                                                 UserName, Password, false, MegaPixelCamera, Mode, pePtzType);
-                        if (CurrPlayerMode.Equals(PlayerMode.PLAYBACK_OR_SEARCH))
+                        if (CurrPlayerMode.Equals(PlayerMode.RecVideo))
                         {
                             this.adMpegCtrl.showButtons(false, false, false, false, false, false, false);
                             this.panelPBToolBar.Visible = true;
                         }
-                        else if (CurrPlayerMode.Equals(PlayerMode.CONTROL))
+                        else if (CurrPlayerMode.Equals(PlayerMode.Live))
                         {
                             this.btnPrint.Visible = true;
 							showToolBarButtons(mbShowToolbar, true, false, true, false, false,
@@ -2332,7 +2332,7 @@ namespace PelneMex.VideoControls
                         break;
 
                     case VideoCodec.ACC:
-						if (CurrPlayerMode.Equals(PlayerMode.CONTROL))
+						if (CurrPlayerMode.Equals(PlayerMode.Live))
 						{
 							// OnCreated sets ACCLiveCtrlCreated asynchronously. If it has not
 							// fired yet, initialisation is deferred to playVideo, which checks
@@ -2377,7 +2377,7 @@ namespace PelneMex.VideoControls
                 }
                 switch (Mode)
                 {
-                    case PlayerMode.CONTROL:
+                    case PlayerMode.Live:
                         // Digital presets are stored per NVR address and camera index under the
                         // common application data folder. The folder is created if missing.
                         bool bexist = Directory.Exists(CommFilesPath + @"/DigitalPresets");
@@ -2394,9 +2394,9 @@ namespace PelneMex.VideoControls
                             mobjPTZControl.readDigitalPresets(ref htDigPresets, this.strDigPresetFileName);
                         }
                         break;
-                    case PlayerMode.PLAYBACK_OR_SEARCH:
-                    case PlayerMode.PLAYBACK_FROM_FILE:
-                    case PlayerMode.PLAYBACK_FROM_ISO:
+                    case PlayerMode.RecVideo:
+                    case PlayerMode.FromFile:
+                    case PlayerMode.FromPlaylist:
                         // Index 1 is "1 X".
                         cmbSpeed.SelectedIndex = 1;
                         break;
@@ -2416,7 +2416,7 @@ namespace PelneMex.VideoControls
                 btnPrint.Visible = false;
                 // show the default control
                 this.showToolBarButtons(mbShowToolbar, true, false, true, false, false,
-                                        this.PTZType == EPtzType.ANALOG ? this.mbShowPTZbuttons : false, false);
+                                        this.PTZType == EPtzType.Optical ? this.mbShowPTZbuttons : false, false);
 
                 //hide acc playback control
                 if (this.ACCPlaybackCtrl != null)
@@ -2554,12 +2554,12 @@ namespace PelneMex.VideoControls
                 mbShowPTZbuttons = pShowPtzButtons;
                 // In live mode ACC never shows print, and hides the PTZ buttons for digital
                 // cameras.
-                if (CurrPlayerMode.Equals(PlayerMode.CONTROL))
+                if (CurrPlayerMode.Equals(PlayerMode.Live))
                 {
                     //acc live video has neither digital ptz nor printing
                     if (CurrVideoCodec.Equals(VideoCodec.ACC))
                     {
-                        if (PTZType.Equals(EPtzType.DIGITAL))
+                        if (PTZType.Equals(EPtzType.Digital))
                             pShowPtzButtons = false;
                         pShowPrintBtn = false;
                     }
@@ -2674,12 +2674,12 @@ namespace PelneMex.VideoControls
             {
                 // Optical presets are sent to the NVR only in live mode. Digital presets are
                 // applied only to non-fisheye views.
-                if (PTZType.Equals(EPtzType.ANALOG))
+                if (PTZType.Equals(EPtzType.Optical))
                 {
-                    if (CurrPlayerMode.Equals(PlayerMode.CONTROL))
+                    if (CurrPlayerMode.Equals(PlayerMode.Live))
                         mCGIctrl.goToPreset(piCamIndex, iPresetNo);
                 }
-                else if (PTZType.Equals(EPtzType.DIGITAL) && htDigPresets != null && htDigPresets.Count > 0)
+                else if (PTZType.Equals(EPtzType.Digital) && htDigPresets != null && htDigPresets.Count > 0)
                 {
                     // Hashtable returns null for a missing key, so an unset preset number does
                     // nothing.
@@ -2701,11 +2701,11 @@ namespace PelneMex.VideoControls
         /// <param name="iPresentNum">Preset number</param>
         public void setPreset(int iPresentNum)
         {
-            if (PTZType.Equals(EPtzType.ANALOG))
+            if (PTZType.Equals(EPtzType.Optical))
             {
                 mobjPTZControl.SetPreset(iPresentNum);
             }
-            else if (PTZType.Equals(EPtzType.DIGITAL))
+            else if (PTZType.Equals(EPtzType.Digital))
             {
                 // The preset XML file is created on first use. strDigPresetFileName is only
                 // assigned by init in CONTROL mode, so it must have been called that way first.
@@ -2815,22 +2815,22 @@ namespace PelneMex.VideoControls
         private void btnCameraControl_MouseDown(object sender, MouseEventArgs e)
         {
             if (ButtonMouseDown != null)
-                ButtonMouseDown(sender, PelneMex.CommonLib.BtnType.CAMERA_CONTROL, e);
+                ButtonMouseDown(sender, PelneMex.CommonLib.BtnType.CameraControl, e);
         }
         private void btnInstPlayback_MouseDown(object sender, MouseEventArgs e)
         {
             if (ButtonMouseDown != null)
-                ButtonMouseDown(sender, PelneMex.CommonLib.BtnType.INST_PLAYBACK, e);
+                ButtonMouseDown(sender, PelneMex.CommonLib.BtnType.InstantPlayback, e);
         }
         private void btnFullScreen_MouseDown(object sender, MouseEventArgs e)
         {
             if (ButtonMouseDown != null)
-                ButtonMouseDown(sender, PelneMex.CommonLib.BtnType.FULL_SCREEN, e);
+                ButtonMouseDown(sender, PelneMex.CommonLib.BtnType.FullScreen, e);
         }
         private void btnPrint_MouseDown(object sender, MouseEventArgs e)
         {
             if (ButtonMouseDown != null)
-                ButtonMouseDown(sender, PelneMex.CommonLib.BtnType.PRINT, e);
+                ButtonMouseDown(sender, PelneMex.CommonLib.BtnType.Print, e);
         }
         public void BringUpACCImageTools()
         {
@@ -2851,7 +2851,7 @@ namespace PelneMex.VideoControls
         }
         private void btnMoveUp_MouseDown(object sender, MouseEventArgs e)
         {
-            mobjPTZControl.setPtzCmd(PtzCmd.PTZ_UP);
+            mobjPTZControl.setPtzCmd(PtzCmd.MoveUp);
             mobjPTZControl.DoPtzOperation();
             // The first step is sent immediately on press, and the timer repeats it every interval
             // until mouse-up or key-up stops it.
@@ -2859,19 +2859,19 @@ namespace PelneMex.VideoControls
         }
         private void btnMoveDown_MouseDown(object sender, MouseEventArgs e)
         {
-            mobjPTZControl.setPtzCmd(PtzCmd.PTZ_DOWN);
+            mobjPTZControl.setPtzCmd(PtzCmd.MoveDown);
             mobjPTZControl.DoPtzOperation();
             TimerPTZ.Start();
         }
         private void btnMoveLeft_MouseDown(object sender, MouseEventArgs e)
         {
-            mobjPTZControl.setPtzCmd(PtzCmd.PTZ_LEFT);
+            mobjPTZControl.setPtzCmd(PtzCmd.MoveLeft);
             mobjPTZControl.DoPtzOperation();
             TimerPTZ.Start();
         }
         private void btnMoveRight_MouseDown(object sender, MouseEventArgs e)
         {
-            mobjPTZControl.setPtzCmd(PtzCmd.PTZ_RIGHT);
+            mobjPTZControl.setPtzCmd(PtzCmd.MoveRight);
             mobjPTZControl.DoPtzOperation();
             TimerPTZ.Start();
         }
@@ -2880,15 +2880,15 @@ namespace PelneMex.VideoControls
             // Holding Control alone turns a zoom-out into zoom-out-full. Any other modifier
             // combination gives a normal step.
             if (Control.ModifierKeys == Keys.Control)
-                mobjPTZControl.setPtzCmd(PtzCmd.PTZ_ZOOM_OUT_FULL);
+                mobjPTZControl.setPtzCmd(PtzCmd.ZoomOut100);
             else
-                mobjPTZControl.setPtzCmd(PtzCmd.PTZ_ZOOM_OUT);
+                mobjPTZControl.setPtzCmd(PtzCmd.ZoomOut);
             mobjPTZControl.DoPtzOperation();
             TimerPTZ.Start();
         }
         private void btnZoomIn_MouseDown(object sender, MouseEventArgs e)
         {
-            mobjPTZControl.setPtzCmd(PtzCmd.PTZ_ZOOM_IN);
+            mobjPTZControl.setPtzCmd(PtzCmd.ZoomIn);
             mobjPTZControl.DoPtzOperation();
             TimerPTZ.Start();
         }
@@ -2903,25 +2903,25 @@ namespace PelneMex.VideoControls
                 switch (keyData)
                 {
                     case Keys.Left:
-                        mobjPTZControl.setPtzCmd(PtzCmd.PTZ_LEFT);
+                        mobjPTZControl.setPtzCmd(PtzCmd.MoveLeft);
                         break;
                     case Keys.Right:
-                        mobjPTZControl.setPtzCmd(PtzCmd.PTZ_RIGHT);
+                        mobjPTZControl.setPtzCmd(PtzCmd.MoveRight);
                         break;
                     case Keys.Up:
-                        mobjPTZControl.setPtzCmd(PtzCmd.PTZ_UP);
+                        mobjPTZControl.setPtzCmd(PtzCmd.MoveUp);
                         break;
                     case Keys.Down:
-                        mobjPTZControl.setPtzCmd(PtzCmd.PTZ_DOWN);
+                        mobjPTZControl.setPtzCmd(PtzCmd.MoveDown);
                         break;
                     case Keys.Add:
-                        mobjPTZControl.setPtzCmd(PtzCmd.PTZ_ZOOM_IN);
+                        mobjPTZControl.setPtzCmd(PtzCmd.ZoomIn);
                         break;
                     case Keys.Subtract:
                         if (Control.ModifierKeys == Keys.Control)
-                            mobjPTZControl.setPtzCmd(PtzCmd.PTZ_ZOOM_OUT_FULL);
+                            mobjPTZControl.setPtzCmd(PtzCmd.ZoomOut100);
                         else
-                            mobjPTZControl.setPtzCmd(PtzCmd.PTZ_ZOOM_OUT);
+                            mobjPTZControl.setPtzCmd(PtzCmd.ZoomOut);
                         break;
                     default:
                         bPtzKey = false;
@@ -2979,7 +2979,7 @@ namespace PelneMex.VideoControls
         /// <param name="rate">Playback speed</param>
         public void issuePlaybackCommand(PlaybackCmd enumPbCmd, PlaybackSpeed rate)
         {
-            if (CurrPlayerMode.Equals(PlayerMode.CONTROL))
+            if (CurrPlayerMode.Equals(PlayerMode.Live))
                 return;
             //speed combo box index is one more than the speed value
             int iSpeedIndex = (int)rate + 1;
@@ -2987,10 +2987,10 @@ namespace PelneMex.VideoControls
             bool bIsAcc = CurrVideoCodec.Equals(VideoCodec.ACC) && ACCPlaybackCtrl != null;
             switch (enumPbCmd)
             {
-                case PlaybackCmd.SET_SPEED:
+                case PlaybackCmd.Search:
                     cmbSpeed.SelectedIndex = iSpeedIndex;
                     break;
-                case PlaybackCmd.PLAY:
+                case PlaybackCmd.Play:
                     cmbSpeed.SelectedIndex = iSpeedIndex;
                     if (bIsMpeg)
                     {
@@ -3005,13 +3005,13 @@ namespace PelneMex.VideoControls
                         ACCPlaybackCtrl.PlayForward();
                     }
                     break;
-                case PlaybackCmd.PAUSE:
+                case PlaybackCmd.Pause:
                     if (bIsMpeg)
                         adMpegCtrl.PAUSE = true;
                     else if (bIsAcc)
                         ACCPlaybackCtrl.PausePlayback();
                     break;
-                case PlaybackCmd.STOP:
+                case PlaybackCmd.StopPB:
                     if (bIsMpeg)
                         adMpegCtrl.stopPlayback();
                     else if (bIsAcc)
@@ -3020,7 +3020,7 @@ namespace PelneMex.VideoControls
                         ACCPlaybackCtrl.StopAndClearPlayback();
                     }
                     break;
-                case PlaybackCmd.FAST_FORWARD:
+                case PlaybackCmd.FastFwd:
                     if (bIsMpeg)
                     {
                         cmbSpeed.SelectedIndex = iSpeedIndex;
@@ -3029,7 +3029,7 @@ namespace PelneMex.VideoControls
                     else if (bIsAcc)
                         cmbSpeed.SelectedIndex = iSpeedIndex;
                     break;
-                case PlaybackCmd.FAST_REVERSE:
+                case PlaybackCmd.Rewind:
                     if (bIsMpeg)
                     {
                         cmbSpeed.SelectedIndex = iSpeedIndex;
@@ -3041,7 +3041,7 @@ namespace PelneMex.VideoControls
                         cmbSpeed.SelectedIndex = iSpeedIndex;
                     }
                     break;
-                case PlaybackCmd.PLAY_REVERSE:
+                case PlaybackCmd.PlayReverse:
                     cmbSpeed.SelectedIndex = iSpeedIndex;
                     if (bIsMpeg)
                     {
@@ -3177,7 +3177,7 @@ namespace PelneMex.VideoControls
             switch (Speed)
             {
                 case 0:
-					mCurrPlaybackSpeed = PlaybackSpeed.SPEED_HALF_X;
+					mCurrPlaybackSpeed = PlaybackSpeed.SpeedSlow;
                     if (CurrVideoCodec.Equals(VideoCodec.MPEG))
                     {
                         adMpegCtrl.CURRSPEED = -1;
@@ -3185,12 +3185,12 @@ namespace PelneMex.VideoControls
                     else if (CurrVideoCodec.Equals(VideoCodec.ACC))
                     {
                         ACCPlaybackCtrl.setSpeed(ACCPlaybackCtrl.IsForward ?
-                            ACCPlaybackUIWrapperCtrl.ACCPlaybackUIWrapperCtrl.ePlayback_Speeds.E_PROGRESS_1X :
-                            ACCPlaybackUIWrapperCtrl.ACCPlaybackUIWrapperCtrl.ePlayback_Speeds.E_REGRESS_1X);
+                            ACCPlaybackUIWrapperCtrl.ACCPlaybackUIWrapperCtrl.ePlayback_Speeds.Fwd1X :
+                            ACCPlaybackUIWrapperCtrl.ACCPlaybackUIWrapperCtrl.ePlayback_Speeds.Rev1X);
                     }
                     break;
 				case 1:
-					mCurrPlaybackSpeed = PlaybackSpeed.SPEED_1X;
+					mCurrPlaybackSpeed = PlaybackSpeed.SpeedNormal;
 					if (CurrVideoCodec.Equals(VideoCodec.MPEG))
 					{
 						adMpegCtrl.CURRSPEED = 0;
@@ -3198,12 +3198,12 @@ namespace PelneMex.VideoControls
 					else if (CurrVideoCodec.Equals(VideoCodec.ACC))
 					{
 						ACCPlaybackCtrl.setSpeed(ACCPlaybackCtrl.IsForward ?
-							ACCPlaybackUIWrapperCtrl.ACCPlaybackUIWrapperCtrl.ePlayback_Speeds.E_PROGRESS_1X :
-							ACCPlaybackUIWrapperCtrl.ACCPlaybackUIWrapperCtrl.ePlayback_Speeds.E_REGRESS_1X);
+							ACCPlaybackUIWrapperCtrl.ACCPlaybackUIWrapperCtrl.ePlayback_Speeds.Fwd1X :
+							ACCPlaybackUIWrapperCtrl.ACCPlaybackUIWrapperCtrl.ePlayback_Speeds.Rev1X);
 					}
 					break;
                 case 2:
-					mCurrPlaybackSpeed = PlaybackSpeed.SPEED_2X;
+					mCurrPlaybackSpeed = PlaybackSpeed.Speed2x;
 					if (CurrVideoCodec.Equals(VideoCodec.MPEG))
                     {
                         adMpegCtrl.CURRSPEED = 1;
@@ -3211,12 +3211,12 @@ namespace PelneMex.VideoControls
                     else if (CurrVideoCodec.Equals(VideoCodec.ACC))
                     {
                         ACCPlaybackCtrl.setSpeed(ACCPlaybackCtrl.IsForward ?
-                            ACCPlaybackUIWrapperCtrl.ACCPlaybackUIWrapperCtrl.ePlayback_Speeds.E_PROGRESS_2X :
-                            ACCPlaybackUIWrapperCtrl.ACCPlaybackUIWrapperCtrl.ePlayback_Speeds.E_REGRESS_2X);
+                            ACCPlaybackUIWrapperCtrl.ACCPlaybackUIWrapperCtrl.ePlayback_Speeds.Fwd2X :
+                            ACCPlaybackUIWrapperCtrl.ACCPlaybackUIWrapperCtrl.ePlayback_Speeds.Rev2X);
                     }
                     break;
                 case 3:
-					mCurrPlaybackSpeed = PlaybackSpeed.SPEED_3X;
+					mCurrPlaybackSpeed = PlaybackSpeed.Speed3x;
 					if (CurrVideoCodec.Equals(VideoCodec.MPEG))
                     {
                         adMpegCtrl.CURRSPEED = 2;
@@ -3224,12 +3224,12 @@ namespace PelneMex.VideoControls
                     else if (CurrVideoCodec.Equals(VideoCodec.ACC))
                     {
                         ACCPlaybackCtrl.setSpeed(ACCPlaybackCtrl.IsForward ?
-                            ACCPlaybackUIWrapperCtrl.ACCPlaybackUIWrapperCtrl.ePlayback_Speeds.E_PROGRESS_3X :
-                            ACCPlaybackUIWrapperCtrl.ACCPlaybackUIWrapperCtrl.ePlayback_Speeds.E_REGRESS_3X);
+                            ACCPlaybackUIWrapperCtrl.ACCPlaybackUIWrapperCtrl.ePlayback_Speeds.Fwd3X :
+                            ACCPlaybackUIWrapperCtrl.ACCPlaybackUIWrapperCtrl.ePlayback_Speeds.Rev3X);
                     }
                     break;
                 case 4:
-					mCurrPlaybackSpeed = PlaybackSpeed.SPEED_4X;
+					mCurrPlaybackSpeed = PlaybackSpeed.Speed4x;
 					if (CurrVideoCodec.Equals(VideoCodec.MPEG))
                     {
                         adMpegCtrl.CURRSPEED = 3;
@@ -3237,8 +3237,8 @@ namespace PelneMex.VideoControls
                     else if (CurrVideoCodec.Equals(VideoCodec.ACC))
                     {
                         ACCPlaybackCtrl.setSpeed(ACCPlaybackCtrl.IsForward ?
-                            ACCPlaybackUIWrapperCtrl.ACCPlaybackUIWrapperCtrl.ePlayback_Speeds.E_PROGRESS_4X :
-                            ACCPlaybackUIWrapperCtrl.ACCPlaybackUIWrapperCtrl.ePlayback_Speeds.E_REGRESS_4X);
+                            ACCPlaybackUIWrapperCtrl.ACCPlaybackUIWrapperCtrl.ePlayback_Speeds.Fwd4X :
+                            ACCPlaybackUIWrapperCtrl.ACCPlaybackUIWrapperCtrl.ePlayback_Speeds.Rev4X);
                     }
                     break;
             }
@@ -3268,7 +3268,7 @@ namespace PelneMex.VideoControls
 		
 		private void ACCLiveVideoCtrl_OnUnexpectedDroppedConnection(object sender, AxNVRVIDEOLib._INvrVideoCtrlEvents_OnUnexpectedDroppedConnectionEvent e)
 		{
-            if(CurrVideoCodec.Equals(VideoCodec.ACC)  == true && CurrPlayerMode.Equals(PlayerMode.CONTROL))
+            if(CurrVideoCodec.Equals(VideoCodec.ACC)  == true && CurrPlayerMode.Equals(PlayerMode.Live))
             {
                 showStatus("Error displaying " + CurrVideoCodec.ToString() + " Live Video: Unexpected Dropped Connection");
             }
@@ -3278,7 +3278,7 @@ namespace PelneMex.VideoControls
 		{
             // The displayed time is updated only for ACC playback. The per-second event is raised
             // only when it was requested.
-            if (CurrVideoCodec.Equals(VideoCodec.ACC)  == true && !CurrPlayerMode.Equals(PlayerMode.CONTROL))
+            if (CurrVideoCodec.Equals(VideoCodec.ACC)  == true && !CurrPlayerMode.Equals(PlayerMode.Live))
             {
                 CURR_DISP_TIME = dtTime;
                 if (bRaiseEventForEverySec == true)
@@ -3336,7 +3336,7 @@ namespace PelneMex.VideoControls
         //Brings the acc live video control to the front on an incident drop
         private void ACCLiveVideoCtrl_OnIncidentDrop(object sender, AxNVRVIDEOLib._INvrVideoCtrlEvents_OnIncidentDropEvent e)
         {
-            if (this.CurrVideoCodec.Equals(VideoCodec.ACC) == true && this.CurrPlayerMode.Equals(PlayerMode.CONTROL))
+            if (this.CurrVideoCodec.Equals(VideoCodec.ACC) == true && this.CurrPlayerMode.Equals(PlayerMode.Live))
             {
                 this.ACCLiveVideoCtrl.BringToFront();
             }
@@ -3350,7 +3350,7 @@ namespace PelneMex.VideoControls
         private void ACCLiveVideoCtrl_OnCameraRetry(object sender, AxNVRVIDEOLib._INvrVideoCtrlEvents_OnCameraRetryEvent e)
         {
             //Mpt-369 no retrying when playback search has been chosen - playback/export
-            if (CurrVideoCodec.Equals(VideoCodec.ACC) == true && CurrPlayerMode.Equals(PlayerMode.CONTROL))
+            if (CurrVideoCodec.Equals(VideoCodec.ACC) == true && CurrPlayerMode.Equals(PlayerMode.Live))
             {
                 // The counter grows by one on every retry callback and is reset to zero only when
                 // the RTSP port check in the live thread succeeds. The >= 1 test is therefore
