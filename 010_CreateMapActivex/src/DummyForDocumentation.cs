@@ -2,19 +2,9 @@ using System;
 using System.Windows.Forms;
 using System.Resources;
 
-using Mivibex.LibraryServices.Cam;
-using Mivibex.LibraryServices;
-using Mivibex.LibraryServices.License;
-using Mivibex.LibraryServices.Map;
-using Mivibex.LibraryServices.Alert;
-using ZTreeControl;
 
-using MivibexCOMLib;
 using LorlaTra;
-using PelneMex.CommonLib;
-using MivibexLocalMgrCOMLib;
-using MivibexActionMgrLib;
-using Mivibex.ViewModerator.HostModel;
+using static PelneMex.CommonLib;
 
 namespace CreateMapActivex
 {

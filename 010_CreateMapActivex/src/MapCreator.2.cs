@@ -9,36 +9,8 @@ using System.Runtime.InteropServices;
 using System.Text;
 
 using AlertToolsCommon;
-using ViewController;
-using MiviBexAccessManager;
-using ViewController.PanAxisCtrl;
-using ViewController.TriggerSetupCtrl;
-using ViewController.LiveVideoCtrl;
-using MivibexIPPConnector;
 using ZButton;
 
-//Delegates for Events
-public delegate  void	PlayLiveVideoClickedHandler		(Object sender);
-public delegate	 void	TreeLiveVideoClickedHandler		(Object sender);
-public delegate  void	AckAlertClickedHandler			(Object sender);
-public delegate  void	LargeVideoClickedHandler		(string psIP, int piCamera, string psCamName, string psCamBrand,string psSvrName, Int16 psiFrameRate, bool bPTZ, string psUserName, string psPassword, bool bMegaPixelCamera, int piFishEyeCam, int piCodec);
-public delegate void    MonitorCameraClickedHandler		(string psIP, int piCamera, string psCamName, string psCamBrand, Int16 psiFrameRate, bool bPTZ, string psUserName, string psPassword, bool bMegaPixelCamera, int piFishEyeCam);
-public delegate  bool   LoadCameraClickedHandler		();
-public delegate  void   NewMapClickedHandler			();
-public delegate  void   LoadMapClickedHandler			();
-public delegate  void   SaveMapClickedHandler			();
-public delegate  void   ListCameraMapsClickedHandler	(Object sender);
-public delegate  void   MapEventHandler					(EnumMapEvent pEnumMapEvent, object poEventValue );
-public delegate  void   CameraDblClickedHandler			(object sender, System.EventArgs e);
-public delegate  void   ZoomInClickedHandler			();					
-public delegate  void   ZoomOutClickedHandler	 		();
-public delegate  void   treeCamItemDragHandler			() ;
-public delegate  string picMapDragEnterHandler			() ; 
-public delegate  void   picMapDragDropHandler			();
-public delegate  void   picMapClickedHandler			() ;
-public delegate  void   treeMapListSelectedHandler		(string psMapId);
-public delegate  void   SpotWindowFullScreenClickedHandler(string psIP, int piCamera, string psCamName, string psCamBrand, Int16 psiFrameRate, bool bPTZ, string psSvrName, string psUserName, string psPassword, bool bMegaPixelCamera, int piFishEyeCam);
-		
 namespace CreateMapActivex
 {
 	public partial class MapCreator : System.Windows.Forms.UserControl
@@ -333,9 +305,9 @@ namespace CreateMapActivex
 						// replace-image and delete-all-devices entries enabled, and edit mode
 						// disables them. Any change to one branch needs the matching change in the
 						// other.
-						treeViewMapList.editContextMenu(ctxtmnuDeleteMap,ZTreeViewSearch.ztvSearchCtrl.EOperation.ENABLE);
-						treeViewMapList.editContextMenu(ctxtmnuReplaceMapImage,ZTreeViewSearch.ztvSearchCtrl.EOperation.ENABLE);
-						treeViewMapList.editContextMenu(ctxtmnuDeleteAllDevices,ZTreeViewSearch.ztvSearchCtrl.EOperation.ENABLE);
+						treeViewMapList.editContextMenu(ctxtmnuDeleteMap,ZTreeViewSearch.ztvSearchCtrl.EOperation.Enable);
+						treeViewMapList.editContextMenu(ctxtmnuReplaceMapImage,ZTreeViewSearch.ztvSearchCtrl.EOperation.Enable);
+						treeViewMapList.editContextMenu(ctxtmnuDeleteAllDevices,ZTreeViewSearch.ztvSearchCtrl.EOperation.Enable);
 					}
 					else
 					{
@@ -360,9 +332,9 @@ namespace CreateMapActivex
 					btnLoadMap.Visible = false;
 					btnClearMap.Visible = false;
 					panelPicBox.BackColor = Color.DarkGray;
-					treeViewMapList.editContextMenu(ctxtmnuDeleteMap,ZTreeViewSearch.ztvSearchCtrl.EOperation.DISABLE);
-					treeViewMapList.editContextMenu(ctxtmnuReplaceMapImage,ZTreeViewSearch.ztvSearchCtrl.EOperation.DISABLE);
-					treeViewMapList.editContextMenu(ctxtmnuDeleteAllDevices,ZTreeViewSearch.ztvSearchCtrl.EOperation.DISABLE);
+					treeViewMapList.editContextMenu(ctxtmnuDeleteMap,ZTreeViewSearch.ztvSearchCtrl.EOperation.Disable);
+					treeViewMapList.editContextMenu(ctxtmnuReplaceMapImage,ZTreeViewSearch.ztvSearchCtrl.EOperation.Disable);
+					treeViewMapList.editContextMenu(ctxtmnuDeleteAllDevices,ZTreeViewSearch.ztvSearchCtrl.EOperation.Disable);
 				}
 				// The current map file is reloaded after every successful mode switch, so markers
 				// and menus are rebuilt for the new mode. This line is not reached when the switch
@@ -463,7 +435,7 @@ namespace CreateMapActivex
 
 				switch (value)
 				{
-					case ZButton.ZButton.ThemeColor.NONE: 
+					case ZButton.ZButton.ThemeColor.None: 
 						panelLeft.BackgroundImage = null;
 						panelToolBox.BackgroundImage = null;
 						panelToolBox.BackColor = Color.Gray;
@@ -479,7 +451,7 @@ namespace CreateMapActivex
 						changeForeColor(ConstVal.NONEFORECOLOR);
 
 						break;
-					case ZButton.ZButton.ThemeColor.CHARCOAL: 
+					case ZButton.ZButton.ThemeColor.Charcoal: 
 						panelLeft.BackgroundImage = null;
 						panelToolBox.BackgroundImage = null;
 						lblToolBox.BackColor = lblMapLink.BackColor = lbLiveVideo.BackColor = ConstVal.CHARCOALBKCOLOR;
@@ -493,7 +465,7 @@ namespace CreateMapActivex
 						changeForeColor(ConstVal.CHARCOALFORECOLOR);
 
 						break;
-					case ZButton.ZButton.ThemeColor.BRUSHMETAL: 
+					case ZButton.ZButton.ThemeColor.BrushedMetal: 
 						// The brushed-metal theme reuses panel1's background image as the texture
 						// for every themed panel.
 						panelLeft.BackgroundImage = panelToolBox.BackgroundImage = panel1.BackgroundImage;
@@ -571,9 +543,9 @@ namespace CreateMapActivex
 			{
 				mImageLib = value;
 				// Builds the relative folder for the standard device images from the enum's name,
-				// for example EImageLib value X gives "\images\X". The LoadDeviceImages call in
+				// for example EImageLib value X gives "/images/X". The LoadDeviceImages call in
 				// init uses this folder unless custom images are selected.
-				strCurrDeviceImgLib = "\\images\\"+mImageLib;
+				strCurrDeviceImgLib = "/images/"+mImageLib;
 			}
 		}
 

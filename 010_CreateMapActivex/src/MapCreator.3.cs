@@ -12,7 +12,6 @@ using LorlaTra;
 using LorlaTra.CamData;
 using LorlaTra.Map;
 using System.Xml.Serialization;
-using MiviBexAccessManager;
  
 
 namespace CreateMapActivex
@@ -533,7 +532,7 @@ namespace CreateMapActivex
                 if (treeCamera.SelectedNode.Tag != null)
                 {
                     DeviceInfo objCamDet = (DeviceInfo)treeCamera.SelectedNode.Tag;
-                    if (objCamDet.GetDeviceType().Equals(DeviceType.CAMERA))
+                    if (objCamDet.GetDeviceType().Equals(DeviceType.Camera))
                     {
                         int loIndex = -1;
                         if ((IsMapReader.Equals(false)) && (cmbCameras.Items.Count > 0))
@@ -573,11 +572,11 @@ namespace CreateMapActivex
                     {
                         if ((slAssignedDevices == null) || (slAssignedDevices.IndexOfKey(objCamDet.getDeviceId()) == -1))//Reporter Mode or Device has not been Asssigned already
                         {
-                            if (objCamDet.GetDeviceType().Equals(DeviceType.CAMERA))
+                            if (objCamDet.GetDeviceType().Equals(DeviceType.Camera))
                             {
                                 treeCamera.CURSOR_FILE = Application.StartupPath + strCursorIconPath + strCursorCamera;
                             }
-                            else if (objCamDet.GetDeviceType().Equals(DeviceType.DOOR))
+                            else if (objCamDet.GetDeviceType().Equals(DeviceType.DoorReader))
                             {
                                 treeCamera.CURSOR_FILE = Application.StartupPath + strCursorIconPath + strCursorDoorReader;
                             }
@@ -642,11 +641,11 @@ namespace CreateMapActivex
                 DeviceInfo objCamDet = (DeviceInfo)CurrLabel.Tag;
                 if (objCamDet != null)
                 {
-                    if (objCamDet.GetDeviceType() == DeviceType.CAMERA)
+                    if (objCamDet.GetDeviceType() == DeviceType.Camera)
                     {
                         CAM_DRAG_CURSOR_FILE = Application.StartupPath + strCursorIconPath + strCursorCamera;
                     }
-                    else if (objCamDet.GetDeviceType() == DeviceType.DOOR)
+                    else if (objCamDet.GetDeviceType() == DeviceType.DoorReader)
                     {
                         CAM_DRAG_CURSOR_FILE = Application.StartupPath + strCursorIconPath + strCursorDoorReader;
                     }

@@ -2,10 +2,8 @@ using System;
 using System.Drawing;
 using System.Collections;
 using System.Windows.Forms;
-using MivibexControlLib;
 using System.Runtime.Serialization;
 using System.IO;
-using TridentCommon;
 using System.Collections.Generic;
 using Microsoft.Win32;
 namespace CreateMapActivex
@@ -82,7 +80,7 @@ namespace CreateMapActivex
                         {
                             LorlaTra.CamData.DoorReaderInfo objDeviceReader = (LorlaTra.CamData.DoorReaderInfo)objDeviceInfo;
 
-                            currLabel = createLabel(LorlaTra.CamData.DeviceType.Reader,
+                            currLabel = createLabel(LorlaTra.CamData.DeviceType.DoorReader,
                                                     objDeviceReader.DeviceId,
                                                     (int)LorlaTra.CamData.AngleOfView.PTZ,
                                                     PTZNO);
@@ -241,7 +239,7 @@ namespace CreateMapActivex
 
                     LorlaTra.CamData.ServerInfo objServerInfo = getServerObj(strCurrCamId);
 
-                    if (objServerInfo != null && objServerInfo.getServerType().Equals(LorlaTra.CamData.ServerType.Zerver))
+                    if (objServerInfo != null && objServerInfo.getServerType().Equals(LorlaTra.CamData.ServerType.VidZerver))
                     {
                         currZerverIP = strCurrZerverIP = objServerInfo.getServerIP();
 
@@ -427,7 +425,7 @@ namespace CreateMapActivex
 				    }
 			    }
 			    else
-				    if (enumDeviceType.Equals(LorlaTra.CamData.DeviceType.Reader))
+				    if (enumDeviceType.Equals(LorlaTra.CamData.DeviceType.DoorReader))
 				    {
 					    newLabel.ContextMenu = this.mnuLblCreatorNoDir;
 				    }

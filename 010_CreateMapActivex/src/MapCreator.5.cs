@@ -9,11 +9,8 @@ using System.Data;
 using LorlaTra.Map;
 using LorlaTra.CamData;
 using LorlaTra;
-using LocalManagerLib;
 using ZTreeViewControl;
 using ZTreeViewSearch;
-using MiviBexAccessManager;
-using VECommonLib;
 using DrareRa;
 
 namespace CreateMapActivex
@@ -53,7 +50,7 @@ namespace CreateMapActivex
                     {
                         labelSvrCamera.Text = "NVRs and Devices";
                         ZTreeNode ztnSvrName = null;
-                        if (objSvrInfo.getServerType().Equals(ServerType.ACCESS_SERVER))
+                        if (objSvrInfo.getServerType().Equals(ServerType.AccessControl))
                         {
                             ztnSvrName = new ZTreeNode(objSvrInfo.getServerName(),6, 6);
                             ztnSvrName.NodeKey = sIpAdd;
@@ -76,7 +73,7 @@ namespace CreateMapActivex
                                 DeviceInfo objDeviceInfo = (DeviceInfo)htDeviceList[DispIndex];
 
                                 ZTreeNode ztnDevice = null;
-                                if (objDeviceInfo.GetDeviceType().Equals(DeviceType.CAMERA))
+                                if (objDeviceInfo.GetDeviceType().Equals(DeviceType.Camera))
                                 {
                                     CameraInfo objCameraInfo = (CameraInfo)htDeviceList[DispIndex];
 
@@ -132,7 +129,7 @@ namespace CreateMapActivex
                                 short DispIndex = (short)objDeviceId;
                                 DeviceInfo objDeviceInfo = (DeviceInfo)htDeviceList[DispIndex];
 
-                                if (objDeviceInfo.GetDeviceType().Equals(DeviceType.ACCESS_CONTROL))
+                                if (objDeviceInfo.GetDeviceType().Equals(DeviceType.DoorReader))
                                 {
                                     objDeviceInfo.SITE_NAME = "Door Readers"; 
                                 }
@@ -148,7 +145,7 @@ namespace CreateMapActivex
                                 treeCamera.SelectedNode = ztnSite;
 
                                 ZTreeNode ztnDevice = null;
-                                if (objDeviceInfo.GetDeviceType().Equals(DeviceType.CAMERA))
+                                if (objDeviceInfo.GetDeviceType().Equals(DeviceType.Camera))
                                 {
                                     ztnDevice = new ZTreeNode(objDeviceInfo.DeviceName, 1, 1);
                                     ztnDevice.NodeValue = ((CameraInfo)objDeviceInfo).DISPINDEX;
@@ -246,7 +243,7 @@ namespace CreateMapActivex
                     foreach (string ipAdd in htServerList.Keys)
                     {
                         ServerInfo stServerInfo = (ServerInfo)htServerList[ipAdd];
-                        if (stServerInfo.getServerType() != ServerType.ACCESS_SERVER)
+                        if (stServerInfo.getServerType() != ServerType.AccessControl)
                         {
                             Hashtable htDevList = stServerInfo.getDevices();
                             if (htDevList != null)
@@ -433,7 +430,7 @@ namespace CreateMapActivex
                 string addDescription =((Label)slLabelList[alCameraIdList[cmbCameras.SelectedIndex]]).AccessibleDescription;
 
                 ((CameraInfo)slAssignedDevices[addDescription]).setDirection(cmbDirection.SelectedIndex);
-                setDeviceImage(DeviceType.CAMERA, cmbDirection.SelectedIndex, PTZNO, CurrLabel, false, addDescription);
+                setDeviceImage(DeviceType.Camera, cmbDirection.SelectedIndex, PTZNO, CurrLabel, false, addDescription);
             }
         }
 
@@ -447,7 +444,7 @@ namespace CreateMapActivex
                 {
                     treeCamera.SelectedNode = (TreeNode)treeCamera.Find(CurrLabel.AccessibleDescription);
                     DeviceInfo deviceInfo = (DeviceInfo)CurrLabel.Tag;
-                    if (deviceInfo.GetDeviceType().Equals(DeviceType.CAMERA))
+                    if (deviceInfo.GetDeviceType().Equals(DeviceType.Camera))
                     {
                         if (((CameraInfo)deviceInfo).getPTZ().Equals(false))
                         {
@@ -479,7 +476,7 @@ namespace CreateMapActivex
             bSave = true;
             int intDirection = ((CameraInfo)slAssignedDevices[CurrLabel.AccessibleDescription]).getDirection();
             ((CameraInfo)slAssignedDevices[CurrLabel.AccessibleDescription]).setDirection((intDirection + 1) % 8);
-            setDeviceImage(DeviceType.CAMERA, (intDirection + 1) % 8, PTZNO, CurrLabel, false, null);
+            setDeviceImage(DeviceType.Camera, (intDirection + 1) % 8, PTZNO, CurrLabel, false, null);
             cmbDirection.SelectedIndex = ((CameraInfo)slAssignedDevices[CurrLabel.AccessibleDescription]).getDirection();
         }
 
@@ -489,7 +486,7 @@ namespace CreateMapActivex
             bSave = true;
             int intDirection = ((CameraInfo)slAssignedDevices[CurrLabel.AccessibleDescription]).getDirection();
             ((CameraInfo)slAssignedDevices[CurrLabel.AccessibleDescription]).setDirection((intDirection + 2) % 8);
-            setDeviceImage(DeviceType.CAMERA, (intDirection + 2) % 8, PTZNO, CurrLabel, false, null);
+            setDeviceImage(DeviceType.Camera, (intDirection + 2) % 8, PTZNO, CurrLabel, false, null);
             cmbDirection.SelectedIndex = ((CameraInfo)slAssignedDevices[CurrLabel.AccessibleDescription]).getDirection();
         }
 
@@ -499,7 +496,7 @@ namespace CreateMapActivex
             bSave = true;
             int intDirection = ((CameraInfo)slAssignedDevices[CurrLabel.AccessibleDescription]).getDirection();
             ((CameraInfo)slAssignedDevices[CurrLabel.AccessibleDescription]).setDirection((intDirection + 4) % 8);
-            setDeviceImage(DeviceType.CAMERA, (intDirection + 4) % 8, PTZNO, CurrLabel, false, null);
+            setDeviceImage(DeviceType.Camera, (intDirection + 4) % 8, PTZNO, CurrLabel, false, null);
             cmbDirection.SelectedIndex = ((CameraInfo)slAssignedDevices[CurrLabel.AccessibleDescription]).getDirection();
         }
 
@@ -569,7 +566,7 @@ namespace CreateMapActivex
             if (bErrFlag.Equals(false))
             {
                 AccessControlCommandEventArgs args = new AccessControlCommandEventArgs(access_cmd, doorReaderInfo);
-                if (b != null) b(sender, args);
+                if (OnAccessControlCommand != null) OnAccessControlCommand(sender, args);
             }
             else
             {
@@ -661,7 +658,7 @@ namespace CreateMapActivex
                     {
                         DeviceInfo objDevice = (DeviceInfo)n.Tag;
                         setDeviceCtxtMenu(objDevice.GetDeviceType());
-                        if(IsMapReader.Equals(false) && objDevice.GetDeviceType().Equals(DeviceType.ACCESS_CONTROL))
+                        if(IsMapReader.Equals(false) && objDevice.GetDeviceType().Equals(DeviceType.DoorReader))
                             return;
                         ctxtmnuCameraTree.Show(treeCamera, p);
                     }
@@ -699,7 +696,7 @@ namespace CreateMapActivex
 
         private void setCtxtMenuServerTree(DeviceType pDevice, Point pos)
         {
-            if ((pDevice.Equals(DeviceType.ACCESS_CONTROL))
+            if ((pDevice.Equals(DeviceType.DoorReader))
                 && (IsMapReader))
             {
                 ctxtmnuServerTree.Show(treeCamera, pos);
@@ -708,7 +705,7 @@ namespace CreateMapActivex
 
         private void setDeviceCtxtMenu(DeviceType pDevice)
         {
-            if (pDevice.Equals(DeviceType.CAMERA))
+            if (pDevice.Equals(DeviceType.Camera))
             {
                 mnuItmOpenDoor.Visible = false;
                 mnuItmOpenDoorSteady.Visible = false;
@@ -732,12 +729,12 @@ namespace CreateMapActivex
 
         private void setDeviceLblCtxtMenu(DeviceType pDevice)
         {
-            if (pDevice.Equals(DeviceType.CAMERA))
+            if (pDevice.Equals(DeviceType.Camera))
             {
                 setAccessControlUIElementsVisibility(false);
                 mnuMonitor2.Visible = true;
             }            
-            else if(pDevice.Equals(DeviceType.ACCESS_CONTROL))
+            else if(pDevice.Equals(DeviceType.DoorReader))
             {
                 mnuMonitor2.Visible = false;
                 if (IsMapReader)

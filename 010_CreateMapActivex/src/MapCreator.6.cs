@@ -43,10 +43,10 @@ namespace CreateMapActivex
         {
             if (sMapFileName != null)
             {
-                // This returns the text after the last backslash. Example: "C:\maps\floor1.map"
-                // gives "floor1.map". With no backslash, LastIndexOf returns -1, so the whole
+                // This returns the text after the last backslash or slash. Example: "C:\maps\floor1.map"
+                // gives "floor1.map". With no separator, LastIndexOfAny returns -1, so the whole
                 // string comes back.
-                return (sMapFileName.Substring((sMapFileName.LastIndexOf("\\") + 1)));
+                return (sMapFileName.Substring((sMapFileName.LastIndexOfAny(new char[] { '\\', '/' }) + 1)));
             }
             return (null);
         }
@@ -89,12 +89,12 @@ namespace CreateMapActivex
             // The Tag is assumed to be a DeviceInfo. Any other type makes the cast throw.
             DeviceInfo pobjDeviceInfo = (DeviceInfo)node.Tag;
 
-            if (pobjDeviceInfo.GetDeviceType().Equals(DeviceType.DEVICE_CAMERA))
+            if (pobjDeviceInfo.GetDeviceType().Equals(DeviceType.Camera))
             {
                 string lsCamId = pobjDeviceInfo.getDeviceId();
 
                 ServerInfo lobjServer = getServerObj(lsCamId);
-                if (lobjServer != null && lobjServer.getServerType().Equals(ServerType.NVR))
+                if (lobjServer != null && lobjServer.getServerType().Equals(ServerType.VidZerver))
                 {
                     // The server IP is also stored in strCurrZerverIP, which showMapVideo checks
                     // before playing.
@@ -128,7 +128,7 @@ namespace CreateMapActivex
                         // Any credentials and codec from a previous camera are replaced here
                         // before init. setCurrentCodec runs only when a camera matched in the loop
                         // above.
-                        vcLiveVideo.init(0, CommonLib.ProtocolPrefix, strUserName, strPassword, strCurrZerverIP, siCamIndex.ToString(), CURRCAMERANAME, currCameraBrand, "", "", siFrameRate, "", bPTZ, bUseIpp, bMegaPixelCamera, iFishEyeCam, null, CurrCodec, CommonLib.PlayerMode.DEFAULT);
+                        vcLiveVideo.init(0, CommonLib.ProtocolPrefix, strUserName, strPassword, strCurrZerverIP, siCamIndex.ToString(), CURRCAMERANAME, currCameraBrand, "", "", siFrameRate, "", bPTZ, bUseIpp, bMegaPixelCamera, iFishEyeCam, null, CurrCodec, CommonLib.PlayerMode.Live);
                         vcLiveVideo.ShowButtons(true, true, false, true, false, false, true, false);
                         vcLiveVideo.setViewerType((short)ViewerType);
                         IsPlayingVideo = true;
@@ -291,7 +291,7 @@ namespace CreateMapActivex
         {
             try
             {
-                if (pEnumDevice.Equals(DeviceType.DEVICE_CAMERA))
+                if (pEnumDevice.Equals(DeviceType.Camera))
                 {
                     // PTZ cameras use one icon whatever their direction. The label is 5 pixels
                     // larger than the image in each dimension.
@@ -420,7 +420,7 @@ namespace CreateMapActivex
                         }
                     }
                 }
-                else if(pEnumDevice.Equals(DeviceType.DEVICE_ACCESS))
+                else if(pEnumDevice.Equals(DeviceType.DoorReader))
                 {
                     // Access device ids also have the form "server-index". The server part picks
                     // the server, and the index part is converted to a short key in its device
@@ -571,7 +571,7 @@ namespace CreateMapActivex
 
                         bool bCamFound = false;
                         CameraInfo pobjCameraInfo =null;
-                        if (pDeviceInfo.GetDeviceType().Equals(DeviceType.DEVICE_CAMERA))
+                        if (pDeviceInfo.GetDeviceType().Equals(DeviceType.Camera))
                         {
                             pobjCameraInfo = (CameraInfo)pDeviceInfo;
                         }
@@ -595,11 +595,11 @@ namespace CreateMapActivex
                                             bCamFound = true;
 
                                             Label lblCamera = null;
-                                            if (pDeviceInfo.GetDeviceType().Equals(DeviceType.DEVICE_CAMERA))
+                                            if (pDeviceInfo.GetDeviceType().Equals(DeviceType.Camera))
                                             {
                                                 // Only cameras get their direction and PTZ icon.
                                                 // Other matched devices are drawn with direction -1.
-                                                lblCamera = createLabel(DeviceType.DEVICE_CAMERA, pobjCameraInfo.getCameraId(), pobjCameraInfo.getDirection(), (pobjCameraInfo).getPTZ() ? PTZYES : PTZNO);
+                                                lblCamera = createLabel(DeviceType.Camera, pobjCameraInfo.getCameraId(), pobjCameraInfo.getDirection(), (pobjCameraInfo).getPTZ() ? PTZYES : PTZNO);
                                                 lblCamera.Tag = pobjCameraInfo;
                                             }
                                             else
@@ -718,11 +718,11 @@ namespace CreateMapActivex
                     if (currNode.Tag != null)
                     {
                         DeviceInfo pDeviceInfo = (DeviceInfo)currNode.Tag;
-                        if (pDeviceInfo.GetDeviceType().Equals(DeviceType.DEVICE_CAMERA))
+                        if (pDeviceInfo.GetDeviceType().Equals(DeviceType.Camera))
                         {
                             string lsCamId = pDeviceInfo.getDeviceId();
                             ServerInfo lobjServer = getServerObj(lsCamId);
-                            if (lobjServer != null && lobjServer.getServerType().Equals(ServerType.NVR))
+                            if (lobjServer != null && lobjServer.getServerType().Equals(ServerType.VidZerver))
                             {
                                 lsServer = lobjServer.getServerIP();
                                 lsServerName = lobjServer.getServerName();
@@ -783,7 +783,7 @@ namespace CreateMapActivex
                         this.CurrCodec = PelneMex.CommonLib.VideoCodec.MJPEG;
                         break;
                     case "mpeg4":
-                        this.CurrCodec = PelneMex.CommonLib.VideoCodec.MPEG4;
+                        this.CurrCodec = PelneMex.CommonLib.VideoCodec.MPEG;
                         break;
                     case "acc":
                         this.CurrCodec = PelneMex.CommonLib.VideoCodec.ACC;
@@ -894,25 +894,25 @@ namespace CreateMapActivex
             ctxtmnuDeleteMap = new MenuItem();
             ctxtmnuDeleteMap.Text = "Delete Map";
             ctxtmnuDeleteMap.Click += new EventHandler(this.ctxtmnuDeleteMap_Click);
-            treeViewMapList.editContextMenu(ctxtmnuDeleteMap, ZTreeViewSearch.ztvSearchCtrl.EOperation.Edit);
+            treeViewMapList.editContextMenu(ctxtmnuDeleteMap, ZTreeViewSearch.ztvSearchCtrl.EOperation.Add);
 
             ctxtmnuReplaceMapImage = new MenuItem();
             ctxtmnuReplaceMapImage.Text = "Replace Map Image";
             ctxtmnuReplaceMapImage.Click += new EventHandler(this.ctxtmnuReplaceImage_Click);
-            treeViewMapList.editContextMenu(ctxtmnuReplaceMapImage, ZTreeViewSearch.ztvSearchCtrl.EOperation.Edit);
+            treeViewMapList.editContextMenu(ctxtmnuReplaceMapImage, ZTreeViewSearch.ztvSearchCtrl.EOperation.Add);
 
             ctxtmnuDeleteAllDevices = new MenuItem();
             ctxtmnuDeleteAllDevices.Text = "Delete All Devices";
             ctxtmnuDeleteAllDevices.Click += new EventHandler(this.ctxtmnuDeleteAllDevices_Click);
-            treeViewMapList.editContextMenu(ctxtmnuDeleteAllDevices, ZTreeViewSearch.ztvSearchCtrl.EOperation.Edit);
+            treeViewMapList.editContextMenu(ctxtmnuDeleteAllDevices, ZTreeViewSearch.ztvSearchCtrl.EOperation.Add);
 
             // In reader mode the edit menu items are set to operation None, after being added as
             // Edit.
             if (IsMapReader)
             {
-                treeViewMapList.editContextMenu(ctxtmnuDeleteMap, ZTreeViewSearch.ztvSearchCtrl.EOperation.None);
-                treeViewMapList.editContextMenu(ctxtmnuReplaceMapImage, ZTreeViewSearch.ztvSearchCtrl.EOperation.None);
-                treeViewMapList.editContextMenu(ctxtmnuDeleteAllDevices, ZTreeViewSearch.ztvSearchCtrl.EOperation.None);
+                treeViewMapList.editContextMenu(ctxtmnuDeleteMap, ZTreeViewSearch.ztvSearchCtrl.EOperation.Disable);
+                treeViewMapList.editContextMenu(ctxtmnuReplaceMapImage, ZTreeViewSearch.ztvSearchCtrl.EOperation.Disable);
+                treeViewMapList.editContextMenu(ctxtmnuDeleteAllDevices, ZTreeViewSearch.ztvSearchCtrl.EOperation.Disable);
             }
         }
 
@@ -1034,7 +1034,7 @@ namespace CreateMapActivex
             bMegaPixelCamera = true;
             iFishEyeCam = 0;
 
-            vcLiveVideo.init(0, CommonLib.ProtocolPrefix, strUserName, strPassword, strCurrZerverIP, siCamIndex.ToString(), CURRCAMERANAME, currCameraBrand, "", "", siFrameRate, "", bPTZ, bUseIpp, bMegaPixelCamera, iFishEyeCam, null, CurrCodec, CommonLib.PlayerMode.DEFAULT);
+            vcLiveVideo.init(0, CommonLib.ProtocolPrefix, strUserName, strPassword, strCurrZerverIP, siCamIndex.ToString(), CURRCAMERANAME, currCameraBrand, "", "", siFrameRate, "", bPTZ, bUseIpp, bMegaPixelCamera, iFishEyeCam, null, CurrCodec, CommonLib.PlayerMode.Live);
         }
     }
 }

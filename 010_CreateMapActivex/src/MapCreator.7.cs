@@ -11,12 +11,10 @@ namespace CreateMapActivex
     using System.Text;
     using System.Windows.Forms;
     using System.Xml;
-    using com.mivibex.MiviBexAccessManager;
+    using MiviBexAccessCtrlManager = com.mivibex.BeltaLin.MiviBexAccessCtrlManager;
     using Mivibex.Lib;
-    using Mivibex.Lib.SDK.DataTypes;
     using LorlaTra;
     using LorlaTra.CamData;
-    using LorlaTra.Ctrl.NetCtrl;
     using LorlaTra.Map;
 
     public partial class MapCreator : UserControl
@@ -346,7 +344,7 @@ namespace CreateMapActivex
             {
                 int siCam = -1;
                 ServerInfo serverObj = this.getServerObj(psCamId);
-                if ((serverObj != null) && serverObj.getServerType().Equals(ServerType.NVR))
+                if ((serverObj != null) && serverObj.getServerType().Equals(ServerType.VidZerver))
                 {
                     this.strCurrZerverIP = serverObj.getServerIP();
                     this.strCurrServerName = serverObj.getServerName();
@@ -370,7 +368,7 @@ namespace CreateMapActivex
                     this.strPassword = serverObj.getPassword();
                     this.vcLiveVideo.init(0, PelneMex.CommonLib.ProtocolPrefix, this.strUserName, this.strPassword,
                         this.strCurrZerverIP, siCam.ToString(), this.CURRCAMERANAME, this.currCameraBrand, "",
-                        "", this.siFrameRate, "", bPTZ, bUseIpp, bMegaPixelCamera, iFishEyeCam, null, CurrCodec, PelneMex.CommonLib.PlayerMode.Small);
+                        "", this.siFrameRate, "", bPTZ, bUseIpp, bMegaPixelCamera, iFishEyeCam, null, CurrCodec, PelneMex.CommonLib.PlayerMode.Live);
                     this.vcLiveVideo.setViewerType((short)this.ViewerType);
                     if (bShow.Equals(true))
                     {
@@ -403,7 +401,7 @@ namespace CreateMapActivex
                             if (this.slLabelList.ContainsKey(sDeviceId))
                             {
                                 Label label = (Label)this.slLabelList[sDeviceId];
-                                this.setDeviceImage(DeviceType.CAMERA, direction, isPTZCamera, label, pbAlert, sDeviceId);
+                                this.setDeviceImage(DeviceType.Camera, direction, isPTZCamera, label, pbAlert, sDeviceId);
                                 return true;
                             }
                         }
@@ -471,7 +469,7 @@ namespace CreateMapActivex
                     doorReaderIndex = Convert.ToInt16(deviceInfo[1]);
                 }
                 MiviBexAccessCtrlManager.Enum_AccessActions devAction =
-                    MiviBexAccessCtrlManager.Enum_AccessActions.START_LIVE_EVENTS;
+                    MiviBexAccessCtrlManager.Enum_AccessActions.CONNECTION_RESET;
                 
                 if (htDevices != null)
                 {
@@ -517,11 +515,11 @@ namespace CreateMapActivex
                 case MiviBexAccessCtrlManager.Enum_AccessActions.OPEN_ALL_DOORS_STEADY:
                     devAction = MiviBexAccessCtrlManager.Enum_AccessActions.OPEN_DOOR_STEADY;
                     break;
-                case MiviBexAccessCtrlManager.Enum_AccessActions.CLOSE_ALL_DOORS:
-                    devAction = MiviBexAccessCtrlManager.Enum_AccessActions.CLOSE_DOOR;
+                case MiviBexAccessCtrlManager.Enum_AccessActions.CLOSE_ALL_DOORS_STEADY:
+                    devAction = MiviBexAccessCtrlManager.Enum_AccessActions.CLOSE_DOOR_STEADY;
                     break;
-                case MiviBexAccessCtrlManager.Enum_AccessActions.RESET_ALL_DOORS:
-                    devAction = MiviBexAccessCtrlManager.Enum_AccessActions.RESET_DOOR;
+                case MiviBexAccessCtrlManager.Enum_AccessActions.RESET_ALL_DOORS_STEADY:
+                    devAction = MiviBexAccessCtrlManager.Enum_AccessActions.RESET_DOOR_STEADY;
                     break;
                 default:
                     isAccessActionForAllDevices = false;
@@ -537,8 +535,8 @@ namespace CreateMapActivex
             if (info.doorReaderIndex >= 0)
             {
                 DoorReaderMode currMode = (DoorReaderMode)info.doorReaderMode;
-                if ((currMode == DoorReaderMode.UNLOCK
-                    || currMode == DoorReaderMode.UNLOCK_STEADY) // already open, so don't need processing
+                if ((currMode == DoorReaderMode.Open
+                    || currMode == DoorReaderMode.Extern_Open) // already open, so don't need processing
                     && (access_cmd == Enum_Access_Control_Cmds.OPEN_DOOR
                         || access_cmd == Enum_Access_Control_Cmds.OPEN_DOOR_STEADY
                         || access_cmd == Enum_Access_Control_Cmds.OPEN_ALL_DOORS
@@ -547,14 +545,14 @@ namespace CreateMapActivex
                     isRedundant = true;
                     outMsg = "Door is already open";
                 }
-                else if ((currMode == DoorReaderMode.NORMAL || currMode == DoorReaderMode.LOCKDOWN) &&
+                else if ((currMode == DoorReaderMode.Card || currMode == DoorReaderMode.Extern_Close) &&
                     (access_cmd == Enum_Access_Control_Cmds.CLOSE_DOOR ||
                      access_cmd == Enum_Access_Control_Cmds.CLOSE_ALL_DOORS))
                 {
                     isRedundant = true;
                     outMsg = "Door is already locked down";
                 }
-                else if (currMode == DoorReaderMode.RESET
+                else if (currMode == DoorReaderMode.Close
                          && (access_cmd == Enum_Access_Control_Cmds.RESET_DOOR ||
                              access_cmd == Enum_Access_Control_Cmds.RESET_ALL_DOORS))
                 {
@@ -635,27 +633,27 @@ namespace CreateMapActivex
             switch (action)
             {
                 case MiviBexAccessCtrlManager.Enum_AccessActions.OPEN_DOOR:
-                    reader.doorReaderMode = (short)DoorReaderMode.UNLOCK;
+                    reader.doorReaderMode = (short)DoorReaderMode.Open;
                     break;
                 case MiviBexAccessCtrlManager.Enum_AccessActions.OPEN_DOOR_STEADY:
-                    reader.doorReaderMode = (short)DoorReaderMode.UNLOCK_STEADY;
+                    reader.doorReaderMode = (short)DoorReaderMode.Extern_Open;
                     break;
-                case MiviBexAccessCtrlManager.Enum_AccessActions.CLOSE_DOOR:
-                    reader.doorReaderMode = (short)DoorReaderMode.LOCKDOWN;
+                case MiviBexAccessCtrlManager.Enum_AccessActions.CLOSE_DOOR_STEADY:
+                    reader.doorReaderMode = (short)DoorReaderMode.Extern_Close;
                     break;
-                case MiviBexAccessCtrlManager.Enum_AccessActions.RESET_DOOR:
-                    reader.doorReaderMode = (short)DoorReaderMode.RESET;
+                case MiviBexAccessCtrlManager.Enum_AccessActions.RESET_DOOR_STEADY:
+                    reader.doorReaderMode = (short)DoorReaderMode.Close;
                     break;
-                case MiviBexAccessCtrlManager.Enum_AccessActions.ALERT_NORTH:
-                case MiviBexAccessCtrlManager.Enum_AccessActions.ALERT_NORTHEAST:
-                    reader.doorReaderMode = (short)DoorReaderMode.ALERT_UNLOCK;
+                case MiviBexAccessCtrlManager.Enum_AccessActions.ACCESS_GRANTED:
+                case MiviBexAccessCtrlManager.Enum_AccessActions.ACCESS_GRANTED_WITH_THREAT:
+                    reader.doorReaderMode = (short)DoorReaderMode.Access_Granted;
                     break;
-                case MiviBexAccessCtrlManager.Enum_AccessActions.ALERT_EAST:
-                case MiviBexAccessCtrlManager.Enum_AccessActions.ALERT_SOUTHEAST:
-                    reader.doorReaderMode = (short)DoorReaderMode.ALERT_LOCKDOWN;
+                case MiviBexAccessCtrlManager.Enum_AccessActions.ACCESS_DENIED:
+                case MiviBexAccessCtrlManager.Enum_AccessActions.ACCESS_DENIED_UNKNOWN_BADGE:
+                    reader.doorReaderMode = (short)DoorReaderMode.Access_Denied;
                     break;
-                case MiviBexAccessCtrlManager.Enum_AccessActions.START_LIVE_EVENTS:
-                    reader.doorReaderMode = (short)DoorReaderMode.RESET;
+                case MiviBexAccessCtrlManager.Enum_AccessActions.CONNECTION_RESET:
+                    reader.doorReaderMode = (short)DoorReaderMode.Close;
                     break;
             }
         }
@@ -682,25 +680,25 @@ namespace CreateMapActivex
             {
                 switch ((DoorReaderMode)reader.doorReaderMode)
                 {
-                    case DoorReaderMode.UNLOCK:
-                    case DoorReaderMode.UNLOCK_STEADY:
+                    case DoorReaderMode.Open:
+                    case DoorReaderMode.Extern_Open:
                         pLabel.Image = this.img_DOORUNLOCKED;
                         pLabel.Size = this.img_DOORUNLOCKED.Size;
                         break;
-                    case DoorReaderMode.LOCKDOWN:
-                    case DoorReaderMode.NORMAL:
+                    case DoorReaderMode.Extern_Close:
+                    case DoorReaderMode.Card:
                         pLabel.Image = this.img_DOORLOCKED;
                         pLabel.Size = this.img_DOORLOCKED.Size;
                         break;
-                    case DoorReaderMode.RESET:
+                    case DoorReaderMode.Close:
                         pLabel.Image = this.img_DOORRESET;
                         pLabel.Size = this.img_DOORRESET.Size;
                         break;
-                    case DoorReaderMode.ALERT_UNLOCK:
+                    case DoorReaderMode.Access_Granted:
                         pLabel.Image = this.img_DOORUNLOCKEDALERT;
                         pLabel.Size = this.img_DOORUNLOCKEDALERT.Size;
                         break;
-                    case DoorReaderMode.ALERT_LOCKDOWN:
+                    case DoorReaderMode.Access_Denied:
                         pLabel.Image = this.img_DOORLOCKEDALERT;
                         pLabel.Size = this.img_DOORLOCKEDALERT.Size;
                         break;

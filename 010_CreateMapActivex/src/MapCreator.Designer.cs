@@ -316,7 +316,7 @@ namespace CreateMapActivex
 			this.btnLoadCamera.BorderGradientBottomColor = System.Drawing.Color.FromArgb(((System.Byte)(229)), ((System.Byte)(219)), ((System.Byte)(196)));
 			this.btnLoadCamera.BorderGradientTopColor = System.Drawing.Color.Gray;
 			this.btnLoadCamera.ButtonHoverColor = System.Drawing.Color.Lime;
-			this.btnLoadCamera.drawMode = ZButton.ZButton.BUTTON_STYLE.FLAT;
+			this.btnLoadCamera.drawMode = ZButton.ZButton.BUTTON_STYLE.Normal;
 			this.btnLoadCamera.Font = new System.Drawing.Font("Arial", 9F);
 			this.btnLoadCamera.ForeColor = System.Drawing.Color.White;
 			this.btnLoadCamera.Location = new System.Drawing.Point(48, 0);
@@ -368,7 +368,7 @@ namespace CreateMapActivex
 			this.btnNewMap.BorderGradientBottomColor = System.Drawing.Color.FromArgb(((System.Byte)(229)), ((System.Byte)(219)), ((System.Byte)(196)));
 			this.btnNewMap.BorderGradientTopColor = System.Drawing.Color.Silver;
 			this.btnNewMap.ButtonHoverColor = System.Drawing.Color.Lime;
-			this.btnNewMap.drawMode = ZButton.ZButton.BUTTON_STYLE.FLAT;
+			this.btnNewMap.drawMode = ZButton.ZButton.BUTTON_STYLE.Normal;
 			this.btnNewMap.Font = new System.Drawing.Font("Arial", 9F);
 			this.btnNewMap.ForeColor = System.Drawing.Color.White;
 			this.btnNewMap.Location = new System.Drawing.Point(ALERT_EAST, 1);
@@ -392,7 +392,7 @@ namespace CreateMapActivex
 			this.btnEditMap.BorderGradientBottomColor = System.Drawing.Color.FromArgb(((System.Byte)(229)), ((System.Byte)(219)), ((System.Byte)(196)));
 			this.btnEditMap.BorderGradientTopColor = System.Drawing.Color.Silver;
 			this.btnEditMap.ButtonHoverColor = System.Drawing.Color.Lime;
-			this.btnEditMap.drawMode = ZButton.ZButton.BUTTON_STYLE.FLAT;
+			this.btnEditMap.drawMode = ZButton.ZButton.BUTTON_STYLE.Normal;
 			this.btnEditMap.Font = new System.Drawing.Font("Arial", 9F);
 			this.btnEditMap.ForeColor = System.Drawing.Color.White;
 			this.btnEditMap.Location = new System.Drawing.Point(75, 1);
@@ -416,7 +416,7 @@ namespace CreateMapActivex
 			this.btnSaveMap.BorderGradientBottomColor = System.Drawing.Color.FromArgb(((System.Byte)(229)), ((System.Byte)(219)), ((System.Byte)(196)));
 			this.btnSaveMap.BorderGradientTopColor = System.Drawing.Color.Silver;
 			this.btnSaveMap.ButtonHoverColor = System.Drawing.Color.Lime;
-			this.btnSaveMap.drawMode = ZButton.ZButton.BUTTON_STYLE.FLAT;
+			this.btnSaveMap.drawMode = ZButton.ZButton.BUTTON_STYLE.Normal;
 			this.btnSaveMap.Font = new System.Drawing.Font("Arial", 9F);
 			this.btnSaveMap.ForeColor = System.Drawing.Color.White;
 			this.btnSaveMap.ImageAlign = System.Drawing.ContentAlignment.MiddleRight;
@@ -458,7 +458,7 @@ namespace CreateMapActivex
 			this.btnClearMap.BorderGradientBottomColor = System.Drawing.Color.FromArgb(((System.Byte)(229)), ((System.Byte)(219)), ((System.Byte)(196)));
 			this.btnClearMap.BorderGradientTopColor = System.Drawing.Color.Gray;
 			this.btnClearMap.ButtonHoverColor = System.Drawing.Color.Lime;
-			this.btnClearMap.drawMode = ZButton.ZButton.BUTTON_STYLE.FLAT;
+			this.btnClearMap.drawMode = ZButton.ZButton.BUTTON_STYLE.Normal;
 			this.btnClearMap.Font = new System.Drawing.Font("Arial", 9F);
 			this.btnClearMap.ForeColor = System.Drawing.Color.White;
 			this.btnClearMap.Location = new System.Drawing.Point(107, 1);
@@ -482,7 +482,7 @@ namespace CreateMapActivex
 			this.btnLoadMap.BorderGradientBottomColor = System.Drawing.Color.FromArgb(((System.Byte)(229)), ((System.Byte)(219)), ((System.Byte)(196)));
 			this.btnLoadMap.BorderGradientTopColor = System.Drawing.Color.Gray;
 			this.btnLoadMap.ButtonHoverColor = System.Drawing.Color.Lime;
-			this.btnLoadMap.drawMode = ZButton.ZButton.BUTTON_STYLE.FLAT;
+			this.btnLoadMap.drawMode = ZButton.ZButton.BUTTON_STYLE.Normal;
 			this.btnLoadMap.Enabled = false;
 			this.btnLoadMap.Font = new System.Drawing.Font("Arial", 9F);
 			this.btnLoadMap.ForeColor = System.Drawing.Color.White;
@@ -507,7 +507,7 @@ namespace CreateMapActivex
 			this.btnLarge.BorderGradientBottomColor = System.Drawing.Color.FromArgb(((System.Byte)(229)), ((System.Byte)(219)), ((System.Byte)(196)));
 			this.btnLarge.BorderGradientTopColor = System.Drawing.Color.Gray;
 			this.btnLarge.ButtonHoverColor = System.Drawing.Color.Lime;
-			this.btnLarge.drawMode = ZButton.ZButton.BUTTON_STYLE.FLAT;
+			this.btnLarge.drawMode = ZButton.ZButton.BUTTON_STYLE.Normal;
 			this.btnLarge.Enabled = false;
 			this.btnLarge.Font = new System.Drawing.Font("Arial", 9F);
 			this.btnLarge.ForeColor = System.Drawing.Color.White;
@@ -532,7 +532,7 @@ namespace CreateMapActivex
 			this.btnStop.BorderGradientBottomColor = System.Drawing.Color.FromArgb(((System.Byte)(229)), ((System.Byte)(219)), ((System.Byte)(196)));
 			this.btnStop.BorderGradientTopColor = System.Drawing.Color.FromArgb(((System.Byte)(64)), ((System.Byte)(64)), ((System.Byte)(64)));
 			this.btnStop.ButtonHoverColor = System.Drawing.Color.Lime;
-			this.btnStop.drawMode = ZButton.ZButton.BUTTON_STYLE.FLAT;
+			this.btnStop.drawMode = ZButton.ZButton.BUTTON_STYLE.Normal;
 			this.btnStop.Font = new System.Drawing.Font("Arial", 9F);
 			this.btnStop.ForeColor = System.Drawing.Color.White;
 			this.btnStop.Location = new System.Drawing.Point(72, 0);
@@ -556,7 +556,7 @@ namespace CreateMapActivex
 			this.btnPlay.BorderGradientBottomColor = System.Drawing.Color.FromArgb(((System.Byte)(64)), ((System.Byte)(64)), ((System.Byte)(64)));
 			this.btnPlay.BorderGradientTopColor = System.Drawing.Color.Silver;
 			this.btnPlay.ButtonHoverColor = System.Drawing.Color.Lime;
-			this.btnPlay.drawMode = ZButton.ZButton.BUTTON_STYLE.FLAT;
+			this.btnPlay.drawMode = ZButton.ZButton.BUTTON_STYLE.Normal;
 			this.btnPlay.Font = new System.Drawing.Font("Arial", 9F);
 			this.btnPlay.ForeColor = System.Drawing.Color.White;
 			this.btnPlay.Location = new System.Drawing.Point(24, 0);
@@ -823,7 +823,7 @@ namespace CreateMapActivex
 			// 
 			this.vcLiveVideo.AllowDrop = true;
 			this.vcLiveVideo.BackColor = System.Drawing.Color.DarkGray;
-			this.vcLiveVideo.CamViewLayout = ViewControl.ViewLayout.V1X1;
+			this.vcLiveVideo.CamViewLayout = ViewControl.ViewLayout.SingleCam;
 			this.vcLiveVideo.CLEARANCE = ((System.Int16)(3));
 			this.vcLiveVideo.CurrSlotNo = -1;
 			this.vcLiveVideo.ForeColor = System.Drawing.Color.White;

@@ -6,21 +6,11 @@ using System.IO;
 using System.Windows.Forms;
 using System.Collections.Generic;
 using PelneMex;
-using MiviBexAccessManager.Lib;
 using DrareRa;
 using Mivibex.Lib;
-using VE.CommonLib;
 using LorlaTra;
 using ZTreeViewSearch;
 using ZTreeViewControl;
-using AlertTools;
-using AlertTools.Messages;
-using MiviBexAccessManager.Lib.AccessControlModule;
-using AlertTools.Clients.AlertEngine;
-using AlertTools.Clients.AlertEngineX.AlertIndication;
-using AlertTools.Utilities;
-using Zentinel.Lib.AccessControlHelper;
-using LorlaTra.License;
 
 namespace CreateMapActivex
 {
@@ -223,7 +213,7 @@ namespace CreateMapActivex
         //and highlight the map linked to these nodes. Used only in Javascript registration mode.
         private bool bEnableHotTrackOnCameraTree = false;
 
-        private SupportClass objSupport = new SupportClass();
+        private LorlaTra.SupportClass objSupport = new LorlaTra.SupportClass();
 
         //Used to Indicate whether custom images are used or not
         private bool bCustomImage = false;
@@ -233,40 +223,40 @@ namespace CreateMapActivex
         /// Blue as in Blue boxes, Brown - as in Brown boxes
         /// </summary>
 
-        internal string strCurrDeviceImgLib = "\\images\\" + mImageLib;
+        internal string strCurrDeviceImgLib = "/images/" + mImageLib;
 
         //Default Camera Images
-        internal string strDefNO_CAMPath = "\\No-Camera.gif";
+        internal string strDefNO_CAMPath = "/No-Camera.gif";
         /// <summary>
-        /// Every default image path starts with a backslash so it can be appended directly to a
+        /// Every default image path starts with a "/" (a separator GDI+ reads here and on Windows) so it can be appended directly to a
         /// folder path that has no trailing separator.
         /// </summary>
-        internal string strDefN_CAMPath = "\\N-baseCamera.gif";
-        internal string strDefNE_CAMPath = "\\NE-baseCamera.gif";
-        internal string strDefE_CAMPath = "\\E-baseCamera.gif";
-        internal string strDefSE_CAMPath = "\\SE-baseCamera.gif";
-        internal string strDefS_CAMPath = "\\S-baseCamera.gif";
-        internal string strDefSW_CAMPath = "\\SW-baseCamera.gif";
-        internal string strDefW_CAMPath = "\\W-baseCamera.gif";
-        internal string strDefNW_CAMPath = "\\NW-baseCamera.gif";
-        internal string strDefN_ALERTCAMPath = "\\N-alertCamera.gif";
-        internal string strDefNE_ALERTCAMPath = "\\NE-alertCamera.gif";
-        internal string strDefE_ALERTCAMPath = "\\E-alertCamera.gif";
-        internal string strDefSE_ALERTCAMPath = "\\SE-alertCamera.gif";
-        internal string strDefS_ALERTCAMPath = "\\S-alertCamera.gif";
-        internal string strDefSW_ALERTCAMPath = "\\SW-alertCamera.gif";
-        internal string strDefW_ALERTCAMPath = "\\W-alertCamera.gif";
-        internal string strDefNW_ALERTCAMPath = "\\NW-alertCamera.gif";
-        internal string strDefPTZCAMPath = "\\baseDome.gif";
-        internal string strDefALERTPTZCAMPath = "\\alertDome.gif";
+        internal string strDefN_CAMPath = "/N-baseCamera.gif";
+        internal string strDefNE_CAMPath = "/NE-baseCamera.gif";
+        internal string strDefE_CAMPath = "/E-baseCamera.gif";
+        internal string strDefSE_CAMPath = "/SE-baseCamera.gif";
+        internal string strDefS_CAMPath = "/S-baseCamera.gif";
+        internal string strDefSW_CAMPath = "/SW-baseCamera.gif";
+        internal string strDefW_CAMPath = "/W-baseCamera.gif";
+        internal string strDefNW_CAMPath = "/NW-baseCamera.gif";
+        internal string strDefN_ALERTCAMPath = "/N-alertCamera.gif";
+        internal string strDefNE_ALERTCAMPath = "/NE-alertCamera.gif";
+        internal string strDefE_ALERTCAMPath = "/E-alertCamera.gif";
+        internal string strDefSE_ALERTCAMPath = "/SE-alertCamera.gif";
+        internal string strDefS_ALERTCAMPath = "/S-alertCamera.gif";
+        internal string strDefSW_ALERTCAMPath = "/SW-alertCamera.gif";
+        internal string strDefW_ALERTCAMPath = "/W-alertCamera.gif";
+        internal string strDefNW_ALERTCAMPath = "/NW-alertCamera.gif";
+        internal string strDefPTZCAMPath = "/baseDome.gif";
+        internal string strDefALERTPTZCAMPath = "/alertDome.gif";
 
         //Default Image for Doors in Camera Map
-        internal string strDefDOORLOCKEDPath = "\\door_locked.gif";
-        internal string strDefDOORUNLOCKEDPath = "\\door_unlocked.gif";
-        internal string strDefDOORRESETPath = "\\door_reset.gif";
-        internal string strDefDOORLOCKEDALERTPath = "\\door_locked_alert.gif";
-        internal string strDefDOORUNLOCKEDALERTPath = "\\door_unlocked_alert.gif";
-        internal string strDefDOORDISABLEDPATH = "\\door_disabled.gif";
+        internal string strDefDOORLOCKEDPath = "/door_locked.gif";
+        internal string strDefDOORUNLOCKEDPath = "/door_unlocked.gif";
+        internal string strDefDOORRESETPath = "/door_reset.gif";
+        internal string strDefDOORLOCKEDALERTPath = "/door_locked_alert.gif";
+        internal string strDefDOORUNLOCKEDALERTPath = "/door_unlocked_alert.gif";
+        internal string strDefDOORDISABLEDPATH = "/door_disabled.gif";
 
         //Cursor Path
         private string strCursorIconPath = "\\images";
@@ -565,7 +555,7 @@ namespace CreateMapActivex
                 // CURSOR_FILE. Running this a second time would prefix it again.
                 this.treeCamera.CURSOR_FILE 		= Application.StartupPath + @"\" + this.treeCamera.CURSOR_FILE;
                 // The live view shows one camera at a time.
-                this.vcLiveVideo.CamViewLayout 		= ViewControl.ViewLayout.Single;
+                this.vcLiveVideo.CamViewLayout 		= ViewControl.ViewLayout.SingleCam;
 
                 // The screen point at the far corner of picMap replaces the default 1010 x 670
                 // screen size. If anything earlier in the try block throws, those defaults stay in

@@ -118,7 +118,7 @@ namespace CreateMapActivex
                 ServerInfo serverInfo = (ServerInfo)de.Value;
 
                 //only camera source servers are listed
-                if (serverInfo.getServerType().Equals(ServerType.CAMSOURCE))
+                if (serverInfo.getServerType().Equals(ServerType.VidZerver))
                 {
                     ZTreeNode tnServer = new ZTreeNode(serverInfo.getServerName());
                     tnServer.Tag = serverInfo;

@@ -155,15 +155,15 @@ namespace CreateMapActivex
 			// Default copies the parent panel's background image.
 			switch( parentFrm.enumTheme)
 			{
-				case ZButton.ZButton.ThemeColor.Black:
+				case ZButton.ZButton.ThemeColor.Charcoal:
 					this.openCamCtrl_Spot.BackgroundImage			= null;
 					this.openCamCtrl_Spot.THEME						= (short)parentFrm.enumTheme;
 					break;
-				case ZButton.ZButton.ThemeColor.White:
+				case ZButton.ZButton.ThemeColor.BrushedMetal:
 					this.openCamCtrl_Spot.BackgroundImage			= null;
 					this.openCamCtrl_Spot.THEME						= (short)parentFrm.enumTheme;
 					break;
-				case ZButton.ZButton.ThemeColor.Default:
+				case ZButton.ZButton.ThemeColor.None:
 					this.openCamCtrl_Spot.BackgroundImage			= parentFrm.panel1.BackgroundImage;
 
 					this.openCamCtrl_Spot.THEME						= (short)parentFrm.enumTheme;
@@ -204,12 +204,12 @@ namespace CreateMapActivex
 					,psServerName													//string psServerName
 					,""																		//string psNVRIPAddress
 					,(int)this.parentFrm.VideoFrameRate
-					,pbPTZ ? PelneMex.CommonLib.EPtzType.SD : PelneMex.CommonLib.EPtzType.NONE	//int piPTZType
+					,pbPTZ ? PelneMex.CommonLib.EPtzType.Optical : PelneMex.CommonLib.EPtzType.None	//int piPTZType
 					,pbUseIpp												//bool pbUseIpp 
 					,pbMegaPixelCamera												//bool pbMegaPixCam 
 					,piFishEyeCam												//int piFishEyeCam 
 					,this.parentFrm.CurrCodec	//CommonLib.ECodecType peCodecType
-					,PelneMex.CommonLib.PlayerMode.L
+					,PelneMex.CommonLib.PlayerMode.Live
 					);
 				// The viewer type is forced to MIVIBEX after every init, so any value set earlier
 				// through CurrVideoViewer is overridden when a camera is shown.
@@ -261,7 +261,7 @@ namespace CreateMapActivex
 		{
 			try
 			{
-				if( CurrBtn.Equals(PelneMex.CommonLib.BtnType.VIDEO_POPUP ) )
+				if( CurrBtn.Equals(PelneMex.CommonLib.BtnType.FullScreen ) )
 				{
 					// The full-screen request is built from the control's own properties, so it
 					// reflects whatever the last init call set. CAM_INDEX is parsed back to an
@@ -276,7 +276,7 @@ namespace CreateMapActivex
 						, this.openCamCtrl_Spot.USER_NAME
 						, this.openCamCtrl_Spot.USER_PASSWD
 						, true
-						, this.openCamCtrl_Spot.CAM_PTZ_TYPE == PelneMex.CommonLib.EPtzType.SD ? true : false
+						, this.openCamCtrl_Spot.CAM_PTZ_TYPE == PelneMex.CommonLib.EPtzType.Optical ? true : false
 						, this.openCamCtrl_Spot.USE_IPP
 						, this.openCamCtrl_Spot.MEGAPIXEL_CAMERA
 						, this.openCamCtrl_Spot.FISHEYECAM

@@ -14,6 +14,15 @@ namespace LorlaTra.CamData {
 	}
 
 	/// <summary>
+	/// A camera's direction on a map: Up (north) for a fixed camera as placed, PTZ for a dome
+	/// (the map control's direction constants NORTH = 0 ... PTZ = 8).
+	/// </summary>
+	public enum AngleOfView {
+		Up = 0,
+		PTZ = 8
+	}
+
+	/// <summary>
 	/// Serializable, so the numeric value of each member may be stored; reordering or inserting
 	/// members changes what stored values mean.
 	/// </summary>
