@@ -10,13 +10,7 @@ namespace PelneMex.VideoControls
     using System.Runtime.InteropServices;
     using System.Threading;
     using System.Windows.Forms;
-    using Mivibex.VxCGIControllerLib;
-    using Mivibex.VECommonLib;
-    using Mivibex.VEMpeg4DecoderLib;
     using Mivibex.VxPlayListLib;
-    using Mivibex.MivibexCommonlib;
-    using Mivibex.VEPTZControllerLib;
-    using Mivibex.MivibexRecorderControl;
 
 
     #endregion NameSpaces
@@ -39,7 +33,7 @@ namespace PelneMex.VideoControls
             iEndX = miDragStartX > miDragEndX ? miDragStartX : miDragEndX;
             iEndY = miDragStartY > miDragEndY ? miDragStartY : miDragEndY;
 
-            if (CommonLib.EPtzType.KDPTZCamera == PTZType)
+            if (CommonLib.EPtzType.Digital == PTZType)
             {
                 // Coordinates are clamped to the panel. Negatives become 1, not 0.
                 if (iStartX < 0) iStartX = 1;
@@ -92,7 +86,7 @@ namespace PelneMex.VideoControls
 
                 setDZoomCenterAt((int)dMidRectCenterPtX, (int)dMidRectCenterPtY);
             }
-            else if (CommonLib.EPtzType.JaguarPTZCamera == PTZType)
+            else if (CommonLib.EPtzType.Optical == PTZType)
             {
                 if (mbPlayerMode.Equals(CommonLib.PlayerMode.Live))
                 {
@@ -118,7 +112,7 @@ namespace PelneMex.VideoControls
         {
             if (System.Windows.Forms.MouseButtons.Left == e.Button)
             {
-                if (CommonLib.EPtzType.KDPTZCamera == PTZType)
+                if (CommonLib.EPtzType.Digital == PTZType)
                 {
                     if (sender.Equals(mPicThumbNail))
                     {
@@ -134,7 +128,7 @@ namespace PelneMex.VideoControls
 
                     setDZoomCenterAt((int)dMidRectCenterPtX, (int)dMidRectCenterPtY);
                 }
-                else if (CommonLib.EPtzType.JaguarPTZCamera == PTZType)
+                else if (CommonLib.EPtzType.Optical == PTZType)
                 {
                     if (mbPlayerMode.Equals(CommonLib.PlayerMode.Live))
                     {
@@ -154,9 +148,9 @@ namespace PelneMex.VideoControls
                 miDragStartX = e.X;
                 miDragStartY = e.Y;
             }
-            if (MouseDownRaised != null)
+            if (MPEGVideo_MouseDown != null)
             {
-                MouseDownRaised.Invoke(this, e);
+                MPEGVideo_MouseDown.Invoke(this, e);
             }
         }
         private void handleMouseUp(object sender, System.Windows.Forms.MouseEventArgs e)
@@ -182,7 +176,7 @@ namespace PelneMex.VideoControls
                 }
                 else if (System.Windows.Forms.Keys.None == System.Windows.Forms.Control.ModifierKeys)
                 {
-                    if (CommonLib.EPtzType.KDPTZCamera == PTZType &&
+                    if (CommonLib.EPtzType.Digital == PTZType &&
                         System.Windows.Forms.MouseButtons.Right == e.Button
                         )
                     {
@@ -204,7 +198,7 @@ namespace PelneMex.VideoControls
                         }
                     }
                 }
-                if (CommonLib.EPtzType.KDPTZCamera == PTZType)
+                if (CommonLib.EPtzType.Digital == PTZType)
                 {
                     System.Drawing.Rectangle rcSource = new Rectangle(0, 0, 0, 0);
                     System.Drawing.Rectangle rcDest = new Rectangle(0, 0, 0, 0);
@@ -212,7 +206,7 @@ namespace PelneMex.VideoControls
                     // a zoom or pan at once. With zero zoom both rectangles stay empty.
                     if (PAUSE.Equals(true))
                     {
-                        if (CommonLib.EPtzType.KDPTZCamera == PTZType && 0 < mfDZoomValue)
+                        if (CommonLib.EPtzType.Digital == PTZType && 0 < mfDZoomValue)
                         {
 
                             rcSource.X = (int)mfDZoomRectTLX * mBMImageBuffer.Width / this.Width;
@@ -227,7 +221,7 @@ namespace PelneMex.VideoControls
                         }
 
                         mGVideoGraphics.DrawImage(mBMImageBuffer, rcDest, rcSource, GraphicsUnit.Pixel);
-                        if (SHOWLIVEVIDEO.Equals(false) && mPicThumbNail != null && mGThumbnailGraphics != null && CommonLib.EPtzType.KDPTZCamera == PTZType)
+                        if (SHOWLIVEVIDEO.Equals(false) && mPicThumbNail != null && mGThumbnailGraphics != null && CommonLib.EPtzType.Digital == PTZType)
                         {
                             mGThumbnailGraphics.DrawImage(mBMImageBuffer, new Rectangle(0, 0, mPicThumbNail.Width, mPicThumbNail.Height));
                             mGThumbnailGraphics.DrawRectangle(mPThumbnailMarkRectPen, mfThumbnailMarkTLX, mfThumbnailMarkTLY, mfThumbnailMarkBRX - mfThumbnailMarkTLX, mfThumbnailMarkBRY - mfThumbnailMarkTLY);
@@ -375,10 +369,10 @@ namespace PelneMex.VideoControls
                             // playback has to start a new thread to continue.
                             if (mbEndTimeSet.Equals(true) && 
                                 DateTime.Compare(CURR_DISP_TIME, mdtEndTime) > 0 &&
-                                mPlaybackEndTimeReachedEventHandler != null)
+                                PbThread_End != null)
                             {
                                 mbEndTimeReached = true;
-                                mPlaybackEndTimeReachedEventHandler();
+                                PbThread_End();
                                 return;
                             }
 
@@ -476,7 +470,7 @@ namespace PelneMex.VideoControls
                                             // 704-wide frame in a 352-wide panel, a left edge of
                                             // 100 maps to 200. The cast applies before the
                                             // multiply, so fractions of a panel pixel are dropped.
-                                            if (CommonLib.EPtzType.KDPTZCamera == PTZType && 0 < mfDZoomValue)
+                                            if (CommonLib.EPtzType.Digital == PTZType && 0 < mfDZoomValue)
                                             {
                                                 mSrcRect.X = (int)mfDZoomRectTLX * mBMImageBuffer.Width / this.Width;
                                                 mSrcRect.Y = (int)mfDZoomRectTLY * mBMImageBuffer.Height / iDrawAreaHeight;
@@ -561,7 +555,7 @@ namespace PelneMex.VideoControls
 
                                     lock (this)
                                     {
-                                        if (SHOWLIVEVIDEO.Equals(false) && mPicThumbNail != null && mGThumbnailGraphics != null && CommonLib.EPtzType.KDPTZCamera == PTZType)
+                                        if (SHOWLIVEVIDEO.Equals(false) && mPicThumbNail != null && mGThumbnailGraphics != null && CommonLib.EPtzType.Digital == PTZType)
                                         {
                                             mGThumbnailGraphics.DrawImage(mBMImageBuffer, new Rectangle(0, 0, mPicThumbNail.Width, mPicThumbNail.Height));
                                             mGThumbnailGraphics.DrawRectangle(mPThumbnailMarkRectPen,
@@ -572,7 +566,7 @@ namespace PelneMex.VideoControls
                                         }
                                         else if (mPicThumbNail == null || mGThumbnailGraphics == null)
                                         {
-                                            if (CommonLib.EPtzType.KDPTZCamera == PTZType)
+                                            if (CommonLib.EPtzType.Digital == PTZType)
                                             {
                                                 showStatus(mKInvalidThmbNailFrameStr);
                                             }
@@ -635,6 +629,12 @@ namespace PelneMex.VideoControls
                         {
                             OnFinDisplayingSec(this, CURR_DISP_TIME);
                         }
+                        // Single-second mode pauses once the second it released has been shown.
+                        if (ShowNextSecond.Equals(true))
+                        {
+                            PAUSE = true;
+                            ShowNextSecond = false;
+                        }
 
                         // rate only needs to stay non-negative so the outer while keeps running;
                         // speeds 3 and 4 are the only values that change it.
@@ -678,7 +678,7 @@ namespace PelneMex.VideoControls
             try
             {
 
-                if (!((object)mbPlayerMode).Equals(CommonLib.PlayerMode.MultiChannelRecording))
+                if (!((object)mbPlayerMode).Equals(CommonLib.PlayerMode.FromPlaylist))
                 {
                     if (FORWARD == true && mPlayList != null)
                     {
@@ -933,9 +933,9 @@ namespace PelneMex.VideoControls
         private void mLblStatus_MouseDown(object sender, System.Windows.Forms.MouseEventArgs e)
         {
             SELECTED = true;
-            if (MouseDownRaised != null)
+            if (MPEGVideo_MouseDown != null)
             {
-                MouseDownRaised.Invoke(this, e);
+                MPEGVideo_MouseDown.Invoke(this, e);
             }
         }
         private void panelToolBar_MouseLeave(object sender, System.EventArgs e)
@@ -946,9 +946,9 @@ namespace PelneMex.VideoControls
             if (screenPoint.X >= this.Width || screenPoint.X <= 0 ||
                 screenPoint.Y >= this.Height || screenPoint.Y <= 0)
             {
-                if (ToolbarMouseLeaveRaised != null)
+                if (MPEGVideo_MouseLeave != null)
                 {
-                    ToolbarMouseLeaveRaised(sender, e);
+                    MPEGVideo_MouseLeave(sender, e);
                 }
             }
 

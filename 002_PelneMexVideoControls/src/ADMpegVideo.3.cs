@@ -1,6 +1,5 @@
 using System;
 using System.Windows.Forms;
-using VEMPEG4DecoderCtrl;
 
 namespace PelneMex.VideoControls
 {

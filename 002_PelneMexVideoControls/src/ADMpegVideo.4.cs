@@ -81,7 +81,7 @@ namespace PelneMex.VideoControls
 			
 			mbEndTimeSet            = false;
 
-			if( CommonLib.PlayerMode.eLIVE.Equals(mbPlayerMode) )
+			if( CommonLib.PlayerMode.Live.Equals(mbPlayerMode) )
 			{
 				SHOWPBCTRLS = false;
 				panelStatusBar.Visible = false;
@@ -105,7 +105,7 @@ namespace PelneMex.VideoControls
 			}
 					
 			// A playlist is only made for playback modes; live mode needs none.
-			if ( ! CommonLib.PlayerMode.eLIVE.Equals(mbPlayerMode) )
+			if ( ! CommonLib.PlayerMode.Live.Equals(mbPlayerMode) )
 				mPlayList = new Mivibex.VxPlayListLib.VxPlayList();
 			
 			mObjCgiCtrl = new JaldeVan.VZCGIControl( NvrIP );
@@ -122,7 +122,7 @@ namespace PelneMex.VideoControls
 			}
 			//if WasPreviouslyStarted means: there is a playlist of another NVR, subsequently we want to dispose it
 			//							     and create the playlist for this NVR						
-			if ( ! CommonLib.PlayerMode.eLIVE.Equals(Mode))
+			if ( ! CommonLib.PlayerMode.Live.Equals(Mode))
 			{
 				if (mbWasPreviouslyStarted)			
 				{
@@ -500,24 +500,24 @@ namespace PelneMex.VideoControls
 
 		private void btnLiveVideo_MouseDown(object sender, MouseEventArgs e)
 		{	
-			if(ButtonClicked != null)
+			if(Button_MouseDown != null)
 			{
-				ButtonClicked(sender,CommonLib.BtnType.eBtnPlayLive, e);
+				Button_MouseDown(sender,CommonLib.BtnType.Live, e);
 			}
 		}
 
 		private void btnSync_MouseDown(object sender, MouseEventArgs e)
 		{
-			if(ButtonClicked != null)
+			if(Button_MouseDown != null)
 			{
-				ButtonClicked(sender,CommonLib.BtnType.eBtnSync, e);
+				Button_MouseDown(sender,CommonLib.BtnType.Synchronize, e);
 			}
 		}
 		private void btnPrint_MouseDown(object sender, MouseEventArgs e)
 		{
-			if(ButtonClicked != null)
+			if(Button_MouseDown != null)
 			{
-				ButtonClicked(sender,CommonLib.BtnType.eBtnPrint, e);
+				Button_MouseDown(sender,CommonLib.BtnType.Print, e);
 			}
 		}
 		private void fetchLiveVideoThread()
@@ -842,7 +842,7 @@ namespace PelneMex.VideoControls
 				// marking the zoomed area.
 				if (mPicThumbNail != null && mGThumbnailGraphics != null && mBMImageBuffer != null)
 				{
-					if(SHOWLIVEVIDEO.Equals(false) && CommonLib.EPtzType.eSERVER_EPTZ == PTZType)
+					if(SHOWLIVEVIDEO.Equals(false) && CommonLib.EPtzType.Digital == PTZType)
 					{
 						if(PAUSE.Equals(true))
 							refreshCurrentImage();
@@ -917,7 +917,7 @@ namespace PelneMex.VideoControls
 			{
 				if (mPicThumbNail.Visible.Equals(false) && mBMImageBuffer != null)
 				{
-					if(SHOWLIVEVIDEO.Equals(false) && CommonLib.EPtzType.eSERVER_EPTZ == PTZType)
+					if(SHOWLIVEVIDEO.Equals(false) && CommonLib.EPtzType.Digital == PTZType)
 					{
 						if(PAUSE.Equals(true))
 							refreshCurrentImage();
@@ -982,7 +982,7 @@ namespace PelneMex.VideoControls
 			mTDisplayThread		= new Thread( new ThreadStart( displayLiveVideoThread ) );
 			mTDisplayThread.Name= "displayLiveVideoThread";
 						
-			CommonLib.logDebugInfo( VEPLAYERCTRL.VEMpeg4DecoderCtrl.LOG_DEBUG_INFO, MODULE_NAME, "liveStreamLoadedCallback",
+			CommonLib.logDebugInfo( VEMpeg4DecoderCtrl.LOG_DEBUG_INFO, MODULE_NAME, "liveStreamLoadedCallback",
 				"Display thread " + mTDisplayThread.ManagedThreadId.ToString() + " started" );
 			// The stop flag is cleared before the thread starts, so the thread does not see a stop
 			// request left from an earlier session.

@@ -5,13 +5,8 @@ using System.Windows.Forms;
 using System.Drawing;
 using System.Threading;
 using System.Runtime.CompilerServices;
-using PelneMex.FileNameFilter;
 using System.IO;
 using System.Diagnostics;
-using Mivibex.PTZController;
-using VMSTXVACOMM;
-using Mivibex.CommanLibLib;
-using PelneMex.ADClasses;
 
 using JaldeVan;
 using System.Net.Sockets;
@@ -102,7 +97,7 @@ namespace PelneMex.VideoControls
         private int miUniqueIdForLS = -1;
         private bool mbFirstFishEyeCall = true;
         private int miDownsampleWidth = 160;
-        private CommonLib.EPtzType piPTZType = CommonLib.EPtzType.PTZ_DIGITAL;
+        private CommonLib.EPtzType piPTZType = CommonLib.EPtzType.Digital;
         private short piTheme = 1;
         private string CurrFileName = "";
         private Rectangle mSrcRect = new Rectangle(0, 0, 0, 0);
@@ -150,8 +145,8 @@ namespace PelneMex.VideoControls
             this.UpdateStyles();
             Encrypted = false;
             mbMouseWasDragged = false;
-            PTZType = CommonLib.EPtzType.PTZ_DIGITAL;
-            if (CommonLib.EPtzType.PTZ_DIGITAL != PTZType)
+            PTZType = CommonLib.EPtzType.Digital;
+            if (CommonLib.EPtzType.Digital != PTZType)
             {
                 showThumbnail(false);
             }
@@ -478,12 +473,12 @@ namespace PelneMex.VideoControls
                 {
                     switchToBackupDecoder();
                     mVideoStoppedDuringNVRReconnection = false;
-                    LiveViewReconnectionStatusChanged(this, new EventArgsNVRReconnect(false));
+                    OnStopVideoDuringReconnect(this, new EventArgsNVRReconnect(false));
                     if (mPlayVideoDuringNVRReconnection)
                     {
                         mPlayVideoDuringNVRReconnection = false;
                         mReconnectionInProgress = false;
-                        LiveViewReconnectionMessageChanged(this, new EventArgsNVRReconnect(""));
+                        OnSetStatusMsg(this, new EventArgsNVRReconnect(""));
                         authenticateRTSP(mCurrRTSPUrl);
                         CommonLib.logDebugInfo(VEMpeg4DecoderCtrl.LOG_DEBUG_INFO, MODULE_NAME,
                             "stopLiveVideo", "Calling playLiveVideo from connectionCallback");
@@ -776,7 +771,7 @@ namespace PelneMex.VideoControls
                         // The zoom rectangle is in control coordinates and is scaled to bitmap
                         // pixels. For example, TLX 100 on a control 600 wide with a bitmap 1200
                         // wide gives X 200.
-                        if (PTZType == CommonLib.EPtzType.PTZ_DIGITAL && mfDZoomValue > 0)
+                        if (PTZType == CommonLib.EPtzType.Digital && mfDZoomValue > 0)
                         {
                             mSrcRect.X = ((int)mfDZoomRectTLX * displayBM.Width / Width);
                             mSrcRect.Y = ((int)mfDZoomRectTLY * displayBM.Height / Height);
@@ -855,7 +850,7 @@ namespace PelneMex.VideoControls
                             // The thumbnail and its marker are drawn only for digital PTZ when the
                             // picture box is visible.
                             if ((mPicThumbNail != null) && (mPicThumbNail.Visible) &&
-                                (mGThumbnailGraphics != null) && CommonLib.EPtzType.PTZ_DIGITAL == PTZType)
+                                (mGThumbnailGraphics != null) && CommonLib.EPtzType.Digital == PTZType)
                             {
                                 try
                                 {
@@ -877,7 +872,7 @@ namespace PelneMex.VideoControls
                                 // digital PTZ mode.
                                 if (mPicThumbNail == null || mGThumbnailGraphics == null)
                                 {
-                                    if (CommonLib.EPtzType.PTZ_DIGITAL == PTZType)
+                                    if (CommonLib.EPtzType.Digital == PTZType)
                                     {
                                         showStatus(mKInvalidThmbNailFrameStr);
                                     }

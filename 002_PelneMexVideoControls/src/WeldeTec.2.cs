@@ -7,30 +7,24 @@ using System.Drawing.Imaging;
 using System.Runtime.InteropServices;
 using System.Runtime.CompilerServices;
 using System.Drawing.Drawing2D;
-using Mivibex.MivibexLib.PlayerLib;
 using Mivibex.VxPlayListLib;
-using Mivibex.Lib.CommonLib;
-using MivibexRecorderControl;
-using VEMpeg4DecoderCtrl;
-using VEPTZController;
-using MivibexCommonLib;
+using static PelneMex.CommonLib;
 using JaldeVan;
-using TridentControl.FILELib;
 using System.Timers;
 using System.Net;
 
 namespace PelneMex.VideoControls
 {
-    public partial class WeldeTec : UserControl
+    public partial class ADMpegVideo : UserControl
     {
 
-        private void showDecoderErrorMsg(eDECODER_ERROR_FLAGS flag)
+        private void showDecoderErrorMsg(VEMpeg4DecoderCtrl.eDECODER_ERROR_FLAGS flag)
         {
             // Only the non-specific decoder error produces a message. Other flags are ignored.
             switch (flag)
             {
 
-                case eDECODER_ERROR_FLAGS.DEFAULT_NONESPECIFIC_ERROR:
+                case VEMpeg4DecoderCtrl.eDECODER_ERROR_FLAGS.COLOR_CONVERSION_FAILED:
                     showStatus("Cannot read stream from this camera", true);
                     break;
 
@@ -65,7 +59,7 @@ namespace PelneMex.VideoControls
                 //reset GOP size
                 veMpeg4DecoderCtrl1.GOPSizeComputed = false;
 
-                if (Mode.Equals(PelneMex.CommonLib.PlayerMode.FILE_MODE))
+                if (Mode.Equals(PelneMex.CommonLib.PlayerMode.FromFile))
                 {
                     if ((FileName != null) && (FileName != ""))
                     {
@@ -76,7 +70,7 @@ namespace PelneMex.VideoControls
                     else
                         showStatus("File name not specified");
                 }
-                else if (Mode.Equals(PelneMex.CommonLib.PlayerMode.PLAYLIST_MODE))
+                else if (Mode.Equals(PelneMex.CommonLib.PlayerMode.FromPlaylist))
                 {
                     if (Playlist != null && Playlist.Count > 0)
                     {
@@ -106,7 +100,7 @@ namespace PelneMex.VideoControls
                     }
                     else showStatus("No items in the Playlist");
                 }
-                else if (Mode.Equals(PelneMex.CommonLib.PlayerMode.NVR_MODE))
+                else if (Mode.Equals(PelneMex.CommonLib.PlayerMode.RecVideo))
                 {
                     if (mbWasPreviouslyStarted)
                         stopPlayback();
@@ -130,7 +124,7 @@ namespace PelneMex.VideoControls
                             // The downloader is reinitialised with the current camera and
                             // destination before any tracks from a previous fetch are cleared.
                             MPEGFileDwnld.recordingInit(NvrIP, CamIndex.ToString(), ServerName, "", CameraName, "", CameraBrand,
-                                       RecordingDest, UserName, Password, VideoCodec.MPEG4);
+                                       RecordingDest, UserName, Password, VideoCodec.MPEG);
                             if ((mPlayList != null) && (mPlayList.GetNumTracks() > 0))
                                 mPlayList.ClearPlayList();
 
@@ -313,7 +307,7 @@ namespace PelneMex.VideoControls
         {
             try
             {
-                if (mbPlayerMode.Equals(PelneMex.CommonLib.PlayerMode.LIVE_MODE) == false)
+                if (mbPlayerMode.Equals(PelneMex.CommonLib.PlayerMode.Live) == false)
                 {
                     // The stopped and decoding flags are changed under mODecodeSync and followed
                     // by PulseAll, so any thread waiting on that lock wakes and sees the decoder
@@ -326,11 +320,11 @@ namespace PelneMex.VideoControls
                         mIsDecoding = false;
                         Monitor.PulseAll(mODecodeSync);
                     }
-                    PelneMex.CommonLib.logDebugInfo(LOG_DEBUG_INFO, MODULE_NAME, "stopVideo", "Out of Lock - stopDecoding Thread " + Thread.CurrentThread.ManagedThreadId);
+                    PelneMex.CommonLib.logDebugInfo(VEMpeg4DecoderCtrl.LOG_DEBUG_INFO, MODULE_NAME, "stopVideo", "Out of Lock - stopDecoding Thread " + Thread.CurrentThread.ManagedThreadId);
                     // Playback is torn down only after the decode lock is released, so
                     // stopPlayback does not run while holding mODecodeSync.
                     stopPlayback();
-                    PelneMex.CommonLib.logDebugInfo(LOG_DEBUG_INFO, MODULE_NAME, "stopVideo", "stopPlayback invoked by Thread " + Thread.CurrentThread.ManagedThreadId);
+                    PelneMex.CommonLib.logDebugInfo(VEMpeg4DecoderCtrl.LOG_DEBUG_INFO, MODULE_NAME, "stopVideo", "stopPlayback invoked by Thread " + Thread.CurrentThread.ManagedThreadId);
                 }
                 else
                 {
@@ -361,7 +355,7 @@ namespace PelneMex.VideoControls
             if (mReconnectionInProgress.Equals(true))
             {
                 mVideoStoppedDuringNVRReconnection = true;
-                this.OnReconnectFail(new EventArgsNVRReconnect(ReportFailure: true));
+                this.OnStopVideoDuringReconnect(this, new EventArgsNVRReconnect(true));
                 return;
             }
             showStatus("Stopping...Please wait", showStatusMsg);
@@ -372,7 +366,7 @@ namespace PelneMex.VideoControls
             {
                 retVal = mIsLiveStreamLoaded;
             }
-            if (retVal == eSTREAM_LOAD_STATUS.STREAM_LOAD_INPROGRESS)
+            if (retVal == eSTREAM_LOAD_STATUS.STREAM_NOT_LOADED)
             {
                 // While the stream is still loading, only the display stop flag is raised and
                 // waiting threads are woken. The decoder is not stopped from here.
@@ -422,7 +416,7 @@ namespace PelneMex.VideoControls
                     // Live streaming is allowed again before replaying, so playLiveVideo is not
                     // blocked by the early return at the top of this method.
                     mAllowLiveStreaming = true;
-                    PelneMex.CommonLib.logDebugInfo(LOG_DEBUG_INFO, MODULE_NAME, "stopLiveVideo", "Calling playLiveVideo from stopLiveVideo mCurrRTSPUrl not null");
+                    PelneMex.CommonLib.logDebugInfo(VEMpeg4DecoderCtrl.LOG_DEBUG_INFO, MODULE_NAME, "stopLiveVideo", "Calling playLiveVideo from stopLiveVideo mCurrRTSPUrl not null");
                     playLiveVideo(mCurrRTSPUrl);
                     return;
                 }
@@ -501,7 +495,7 @@ namespace PelneMex.VideoControls
                 }
                 else
                 {
-                    PelneMex.CommonLib.logDebugInfo(LOG_DEBUG_INFO, MODULE_NAME, "stopPlayback", "Setting status Ready");
+                    PelneMex.CommonLib.logDebugInfo(VEMpeg4DecoderCtrl.LOG_DEBUG_INFO, MODULE_NAME, "stopPlayback", "Setting status Ready");
                     showStatus("Ready");
                 }
             }
@@ -554,40 +548,40 @@ namespace PelneMex.VideoControls
         /// </summary>
         private void registerLiveStreamEventHandlers()
         {
-            if (mOnLiveStreamLoaded != null)
+            if (OnStreamLoaded != null)
             {
-                Delegate[] EventChain3 = mOnLiveStreamLoaded.GetInvocationList();
+                Delegate[] EventChain3 = OnStreamLoaded.GetInvocationList();
                 foreach (MulticastDelegate d in EventChain3)
                 {
-                    mOnLiveStreamLoaded -= (StreamHandler)d;
+                    OnStreamLoaded -= (StreamHandler)d;
                 }
             }
-            if (mOnLiveStreamLoadingFailed != null)
+            if (OnStreamLoadFailed != null)
             {
-                Delegate[] EventChain4 = mOnLiveStreamLoadingFailed.GetInvocationList();
+                Delegate[] EventChain4 = OnStreamLoadFailed.GetInvocationList();
                 foreach (MulticastDelegate d in EventChain4)
                 {
-                    mOnLiveStreamLoadingFailed -= (StreamHandler)d;
+                    OnStreamLoadFailed -= (StreamHandler)d;
                 }
             }
-            if (mOnLiveDecoderStopped != null)
+            if (OnDecoderStopped != null)
             {
-                Delegate[] EventChain5 = mOnLiveDecoderStopped.GetInvocationList();
+                Delegate[] EventChain5 = OnDecoderStopped.GetInvocationList();
                 foreach (MulticastDelegate d in EventChain5)
                 {
-                    mOnLiveDecoderStopped -= (GenericCallback)d;
+                    OnDecoderStopped -= (GenericCallback)d;
                 }
             }
 
             //asynchrnous event which is called when RTSP stream gets loaded successfully.
             //The live video display is started in this function
-            mOnLiveStreamLoaded += new StreamHandler(liveStreamLoaded);
+            OnStreamLoaded += new StreamHandler(liveStreamLoaded);
 
             //Asynchrnous event which is called when RTSP stream loading fails.
-            mOnLiveStreamLoadingFailed += new StreamHandler(liveStreamLoadingFailed);
+            OnStreamLoadFailed += new StreamHandler(liveStreamLoadingFailed);
 
             //Asynchrnous event which is called when RTSP stream decoder stopped	
-            mOnLiveDecoderStopped += new GenericCallback(decoderStopped);
+            OnDecoderStopped += new GenericCallback(decoderStopped);
         }
 
 
@@ -619,7 +613,7 @@ namespace PelneMex.VideoControls
                     Graphics gTemp = Graphics.FromImage(temp);
                     // Live frames are stamped with the local clock, and recorded frames with the
                     // playback display time.
-                    if (mbPlayerMode.Equals(PelneMex.CommonLib.PlayerMode.LIVE_MODE))
+                    if (mbPlayerMode.Equals(PelneMex.CommonLib.PlayerMode.Live))
                         dtCurrDispTime = DateTime.Now;
                     else
                         dtCurrDispTime = CURR_DISP_TIME;
@@ -629,8 +623,8 @@ namespace PelneMex.VideoControls
                     
                     tempImg = new Bitmap(temp);
 
+                    // temp is the shown buffer itself, not a copy: it stays for the next redraw.
                     gTemp.Dispose();
-                    temp.Dispose();
 
                 }
             }
@@ -734,7 +728,7 @@ namespace PelneMex.VideoControls
             ////zoom value changes (increases or decreases) only when right clicked.
             ////      or
             ////Digital Zoom window top left corner points changes when either clicked point is at DZoom window center.
-            if (PelneMex.CommonLib.EPtzType.EPTZ_VIRTUAL == PTZType)
+            if (PelneMex.CommonLib.EPtzType.Digital == PTZType)
             {
                 // The top-left corner is the clicked center minus half the zoom-space size at the
                 // current zoom value.
@@ -911,7 +905,7 @@ namespace PelneMex.VideoControls
                 // entirely.
                 if (MouseButtons.Left == e.Button && Control.ModifierKeys == 0)
                 {
-                    if (PelneMex.CommonLib.EPtzType.EPTZ_VIRTUAL == PTZType && sender.Equals(mPicThumbNail))
+                    if (PelneMex.CommonLib.EPtzType.Digital == PTZType && sender.Equals(mPicThumbNail))
                     {
                         //Cursor
                         mPicThumbNail.Cursor = Cursors.SizeAll;
@@ -925,7 +919,7 @@ namespace PelneMex.VideoControls
                         miDragEndY = e.Y;
                         if (PAUSE.Equals(true))
                         {
-                            if (PelneMex.CommonLib.EPtzType.EPTZ_VIRTUAL == PTZType)
+                            if (PelneMex.CommonLib.EPtzType.Digital == PTZType)
                             {
                                 Rectangle rectSrcCopy;
                                 Rectangle rectDestCopy;
@@ -972,7 +966,7 @@ namespace PelneMex.VideoControls
         private void handleZoom(MouseEventArgs e)
         {
             //For same as Position feature.
-            if (PelneMex.CommonLib.EPtzType.EPTZ_VIRTUAL == PTZType)
+            if (PelneMex.CommonLib.EPtzType.Digital == PTZType)
             {
                 switch (e.Button)
                 {

@@ -7,18 +7,14 @@ using System.Diagnostics;
 using System.Timers;
 using com.mivibex.TXVZCommunication;
 using JaldeVan;
-using Mivibex.RecorderControl;
-using com.mivibex.NetUtils;
 
-using com.mivibex.PTZController;
-using com.mivibex.VZSecurity;
 using com.mivibex.Download;
 using Mivibex.VxPlayListLib;
 
 
 namespace PelneMex.VideoControls
 {
-    public partial class WeldeTec : UserControl
+    public partial class ADMpegVideo : UserControl
     {
         /// <summary>
         /// Called when decoder has stopped due to user stop request or error condition.
@@ -190,7 +186,7 @@ namespace PelneMex.VideoControls
                     // frame rate is pushed to the NVR again; the counter is not reset, so this
                     // repeats on each later tick until the stream parses.
                     this.mNumChecksStreamLoadLock++;
-                    if (this.mNumChecksStreamLoadLock > WeldeTec.MAX_CHECKS_FOR_STREAM_LOAD_LOCK)
+                    if (this.mNumChecksStreamLoadLock > ADMpegVideo.MAX_CHECKS_FOR_STREAM_LOAD_LOCK)
                     {
                         setFrameRate();
                     }
@@ -200,11 +196,11 @@ namespace PelneMex.VideoControls
 
         private void mLiveViewHealthTimer_Elapsed(object sender, ElapsedEventArgs e)
         {
-            // SignalTime is the moment the timer fired, so a positive gap means this callback ran
-            // after its signal; such late calls are dropped, and only calls with no measurable
-            // delay reach the health check below.
+            // SignalTime is the moment the timer fired. A call that reaches the UI thread a whole
+            // interval after its signal is a stale one and is dropped; any other delay is normal
+            // (the clock here counts in microseconds, so nearly every call has some).
             TimeSpan ts = DateTime.Now.Subtract(e.SignalTime);
-            if (ts.TotalMilliseconds > 0)
+            if (ts.TotalMilliseconds >= mLiveViewHealthTimer.Interval)
             {
                 //Timer elapsed event being called before the object is disposed
                 return;
@@ -379,8 +375,8 @@ namespace PelneMex.VideoControls
             // The current width and height are stored with the preset so setDigitalPTZValue can
             // rescale it later.
             DigitalPreset preset = new DigitalPreset(NvrIP, CameraName, CamIndex, 1, (float)this.Width, (float)this.Height, mfDZoomValue, mfDZoomRectWidth, mfDZoomRectHeight, mfDZoomRectTLX, mfDZoomRectTLY, mfThumbnailMarkTLX, mfThumbnailMarkTLY, mfThumbnailMarkBRX, mfThumbnailMarkBRY);
-            if (n != null)
-                n(preset);
+            if (DigitalPTZChanged != null)
+                DigitalPTZChanged(preset);
         }
         #endregion
 
@@ -467,13 +463,13 @@ namespace PelneMex.VideoControls
 
         public class VxMPEGPlayListItem : VxPlayListItem
         {
-            WeldeTec mCtrlRecPlayBackUI;
+            ADMpegVideo mCtrlRecPlayBackUI;
             public VxMPEGPlayListItem()
             {
 
             }
 
-            public VxMPEGPlayListItem(String strItmName, String strItmURL, String strItmInfo, WeldeTec ctrlRecPlayBackUI)
+            public VxMPEGPlayListItem(String strItmName, String strItmURL, String strItmInfo, ADMpegVideo ctrlRecPlayBackUI)
             {
                 SetParams(strItmName, strItmURL, strItmInfo);
                 this.mCtrlRecPlayBackUI = ctrlRecPlayBackUI;

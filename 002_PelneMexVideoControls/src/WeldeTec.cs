@@ -14,7 +14,7 @@ namespace PelneMex.VideoControls
     using JaldeVan;
     using Mivibex.VxPlayListLib;
     
-    public partial class WeldeTec : UserControl
+    public partial class ADMpegVideo : UserControl
     {
         #region Constants
         /// <summary>
@@ -829,7 +829,7 @@ namespace PelneMex.VideoControls
                 piPTZType = value;
                 
                 // Hiding the thumbnail control when ptz type is not digital.
-                if (PelneMex.CommonLib.EPtzType.eDIGITAL_PTZ != piPTZType)
+                if (PelneMex.CommonLib.EPtzType.Digital != piPTZType)
                 {
                     mPicThumbNail.Visible = false;
                     return;
@@ -1046,7 +1046,7 @@ namespace PelneMex.VideoControls
                 }
                 catch (Exception ex)
                 {
-                    PelneMex.CommonLib.logError(WeldeTec.MODULE_NAME, "FishEyeCam Property", ex);
+                    PelneMex.CommonLib.logError(ADMpegVideo.MODULE_NAME, "FishEyeCam Property", ex);
                 }
             }
         }

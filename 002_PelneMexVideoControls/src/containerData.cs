@@ -32,7 +32,7 @@ namespace PelneMex.VideoControls
         private bool bFetchComplete;						//Flag to indicate if fetching is complete
         private bool bDirectionChanged;						//Flag to indicate if Container ptrs were forcibly setn.
 
-        private WeldeTec mobjParentControl;					//contains parent object pointer to enable access to variables in parent control
+        private ADMpegVideo mobjParentControl;					//contains parent object pointer to enable access to variables in parent control
         private containerMgr mobjManager; 								//contains manager object pointer to enable access to variables in manager object
         private int CamIndex;
         private bool IsDownsample;								//Stream is in Downsample Mode
@@ -95,7 +95,7 @@ namespace PelneMex.VideoControls
             set { bContainerPtrSet = value; }
         }
 
-        public containerData(WeldeTec parentCtrl, containerMgr Manager, int piNoOfSeconds)
+        public containerData(ADMpegVideo parentCtrl, containerMgr Manager, int piNoOfSeconds)
         {//constructor
 
             mobjParentControl = parentCtrl;

@@ -28,7 +28,7 @@ namespace PelneMex.VideoControls
         private DateTime mdtPbStartTime;				//Stream Playback Start Time
         private int FPS;                                //Frames per Second
 
-        private WeldeTec mobjParentControl;
+        private ADMpegVideo mobjParentControl;
 
         internal bool mbFirstImageAvailable;				//Indicated fetched data for first container is available
         internal bool mbDataFetched;					//Indicates if first fetch is over
@@ -120,7 +120,7 @@ namespace PelneMex.VideoControls
         }
 
         //Constructor
-        public containerMgr(WeldeTec parentCtrl,
+        public containerMgr(ADMpegVideo parentCtrl,
             DateTime pdtPbStartTime, int offset, string strFileName, bool pbForward)
         {
             //Variable initialization
@@ -139,7 +139,7 @@ namespace PelneMex.VideoControls
             if (mobjParentControl.veMpeg4DecoderCtrl1.loadFile(strFileName, parentCtrl.Width, parentCtrl.Height) == false)
             {//Bad Mp4 file
                 mobjParentControl.AbortPlayback = true;
-                mobjParentControl.eAbortCause = WeldeTec.ePLAYBACK_ABORT.BAD_MP4_FILE;
+                mobjParentControl.eAbortCause = ADMpegVideo.ePLAYBACK_ABORT.BAD_MP4_FILE;
 
                 return;
             }
@@ -153,7 +153,7 @@ namespace PelneMex.VideoControls
             if ((offset >= miTotalSeconds))
             {//Offset out of range
                 mobjParentControl.AbortPlayback = true;
-                mobjParentControl.eAbortCause = WeldeTec.ePLAYBACK_ABORT.OFFSET_OUT_OF_RANGE;
+                mobjParentControl.eAbortCause = ADMpegVideo.ePLAYBACK_ABORT.OFFSET_OUT_OF_RANGE;
 
                 return;
             }
