@@ -60,12 +60,13 @@ namespace NvrStandIn
         [Cgi("/vz-cgi/isUserAdmin")]
         void IsUserAdmin(NvrRequest r) { r.Reply(r.Query("username") == User ? "YES" : "NO"); }
 
-        /// <summary>Camera N's live stream, served by Rtsp.cs.</summary>
+        /// <summary>Camera N's live stream, served by Rtsp.cs, after a status word and a colon as 003 BelmeTra reads the
+        /// reply (it drops what precedes the first colon, and a reply that starts with FAILURE is an error).</summary>
         [Cgi("/vz-cgi/getLiveViewRTSP_URL")]
         void GetLiveViewRTSP_URL(NvrRequest r)
         {
             if (r.Camera == null) { r.Fail(404, "FAILURE: no such camera"); return; }
-            r.Reply("rtsp://127.0.0.1:" + (RtspBasePort + r.Camera.Index) + "/camera" + r.Camera.Index + ".sdp");
+            r.Reply("SUCCESS: rtsp://127.0.0.1:" + (RtspBasePort + r.Camera.Index) + "/camera" + r.Camera.Index + ".sdp");
         }
 
         /// <summary>The first recorded second of the camera between sh:sm and eh:em of the day, or NONE.</summary>

@@ -98,7 +98,7 @@ Public Class JaldeVanTests
             Dim cgi = Connect(nvr)
             Assert.True(Math.Abs((DateTime.Parse(cgi.getZerverTime(0S)) - nvr.Now).TotalSeconds) < 5)
             Assert.StartsWith("NvrStandIn", cgi.getVersion())
-            Assert.Equal("rtsp://127.0.0.1:" & (nvr.RtspBasePort + 1) & "/camera1.sdp", cgi.getLiveViewRTSP_URL(1))
+            Assert.Equal("SUCCESS: rtsp://127.0.0.1:" & (nvr.RtspBasePort + 1) & "/camera1.sdp", cgi.getLiveViewRTSP_URL(1))
             Assert.Equal("TRUE", cgi.doCameraUserAuth())
             Assert.True(cgi.isUserAdmin())
             Dim t As DateTime = nvr.Now.AddMinutes(-30)
