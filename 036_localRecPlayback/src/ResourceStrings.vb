@@ -2,7 +2,6 @@ Option Strict Off
 Option Explicit On
 
 Imports System.Runtime.InteropServices
-Imports ADMPEGVIDEOLib
 
 Module ResourceStrings
     '*** Towards localization of VideoXpert client components, some

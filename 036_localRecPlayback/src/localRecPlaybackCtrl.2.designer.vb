@@ -65,7 +65,7 @@ Partial Class localRecPlaybackCtrl
         Me.zbtnSearch.BorderGradientTopColor = System.Drawing.Color.Black
         Me.zbtnSearch.ButtonHoverColor = System.Drawing.Color.FromArgb(CType(CType(0, Byte), Integer), CType(CType(175, Byte), Integer), CType(CType(0, Byte), Integer))
         Me.zbtnSearch.DialogResult = System.Windows.Forms.DialogResult.Cancel
-        Me.zbtnSearch.drawMode = ZButton.ZButton.BUTTON_STYLE.DRAW_NORMAL
+        Me.zbtnSearch.drawMode = ZButton.ZButton.BUTTON_STYLE.Normal
         Me.zbtnSearch.Font = New System.Drawing.Font("Arial", 8.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.zbtnSearch.ForeColor = System.Drawing.Color.White
         Me.zbtnSearch.Location = New System.Drawing.Point(344, 8)
@@ -88,7 +88,7 @@ Partial Class localRecPlaybackCtrl
         Me.zbtnStopSearch.BorderGradientTopColor = System.Drawing.Color.Black
         Me.zbtnStopSearch.ButtonHoverColor = System.Drawing.Color.FromArgb(CType(CType(0, Byte), Integer), CType(CType(175, Byte), Integer), CType(CType(0, Byte), Integer))
         Me.zbtnStopSearch.DialogResult = System.Windows.Forms.DialogResult.Cancel
-        Me.zbtnStopSearch.drawMode = ZButton.ZButton.BUTTON_STYLE.DRAW_NORMAL
+        Me.zbtnStopSearch.drawMode = ZButton.ZButton.BUTTON_STYLE.Normal
         Me.zbtnStopSearch.Font = New System.Drawing.Font("Arial", 8.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.zbtnStopSearch.ForeColor = System.Drawing.Color.White
         Me.zbtnStopSearch.Location = New System.Drawing.Point(344, 32)
@@ -111,7 +111,7 @@ Partial Class localRecPlaybackCtrl
         Me.zbtnPlay.BorderGradientTopColor = System.Drawing.Color.Black
         Me.zbtnPlay.ButtonHoverColor = System.Drawing.Color.FromArgb(CType(CType(0, Byte), Integer), CType(CType(175, Byte), Integer), CType(CType(0, Byte), Integer))
         Me.zbtnPlay.DialogResult = System.Windows.Forms.DialogResult.Cancel
-        Me.zbtnPlay.drawMode = ZButton.ZButton.BUTTON_STYLE.DRAW_NORMAL
+        Me.zbtnPlay.drawMode = ZButton.ZButton.BUTTON_STYLE.Normal
         Me.zbtnPlay.Enabled = False
         Me.zbtnPlay.Font = New System.Drawing.Font("Arial", 8.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.zbtnPlay.ForeColor = System.Drawing.Color.White
@@ -135,7 +135,7 @@ Partial Class localRecPlaybackCtrl
         Me.zbtnPause.BorderGradientTopColor = System.Drawing.Color.Black
         Me.zbtnPause.ButtonHoverColor = System.Drawing.Color.FromArgb(CType(CType(0, Byte), Integer), CType(CType(175, Byte), Integer), CType(CType(0, Byte), Integer))
         Me.zbtnPause.DialogResult = System.Windows.Forms.DialogResult.Cancel
-        Me.zbtnPause.drawMode = ZButton.ZButton.BUTTON_STYLE.DRAW_NORMAL
+        Me.zbtnPause.drawMode = ZButton.ZButton.BUTTON_STYLE.Normal
         Me.zbtnPause.Enabled = False
         Me.zbtnPause.Font = New System.Drawing.Font("Arial", 8.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.zbtnPause.ForeColor = System.Drawing.Color.White
@@ -159,7 +159,7 @@ Partial Class localRecPlaybackCtrl
         Me.zbtnRewind.BorderGradientTopColor = System.Drawing.Color.Black
         Me.zbtnRewind.ButtonHoverColor = System.Drawing.Color.FromArgb(CType(CType(0, Byte), Integer), CType(CType(175, Byte), Integer), CType(CType(0, Byte), Integer))
         Me.zbtnRewind.DialogResult = System.Windows.Forms.DialogResult.Cancel
-        Me.zbtnRewind.drawMode = ZButton.ZButton.BUTTON_STYLE.DRAW_NORMAL
+        Me.zbtnRewind.drawMode = ZButton.ZButton.BUTTON_STYLE.Normal
         Me.zbtnRewind.Enabled = False
         Me.zbtnRewind.Font = New System.Drawing.Font("Arial", 8.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.zbtnRewind.ForeColor = System.Drawing.Color.White
@@ -183,7 +183,7 @@ Partial Class localRecPlaybackCtrl
         Me.zbtnForward.BorderGradientTopColor = System.Drawing.Color.Black
         Me.zbtnForward.ButtonHoverColor = System.Drawing.Color.FromArgb(CType(CType(0, Byte), Integer), CType(CType(175, Byte), Integer), CType(CType(0, Byte), Integer))
         Me.zbtnForward.DialogResult = System.Windows.Forms.DialogResult.Cancel
-        Me.zbtnForward.drawMode = ZButton.ZButton.BUTTON_STYLE.DRAW_NORMAL
+        Me.zbtnForward.drawMode = ZButton.ZButton.BUTTON_STYLE.Normal
         Me.zbtnForward.Enabled = False
         Me.zbtnForward.Font = New System.Drawing.Font("Arial", 8.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.zbtnForward.ForeColor = System.Drawing.Color.White
@@ -207,7 +207,7 @@ Partial Class localRecPlaybackCtrl
         Me.zbtnClearPicture.BorderGradientTopColor = System.Drawing.Color.Black
         Me.zbtnClearPicture.ButtonHoverColor = System.Drawing.Color.FromArgb(CType(CType(0, Byte), Integer), CType(CType(175, Byte), Integer), CType(CType(0, Byte), Integer))
         Me.zbtnClearPicture.DialogResult = System.Windows.Forms.DialogResult.Cancel
-        Me.zbtnClearPicture.drawMode = ZButton.ZButton.BUTTON_STYLE.DRAW_NORMAL
+        Me.zbtnClearPicture.drawMode = ZButton.ZButton.BUTTON_STYLE.Normal
         Me.zbtnClearPicture.Font = New System.Drawing.Font("Arial", 8.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.zbtnClearPicture.ForeColor = System.Drawing.Color.White
         Me.zbtnClearPicture.Location = New System.Drawing.Point(0, 8)
@@ -230,7 +230,7 @@ Partial Class localRecPlaybackCtrl
         Me.zbtnPrint.BorderGradientTopColor = System.Drawing.Color.Black
         Me.zbtnPrint.ButtonHoverColor = System.Drawing.Color.FromArgb(CType(CType(0, Byte), Integer), CType(CType(175, Byte), Integer), CType(CType(0, Byte), Integer))
         Me.zbtnPrint.DialogResult = System.Windows.Forms.DialogResult.Cancel
-        Me.zbtnPrint.drawMode = ZButton.ZButton.BUTTON_STYLE.DRAW_NORMAL
+        Me.zbtnPrint.drawMode = ZButton.ZButton.BUTTON_STYLE.Normal
         Me.zbtnPrint.Font = New System.Drawing.Font("Arial", 8.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.zbtnPrint.ForeColor = System.Drawing.Color.White
         Me.zbtnPrint.Location = New System.Drawing.Point(0, 32)
@@ -253,7 +253,7 @@ Partial Class localRecPlaybackCtrl
         Me.zbtnSnapshot.BorderGradientTopColor = System.Drawing.Color.Black
         Me.zbtnSnapshot.ButtonHoverColor = System.Drawing.Color.FromArgb(CType(CType(0, Byte), Integer), CType(CType(175, Byte), Integer), CType(CType(0, Byte), Integer))
         Me.zbtnSnapshot.DialogResult = System.Windows.Forms.DialogResult.Cancel
-        Me.zbtnSnapshot.drawMode = ZButton.ZButton.BUTTON_STYLE.DRAW_NORMAL
+        Me.zbtnSnapshot.drawMode = ZButton.ZButton.BUTTON_STYLE.Normal
         Me.zbtnSnapshot.Font = New System.Drawing.Font("Arial", 8.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.zbtnSnapshot.ForeColor = System.Drawing.Color.White
         Me.zbtnSnapshot.Location = New System.Drawing.Point(0, 56)
@@ -288,7 +288,7 @@ Partial Class localRecPlaybackCtrl
         Me.zbtnStop.BorderGradientBottomColor = System.Drawing.Color.DimGray
         Me.zbtnStop.BorderGradientTopColor = System.Drawing.Color.Black
         Me.zbtnStop.ButtonHoverColor = System.Drawing.Color.Lime
-        Me.zbtnStop.drawMode = ZButton.ZButton.BUTTON_STYLE.DRAW_NORMAL
+        Me.zbtnStop.drawMode = ZButton.ZButton.BUTTON_STYLE.Normal
         Me.zbtnStop.Font = New System.Drawing.Font("Arial", 8.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.zbtnStop.ForeColor = System.Drawing.Color.White
         Me.zbtnStop.Location = New System.Drawing.Point(104, 32)
@@ -311,7 +311,7 @@ Partial Class localRecPlaybackCtrl
         Me.zBtnSingleStep.BorderGradientTopColor = System.Drawing.Color.Black
         Me.zBtnSingleStep.ButtonHoverColor = System.Drawing.Color.FromArgb(CType(CType(0, Byte), Integer), CType(CType(175, Byte), Integer), CType(CType(0, Byte), Integer))
         Me.zBtnSingleStep.DialogResult = System.Windows.Forms.DialogResult.Cancel
-        Me.zBtnSingleStep.drawMode = ZButton.ZButton.BUTTON_STYLE.DRAW_NORMAL
+        Me.zBtnSingleStep.drawMode = ZButton.ZButton.BUTTON_STYLE.Normal
         Me.zBtnSingleStep.Enabled = False
         Me.zBtnSingleStep.Font = New System.Drawing.Font("Arial", 8.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.zBtnSingleStep.ForeColor = System.Drawing.Color.White

@@ -131,7 +131,7 @@ Partial Public Class localRecPlaybackCtrl
 
                 Me.AdMpegVideoCtrl.BringToFront()
 
-                AdMpegVideoCtrl.init(PlayerMode.MPEG_PLAYER)
+                AdMpegVideoCtrl.init(PlayerMode.FromPlaylist)
 
                 ' With several files, the mp4 playlist is built from the whole base folder tree.
                 If bIsMultiFile Then BuildPlayListForBaseDir("*.mp4")
@@ -564,9 +564,9 @@ Partial Public Class localRecPlaybackCtrl
                     Case ePlayerMode.MPEG_Player
                         BuildPlayListForBaseDir("*.mp4")
                         If mPlayList.GetNumTracks > 1 Then
-                            AdMpegVideoCtrl.init("", 0, "", "", "", "", False, False, PlayerMode.MPEG_PLAYER, EPtzType.eNONE)
+                            AdMpegVideoCtrl.init("", 0, "", "", "", "", False, False, PlayerMode.FromPlaylist, EPtzType.None)
                             AdMpegVideoCtrl.setPlayList(mPlayList)
-                            AdMpegVideoCtrl.showVideo(PlayerMode.MPEG_PLAYER, "", mPlayList, startDate_DT.Value, endDate_DT.Value, "", "")
+                            AdMpegVideoCtrl.showVideo(PlayerMode.FromPlaylist, "", mPlayList, startDate_DT.Value, endDate_DT.Value, "", "")
 
                         End If
                         SetButtonsStatePostSearch()

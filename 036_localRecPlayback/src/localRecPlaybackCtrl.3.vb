@@ -7,7 +7,7 @@ Imports System.ComponentModel.Design
 Imports AxNVRPLAYERUILib
 Imports Microsoft.VisualBasic.Compatibility.VB6
 Imports System.Runtime.InteropServices
-Imports Mivibex.Lib
+Imports PelneMex
 Imports System.Drawing.Imaging
 Imports System.Windows.Forms
 Imports System.ComponentModel.Component

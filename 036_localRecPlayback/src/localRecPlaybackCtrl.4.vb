@@ -253,7 +253,7 @@ errHandler:
                         currSecFolderNameFullPath = folderName & "\" & currSecond
                         If isFileFormatOK(currSecond) = True Then
                             updateTimeStampLabel(currSecond, False)
-                            jpegVideo_Picture.Image = Image.FromFile(currSecFolderNameFullPath)
+                            jpegVideo_Picture.Image = Image.FromFile(currSecFolderNameFullPath.Replace("\", IO.Path.DirectorySeparatorChar))
 
                             If FRAMES_PER_SEC = 1 Then
                                 ' 1 fps gets a fixed 300 ms per frame. Otherwise the delay is
@@ -294,7 +294,7 @@ errHandler:
                             ' folders containing other files do not count as found.
                             RECORDINGS_FOUND = True
                             updateTimeStampLabel(currSecond, True)
-                            jpegVideo_Picture.Image = Image.FromFile(currSecFolderNameFullPath)
+                            jpegVideo_Picture.Image = Image.FromFile(currSecFolderNameFullPath.Replace("\", IO.Path.DirectorySeparatorChar))
                             Debug.WriteLine("displayed " & currSecFolderNameFullPath)
                             ' Keys must be unique within the collection. FRAME_COUNT has to
                             ' start again whenever the collection is replaced, or Add throws

@@ -249,7 +249,7 @@ Partial Public Class localRecPlaybackCtrl
                 picPath = SEARCH_RESULTS_COLLECTION.Item(SN)
                 f = New IO.FileInfo(picPath)
                 updateTimeStampLabel(f.Name, False)
-                jpegVideo_Picture.Image = Image.FromFile(picPath)
+                jpegVideo_Picture.Image = Image.FromFile(picPath.Replace("\", IO.Path.DirectorySeparatorChar))
             ElseIf PAUSE_PRESSED Then
                 mPlayVideoInProgress = False
                 Exit Sub
@@ -296,7 +296,7 @@ PLAYBACK_ERROR:
                 picPath = SEARCH_RESULTS_COLLECTION.Item(SN)
                 f = New IO.FileInfo(picPath)
                 updateTimeStampLabel(f.Name, False)
-                jpegVideo_Picture.Image = Image.FromFile(picPath)
+                jpegVideo_Picture.Image = Image.FromFile(picPath.Replace("\", IO.Path.DirectorySeparatorChar))
             ElseIf PAUSE_PRESSED Then
                 mPlayVideoInProgress = False
                 Exit Sub
@@ -321,7 +321,7 @@ PLAYBACK_ERROR:
     End Sub
 
     Public Sub clearVideoPanel()
-        jpegVideo_Picture.Image = Image.FromFile(formatFolderPath(System.Windows.Forms.Application.StartupPath) & BLANK_IMAGE)
+        jpegVideo_Picture.Image = Image.FromFile((formatFolderPath(System.Windows.Forms.Application.StartupPath) & BLANK_IMAGE).Replace("\", IO.Path.DirectorySeparatorChar))
     End Sub
 
     Public Sub clearAll()
@@ -624,13 +624,13 @@ TimeStampError:
 
             ' DateDiff returns its second argument minus its first, so 0 or more means
             ' SEARCH_START_DATE is not earlier than the folder's date.
-            If DateDiff(Microsoft.VisualBasic.DateInterval.Day, recDateStr, SEARCH_START_DATE) >= 0 Then
+            If DateDiff(Microsoft.VisualBasic.DateInterval.Day, CDate(recDateStr), CDate(SEARCH_START_DATE)) >= 0 Then
                 isStartDateValid = True
             Else
                 isStartDateValid = False
             End If
 
-            If DateDiff(Microsoft.VisualBasic.DateInterval.Day, recTimeStr, SEARCH_START_TIME) >= 0 Then
+            If DateDiff(Microsoft.VisualBasic.DateInterval.Day, CDate(recTimeStr), CDate(SEARCH_START_TIME)) >= 0 Then
                 isStartTimeValid = True
             Else
                 isStartTimeValid = False

@@ -157,14 +157,14 @@ Partial Public Class localRecPlaybackCtrl
                                         Me.updateTimeStampLabel(curr_frm_path, False) 'image
                                         ' Image.FromFile keeps the file open for as long as the
                                         ' returned image is in use.
-                                        Me.jpegVideo_Picture.Image = System.Drawing.Image.FromFile(files(0))
+                                        Me.jpegVideo_Picture.Image = System.Drawing.Image.FromFile(files(0).Replace("\", IO.Path.DirectorySeparatorChar))
                                     Else
                                         'if the file not ok and does not contain the proper format
                                         '.jpg just display video
                                         file = New System.IO.FileInfo(files(1))
                                         curr_frm_path = file.Name()
                                         Me.updateTimeStampLabel(curr_frm_path, False) 'image
-                                        Me.jpegVideo_Picture.Image = System.Drawing.Image.FromFile(files(1))
+                                        Me.jpegVideo_Picture.Image = System.Drawing.Image.FromFile(files(1).Replace("\", IO.Path.DirectorySeparatorChar))
                                     End If
                                     Me.jpegVideo_Picture.Refresh()
                                 End If 'for if file.length>=1 block
@@ -188,7 +188,7 @@ Partial Public Class localRecPlaybackCtrl
                             curr_frm_path = CStr(SEARCH_RESULTS_COLLECTION(CInt(frames_Slider.Value)))
                             file = New System.IO.FileInfo(curr_frm_path)
                             Me.updateTimeStampLabel(file.Name(), False) 'image
-                            Me.jpegVideo_Picture.Image = System.Drawing.Image.FromFile(curr_frm_path)
+                            Me.jpegVideo_Picture.Image = System.Drawing.Image.FromFile(curr_frm_path.Replace("\", IO.Path.DirectorySeparatorChar))
                         Else
                             curr_frm_path = CStr(SEARCH_RESULTS_COLLECTION(CInt(frames_Slider.Value)))
                             If fs.FileExists(curr_frm_path) = True Then
@@ -250,9 +250,9 @@ Partial Public Class localRecPlaybackCtrl
                 Me.zbtnStopSearch.Enabled = True
                 If mPlayList.GetNumTracks > 1 Then
                     ' init runs before setPlayList and showVideo, both here and in Play.
-                    AdMpegVideoCtrl.init("", 0, "", "", "", "", False, False, PelneMex.CommonLib.PlayerMode.MPlayerPlayback, PelneMex.CommonLib.EPtzType.None)
+                    AdMpegVideoCtrl.init("", 0, "", "", "", "", False, False, PelneMex.CommonLib.PlayerMode.FromPlaylist, PelneMex.CommonLib.EPtzType.None)
                     AdMpegVideoCtrl.setPlayList(mPlayList)
-                    AdMpegVideoCtrl.showVideo(PelneMex.CommonLib.PlayerMode.MPlayerPlayback, "", mPlayList, New DateTime(startDate_DT.Value.Year, startDate_DT.Value.Month, startDate_DT.Value.Day, startTime_DT.Value.Hour, startTime_DT.Value.Minute, startTime_DT.Value.Second), New DateTime(endDate_DT.Value.Year, endDate_DT.Value.Month, endDate_DT.Value.Day, endTime_DT.Value.Hour, endTime_DT.Value.Minute, endTime_DT.Value.Second), "", "")
+                    AdMpegVideoCtrl.showVideo(PelneMex.CommonLib.PlayerMode.FromPlaylist, "", mPlayList, New DateTime(startDate_DT.Value.Year, startDate_DT.Value.Month, startDate_DT.Value.Day, startTime_DT.Value.Hour, startTime_DT.Value.Minute, startTime_DT.Value.Second), New DateTime(endDate_DT.Value.Year, endDate_DT.Value.Month, endDate_DT.Value.Day, endTime_DT.Value.Hour, endTime_DT.Value.Minute, endTime_DT.Value.Second), "", "")
                 End If
 
         End Select
@@ -350,9 +350,9 @@ Partial Public Class localRecPlaybackCtrl
                 End If
 
                 AdMpegVideoCtrl.FORWARD = True
-                AdMpegVideoCtrl.init("", 0, "", "", "", "", False, False, PelneMex.CommonLib.PlayerMode.MPlayerPlayback, PelneMex.CommonLib.EPtzType.None)
+                AdMpegVideoCtrl.init("", 0, "", "", "", "", False, False, PelneMex.CommonLib.PlayerMode.FromPlaylist, PelneMex.CommonLib.EPtzType.None)
                 AdMpegVideoCtrl.setPlayList(mPlayList)
-                AdMpegVideoCtrl.showVideo(PelneMex.CommonLib.PlayerMode.MPlayerPlayback, "", mPlayList, startDate_DT.Value, endDate_DT.Value, "", "")
+                AdMpegVideoCtrl.showVideo(PelneMex.CommonLib.PlayerMode.FromPlaylist, "", mPlayList, startDate_DT.Value, endDate_DT.Value, "", "")
 
         End Select
 

@@ -242,3 +242,207 @@ Public Class localRecPlaybacknTests
         End Using
     End Sub
 End Class
+
+''' <summary>
+''' 036's MJPEG search and play loops pause between frames through kernel32's Sleep (sysFunctions.vb), a Windows
+''' DLL that Mono lacks: they stop after the first frame with DllNotFoundException, which the control reports.
+''' The tests follow each job up to there and allow no other error.
+''' </summary>
+Public Class localRecPlaybackTests
+    Private Shared ReadOnly T0 As New DateTime(2026, 12, 15, 10, 0, 0)
+
+    Private Shared Function Show(ByVal ctrl As Control) As Form
+        Dim form As New Form With {.ClientSize = New Size(640, 520)}
+        ctrl.Dock = DockStyle.Fill
+        form.Controls.Add(ctrl)
+        form.Show()
+        Application.DoEvents()
+        Return form
+    End Function
+
+    Private Shared Sub OnlyWindowsDllErrors(ByVal tree As RecordingTree)
+        Assert.True(tree.Messages.All(Function(m) m.Contains("kernel32")), String.Join(" | ", tree.Messages))
+    End Sub
+
+    ''' <summary>A container recording: root\yyyy\mm\dd\hh\mm\rSS, each a run of header (20 bytes, the image size at 16) and JPEG.</summary>
+    Private Shared Sub WriteContainer(ByVal root As String, ByVal t As DateTime, ByVal ParamArray greys() As Integer)
+        Dim dir As String = Path.Combine(root, t.ToString("yyyy"), t.ToString("MM"), t.ToString("dd"), t.ToString("HH"), t.ToString("mm"))
+        Directory.CreateDirectory(dir)
+        Using file As New BinaryWriter(IO.File.Create(Path.Combine(dir, "r" & t.ToString("ss"))))
+            For Each grey As Integer In greys
+                Dim jpeg As New MemoryStream()
+                Using bmp As New Bitmap(32, 24), g As Graphics = Graphics.FromImage(bmp)
+                    g.Clear(Color.FromArgb(grey, grey, grey))
+                    bmp.Save(jpeg, Imaging.ImageFormat.Jpeg)
+                End Using
+                file.Write(1) : file.Write(0) : file.Write(0) : file.Write(0) : file.Write(CInt(jpeg.Length))
+                file.Write(jpeg.ToArray())
+            Next
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub SearchFindsTheFirstFrameInTheRangeAndTellsWhenThereIsNone()
+        Using tree As New RecordingTree(T0, T0.AddMilliseconds(500), T0.AddHours(1)),
+              form As Form = Show(New localRecPlayback.localRecPlaybackCtrl())
+            Dim ctrl = CType(form.Controls(0), localRecPlayback.localRecPlaybackCtrl)
+            Dim label As Control = Child(ctrl, "timeStamp_Txt")
+            ctrl.VIDEO_PATH = Path.Combine(tree.Root, "absent")
+            ctrl.VZ_MAC_ADDRESS = "00:11"
+            ctrl.CAMERA_INDEX = "1"
+            SetRange(ctrl, T0.AddHours(-1), T0.AddMinutes(-1))
+            CType(Child(ctrl, "zbtnSearch"), Button).PerformClick()
+            Assert.Equal("Folder not found - No recording found for this camera", label.Text)
+
+            ctrl.VIDEO_PATH = tree.Root
+            CType(Child(ctrl, "zbtnSearch"), Button).PerformClick()
+            Assert.Equal("No recordings found in the given time period", label.Text)
+            Assert.Equal(352, CType(Child(ctrl, "jpegVideo_Picture"), PictureBox).Image.Width)  ' blank.jpg
+            Assert.Empty(tree.Messages)
+
+            SetRange(ctrl, T0, T0.AddMinutes(30))
+            CType(Child(ctrl, "zbtnSearch"), Button).PerformClick()
+            Dim found = CType(Field(ctrl, "SEARCH_RESULTS_COLLECTION"), Collection)
+            Assert.EndsWith("c1-12-15-2026-10_00_00_000.jpg", CStr(found(1)))
+            Assert.Equal("Searching: Date: 12-15-2026 Time: 10:00:00-000 [C1]", label.Text)
+            Assert.Equal(32, CType(Child(ctrl, "jpegVideo_Picture"), PictureBox).Image.Width)
+            Assert.NotEmpty(tree.Messages)  ' stopped after the first frame at kernel32's Sleep
+            OnlyWindowsDllErrors(tree)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub IsoModeFindsTheRecordingsSpanAndStepsThroughItsSeconds()
+        Using tree As New RecordingTree(T0.AddSeconds(2), T0.AddSeconds(3), T0.AddSeconds(4), T0.AddMinutes(1).AddSeconds(7)),
+              form As Form = Show(New localRecPlayback.localRecPlaybackCtrl())
+            Dim ctrl = CType(form.Controls(0), localRecPlayback.localRecPlaybackCtrl)
+            ctrl.VIDEO_PATH = tree.Root
+            ctrl.autoTraverseBaseFolder()
+            Assert.Equal(T0.AddSeconds(2), CType(Child(ctrl, "startTime_DT"), DateTimePicker).Value)
+            Assert.Equal(T0.AddMinutes(1).AddSeconds(7), CType(Child(ctrl, "endTime_DT"), DateTimePicker).Value)
+            Assert.StartsWith("Duration: 1 Minutes, 5 Seconds", Child(ctrl, "TimeSpan_Lbl").Text)
+            Assert.False(ctrl.IS_CONTAINER_MODE)
+
+            ' In ISO mode the top panel hides and the span plays a second at a time from its first second.
+            ctrl.ISO_PLAYBACK_MODE = True
+            Assert.False(Child(ctrl, "PanelTop").Visible)
+            ctrl.autoTraverseBaseFolder()
+            Assert.StartsWith("Error# 19:kernel32", Child(ctrl, "timeStamp_Txt").Text)
+            ' Paused, single steps show the next seconds' frames.
+            CType(Child(ctrl, "zbtnPause"), Button).PerformClick()
+            CType(Child(ctrl, "zBtnSingleStep"), Button).PerformClick()
+            Assert.Contains("10:00:03", Child(ctrl, "timeStamp_Txt").Text)
+            CType(Child(ctrl, "zBtnSingleStep"), Button).PerformClick()
+            Assert.Contains("10:00:04", Child(ctrl, "timeStamp_Txt").Text)
+            Assert.InRange(CType(CType(Child(ctrl, "jpegVideo_Picture"), PictureBox).Image, Bitmap).GetPixel(5, 5).R, 32, 48)
+            OnlyWindowsDllErrors(tree)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ContainerModeReadsTheFramesOfAContainerFile()
+        Using tree As New RecordingTree(),
+              form As Form = Show(New localRecPlayback.localRecPlaybackCtrl())
+            WriteContainer(tree.Root, T0, 200, 100)
+            WriteContainer(tree.Root, T0.AddMinutes(2), 50)
+            Dim ctrl = CType(form.Controls(0), localRecPlayback.localRecPlaybackCtrl)
+            ' Written as on Windows, so that the time stamp finds its eight path segments.
+            ctrl.VIDEO_PATH = tree.Root.Replace("/", "\")
+            ctrl.ISO_PLAYBACK_MODE = True
+            ctrl.autoTraverseBaseFolder()
+            Assert.True(ctrl.IS_CONTAINER_MODE)
+            Assert.Equal(T0.AddMinutes(2).AddSeconds(59), CType(Child(ctrl, "endTime_DT"), DateTimePicker).Value)
+            Assert.StartsWith("Duration: 2 Minutes, 59 Seconds", Child(ctrl, "TimeSpan_Lbl").Text)
+            ' The first frame of r00 is shown before the play loop stops at kernel32's Sleep.
+            Assert.InRange(CType(CType(Child(ctrl, "jpegVideo_Picture"), PictureBox).Image, Bitmap).GetPixel(5, 5).R, 192, 208)
+            Assert.Contains("10:00:00", Child(ctrl, "timeStamp_Txt").Text & Child(ctrl, "TimeSpan_Lbl").Text)
+            OnlyWindowsDllErrors(tree)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub PlaysAnMpegRecordingThroughTheMpegPlayer()
+        Using tree As New RecordingTree(),
+              form As Form = Show(New localRecPlayback.localRecPlaybackCtrl())
+            Dim data As New DirectoryInfo(AppDomain.CurrentDomain.BaseDirectory)
+            While Not File.Exists(Path.Combine(data.FullName, "tests", "data", "testsrc-mpeg4.mp4"))
+                data = data.Parent
+            End While
+            Dim hour As String = Path.Combine(tree.Root, "2026", "12", "15", "10")
+            Directory.CreateDirectory(hour)
+            File.Copy(Path.Combine(data.FullName, "tests", "data", "testsrc-mpeg4.mp4"), Path.Combine(hour, "m1-2026-12-15-10_00_00.mp4"))
+            Dim ctrl = CType(form.Controls(0), localRecPlayback.localRecPlaybackCtrl)
+            Dim label As Control = Child(ctrl, "timeStamp_Txt")
+            ctrl.VIDEO_PATH = tree.Root
+            ' The "m" file chooses the MPEG player and the tree's mp4 files make its playlist; the wait after that
+            ' (kernel32's Sleep, BuildPlayListForBaseDir) throws here.
+            Assert.Throws(Of DllNotFoundException)(Sub() ctrl.autoTraverseBaseFolder())
+            Assert.True(Child(ctrl, "AdMpegVideoCtrl").Visible)
+            Assert.False(Child(ctrl, "jpegVideo_Picture").Visible)
+
+            CType(Child(ctrl, "zbtnPlay"), Button).PerformClick()
+            Dim until As DateTime = DateTime.Now.AddSeconds(30)
+            While Not label.Text.Contains("10:00:02") AndAlso DateTime.Now < until
+                Application.DoEvents()
+                Threading.Thread.Sleep(5)
+            End While
+            Assert.Contains("10:00:02", label.Text)  ' each second shown, from the file's name on
+            CType(Child(ctrl, "zbtnPause"), Button).PerformClick()
+            Dim player = CType(Child(ctrl, "AdMpegVideoCtrl"), PelneMex.VideoControls.ADMpegVideo)
+            Assert.True(player.PAUSE)
+            CType(Child(ctrl, "zbtnStop"), Button).PerformClick()
+            OnlyWindowsDllErrors(tree)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub PrintsAndCopiesTheFrameOnView()
+        Using tree As New RecordingTree(),
+              form As Form = Show(New localRecPlayback.localRecPlaybackCtrl())
+            Dim ctrl = CType(form.Controls(0), localRecPlayback.localRecPlaybackCtrl)
+            Dim picture = CType(Child(ctrl, "jpegVideo_Picture"), PictureBox)
+            picture.Image = New Bitmap(40, 30)
+            Using g As Graphics = Graphics.FromImage(picture.Image)
+                g.Clear(Color.Red)
+            End Using
+
+            Dim copied As Integer = 0
+            AddHandler ctrl.ImageInClipboard, Sub(s, e) copied += 1
+            CType(Child(ctrl, "zbtnSnapshot"), Button).PerformClick()
+            Assert.Equal(1, copied)  ' (Mono's clipboard gives no image back to read)
+
+            ' Mono prints through a CUPS printer (none here), so the page goes to the PrintPage handlers on a bitmap.
+            Dim doc = CType(ctrl.GetType().GetProperty("image_print", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(ctrl), Printing.PrintDocument)
+            Using page As New Bitmap(100, 100), g As Graphics = Graphics.FromImage(page)
+                Invoke(doc, "OnPrintPage", New Printing.PrintPageEventArgs(g, New Rectangle(0, 0, 100, 100), New Rectangle(0, 0, 100, 100), New Printing.PageSettings()))
+                Assert.Equal(Color.Red.ToArgb(), page.GetPixel(30, 20).ToArgb())
+            End Using
+            Assert.Empty(tree.Messages)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub EachPropertyRaisesItsChangeEventAndDropsAreHandedOn()
+        Using ctrl As New localRecPlayback.localRecPlaybackCtrl()
+            Dim raised As New List(Of String)
+            AddHandler ctrl.VIDEO_PATHChange, Sub() raised.Add("VIDEO_PATH")
+            AddHandler ctrl.VZ_NAMEChange, Sub() raised.Add("VZ_NAME")
+            AddHandler ctrl.CAMERA_INDEXChange, Sub() raised.Add("CAMERA_INDEX")
+            AddHandler ctrl.VZ_MAC_ADDRESSChange, Sub() raised.Add("VZ_MAC_ADDRESS")
+            AddHandler ctrl.INITIAL_FRAMES_PER_SECChange, Sub() raised.Add("INITIAL_FRAMES_PER_SEC")
+            AddHandler ctrl.BackColorChange, Sub() raised.Add("BackColor")
+            AddHandler ctrl.LocalRecPlayback_DragDropped, Sub() raised.Add("dropped")
+            ctrl.VIDEO_PATH = "rec"
+            ctrl.VZ_NAME = "nvr1"
+            ctrl.CAMERA_INDEX = "3"
+            ctrl.VZ_MAC_ADDRESS = "00:11"
+            ctrl.INITIAL_FRAMES_PER_SEC = "12"
+            ctrl.BackColor = Color.Black
+            Invoke(Child(ctrl, "PanelFill"), "OnDragDrop", New DragEventArgs(Nothing, 0, 0, 0, DragDropEffects.Move, DragDropEffects.Move))
+            Assert.Equal({"VIDEO_PATH", "VZ_NAME", "CAMERA_INDEX", "VZ_MAC_ADDRESS", "INITIAL_FRAMES_PER_SEC", "BackColor", "dropped"}, raised)
+            ' The labels come from the control's string table.
+            Assert.Equal("Start date", Child(ctrl, "startDate_Lbl").Text)
+            Assert.Equal("Speed (FPS)", Child(ctrl, "playbackSpeed_FPS_Lbl").Text)
+        End Using
+    End Sub
+End Class
