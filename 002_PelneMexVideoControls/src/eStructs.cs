@@ -4,7 +4,7 @@ using System.Drawing;
 
 namespace PelneMex.VideoControls
 {
-    internal class imageData
+    public class imageData
     {
         private byte[] imgData;		//data of image
         private Bitmap imgBmp;      //Bitmap Image
@@ -49,7 +49,7 @@ namespace PelneMex.VideoControls
     /// One second of video. It holds 30 fixed frame slots, matching MAX_FRAME_RATE in
     /// containerData, and NoOfFrames tells how many are meant to be read.
     /// </summary>
-    internal class secondData
+    public class secondData
     {
         private DateTime dtTime;	//time stamp of second of data object 
         private ArrayList alSecond; //array of image data objects 

@@ -13,6 +13,7 @@ namespace com.mivibex.Playback
         using static PelneMex.CommonLib;
         using System.Runtime.InteropServices;
         using JaldeVan;
+        using PelneMex.VideoControls;
     #endregion references
 
     public partial class PelreTec: UserControl

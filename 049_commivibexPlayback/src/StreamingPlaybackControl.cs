@@ -6,6 +6,7 @@ using System.Drawing;
 using System.Drawing.Imaging;
 using System.Windows.Forms;
 using System.Runtime.InteropServices;
+using PelneMex.VideoControls;
 
 namespace com.mivibex.Playback
 {

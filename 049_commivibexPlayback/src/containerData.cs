@@ -3,6 +3,7 @@ using System.IO;
 using System.Net;
 using System.Text;
 using System.Threading;
+using PelneMex.VideoControls;
 
 namespace com.mivibex.Playback
 {

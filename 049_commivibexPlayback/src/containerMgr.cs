@@ -1,5 +1,6 @@
 using System;
 using System.Threading;
+using PelneMex.VideoControls;
 
 namespace com.mivibex.Playback
 {
