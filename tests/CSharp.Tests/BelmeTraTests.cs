@@ -105,8 +105,7 @@ namespace CSharp.Tests
                 h.View.playVideo(CommonLib.PlayerMode.Live);
                 var acc = h.Field<AxNVRVIDEOLib.AxVelnerioVideoCtrl>("ACCLiveVideoCtrl");
                 acc.OnUnexpectedDroppedConnection += (s, e) => dropped.Add(e.bstrURL);
-                Assert.True(h.Wait(() => acc.Visible && Bright(acc) > 0), "no picture; status " + h.Status);
-                Assert.Equal("", h.Status);
+                Assert.True(h.Wait(() => acc.Visible && Bright(acc) > 0 && h.Status == ""), "no picture, or status still " + h.Status);
 
                 h.Nvr.Stop();
                 Assert.True(h.Wait(() => h.Status.StartsWith("Retrying-")), "status " + h.Status);
