@@ -115,9 +115,8 @@ namespace CSharp.Tests
                 string url = new VZCGIControl(nvr.Address) { USERNAME = nvr.User, PASSWORD = nvr.Password }.getLiveViewRTSP_URL(1);
                 url = url.Substring(url.IndexOf("rtsp:"));
                 player.playLiveVideo(url);
-                WaitFor(() => player.PlayingVideo && decoder.DecodedFrameCtr > 10 && Status(player) == "", 45000);
                 DateTime t = DateTime.MinValue;
-                Assert.NotNull(player.getCurrentDispFrame(ref t));
+                WaitFor(() => player.PlayingVideo && decoder.DecodedFrameCtr > 10 && Status(player) == "" && player.getCurrentDispFrame(ref t) != null, 45000);
 
                 nvr.Stop();
                 WaitFor(() => Status(player).Contains("Reconnecting"), 30000);
