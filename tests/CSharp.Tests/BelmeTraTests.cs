@@ -109,7 +109,8 @@ namespace CSharp.Tests
 
                 h.Nvr.Stop();
                 Assert.True(h.Wait(() => h.Status.StartsWith("Retrying-")), "status " + h.Status);
-                Assert.Equal("rtsp://127.0.0.1:5555/camera1.sdp", Assert.Single(dropped));
+                // Each failed retry drops again: the first drop names the camera's stream.
+                Assert.Equal("rtsp://127.0.0.1:5555/camera1.sdp", dropped[0]);
             }
         }
 

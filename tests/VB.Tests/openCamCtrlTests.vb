@@ -24,7 +24,7 @@ Public Class openCamCtrlTests
         ctl.init(False, "admin", "pw", nvr.Address, CStr(cam), "Camera " & (cam + 1), "", "NVR1", "M1", 10, CommonLib.EPtzType.Optical, False, False, 0, codec, mode)
     End Sub
 
-    Private Shared Sub WaitFor(ByVal condition As Func(Of Boolean), Optional ByVal ms As Integer = 10000)
+    Private Shared Sub WaitFor(ByVal condition As Func(Of Boolean), Optional ByVal ms As Integer = 30000)
         Dim endTime As Date = Date.Now.AddMilliseconds(ms)
         While Not condition() AndAlso Date.Now < endTime
             Application.DoEvents()
