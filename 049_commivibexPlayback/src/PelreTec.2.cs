@@ -188,8 +188,8 @@ namespace com.mivibex.Playback {
 				bDirectionChanged = false;
 
 				// A new display thread starts only when no earlier one is alive. Otherwise the old
-				// thread is woken so it can exit, and this call returns without starting playback,
-				// so the caller has to call showVideo again.
+				// thread is woken so it can exit, and this call returns and is made again from the
+				// message loop: the old thread needs this lock and the UI thread to get to its exit.
 				if ((mTDisplayThread == null) || bIsDisplayThreadAlive.Equals(false)) {
 					bAbortDisplayThread = false;
 				} else {
@@ -199,6 +199,7 @@ namespace com.mivibex.Playback {
 					}
 					if (mobjContainerMgr != null)
 						mobjContainerMgr.pulseFetchSync();
+					BeginInvoke(new MethodInvoker(delegate { showVideo(piYear, piMonth, piDay, piHour, piMin, piStartSec); }));
 					return;
 				}
 
