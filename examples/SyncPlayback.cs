@@ -8,10 +8,10 @@ namespace Examples
 {
     /// <summary>Examples.exe SyncPlayback [cameras 1|2|4|9|16] [sync|single] [minutesAgo] [nvrAddress user password]:
     /// 050's SyncPlayback with one tile a camera of the NVR (the stand-in NVR started here when no address is given;
-    /// its cameras 0 and 2 are MJPEG). "sync" (the default) plays every tile from the same second, the start
-    /// time of the control's sync bar (the time it was made; choose another there and press Search), and keeps
-    /// them in step; "single" lays out the per-camera bar and plays every tile on its own from minutesAgo (default
-    /// 5) before now. The control's own bars have search, play, pause, stop, reverse/forward, speed, next frame,
+    /// its cameras 0 and 2 are MJPEG). Both play from minutesAgo (default 5) before now: "sync" (the default)
+    /// picks that start on the control's sync bar, plays every tile from it and keeps them in step (choose
+    /// another start there and press Search); "single" lays out the per-camera bar and plays every tile on its
+    /// own. The control's own bars have search, play, pause, stop, reverse/forward, speed, next frame,
     /// snapshots and ISO export.</summary>
     public static class SyncPlayback
     {
@@ -38,22 +38,19 @@ namespace Examples
                     view.init(slot, address, cam, "Camera " + (cam + 1), "", "NVR", user, password, sync, false, false, 0,
                         CommonLib.VideoCodec.MJPEG, "");
                 }
-                try
+                if (sync)
                 {
-                    if (sync)
-                    {
-                        view.startPlayback();
-                    }
-                    else
-                    {
-                        view.APPLY_ALL = true;
-                        view.PlaybackVideo(start, start.AddMinutes(10));
-                    }
+                    // The start is picked on the sync bar, as the user does there.
+                    ((DateTimePicker)view.Controls.Find("dtSyncStartDate", true)[0]).Value = start.Date;
+                    ((ComboBox)view.Controls.Find("cmbSyncHour", true)[0]).SelectedIndex = start.Hour;
+                    ((ComboBox)view.Controls.Find("cmbSyncMin", true)[0]).SelectedIndex = start.Minute;
+                    ((ComboBox)view.Controls.Find("cmbSyncSec", true)[0]).SelectedIndex = start.Second;
+                    view.startPlayback();
                 }
-                catch (Exception ex)
+                else
                 {
-                    // Here 024's playVideo stops at kernel32's GlobalMemoryStatusEx, which Mono lacks.
-                    Console.WriteLine("playback did not start: " + ex.Message);
+                    view.APPLY_ALL = true;
+                    view.PlaybackVideo(start, start.AddMinutes(10));
                 }
             };
             form.FormClosed += (s, e) => { view.stopPlayback(); if (nvr != null) nvr.Stop(); };

@@ -2351,6 +2351,13 @@ namespace PelneMex.VideoControls
                 // Must come first: it picks the visible bottom bar and sets DRAW_HEIGHT, which
                 // every layout method below sizes views against.
                 IsSyncPlayback = pbSyncPlayback;
+                // The per-camera bar's list gets one NOCAMERA entry a slot, as the sync list below
+                // (before case 1 selects its entry).
+                if (IsSyncPlayback.Equals(false))
+                {
+                    lbCameras.Items.Clear();
+                    for (int i = 0; i < piTotalCameras; i++) lbCameras.Items.Add(NOCAMERA);
+                }
                 switch (piTotalCameras)
                 {
                     case 0:

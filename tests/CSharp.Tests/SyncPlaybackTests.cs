@@ -54,6 +54,73 @@ namespace CSharp.Tests
                 CommonLib.VideoCodec.MJPEG, "");
         }
 
+        /// <summary>Picks a start on the control's own bar (sync or per-camera) and presses its Search, as the user does.</summary>
+        private static void Search(SyncPlayback sp, bool sync, DateTime start)
+        {
+            string bar = sync ? "Sync" : "";
+            Field<DateTimePicker>(sp, sync ? "dtSyncStartDate" : "dtTimePickStartDate").Value = start.Date;
+            Field<ComboBox>(sp, "cmb" + bar + "Hour").SelectedIndex = start.Hour;
+            Field<ComboBox>(sp, "cmb" + bar + "Min").SelectedIndex = start.Minute;
+            Field<ComboBox>(sp, "cmb" + bar + "Sec").SelectedIndex = start.Second;
+            Field<Button>(sp, sync ? "btnSyncSearch" : "btnSearch").PerformClick();
+        }
+
+        /// <summary>The NVR's minute that began the given seconds ago.</summary>
+        private static DateTime Ago(NvrServer nvr, int seconds)
+        {
+            DateTime t = nvr.Now.AddSeconds(-seconds);
+            return t.AddTicks(-(t.Ticks % TimeSpan.TicksPerMinute));
+        }
+
+        /// <summary>Nine cameras played one by one (not synchronised): every tile plays from the chosen start.</summary>
+        [Fact]
+        public void NineCamerasPlayEachOnItsOwn()
+        {
+            using (var nvr = new NvrServer(NvrServer.FreePort(), "admin", "pw").Start())
+            using (var form = new Form())
+            {
+                var sp = Show(form);
+                sp.createLayout(9, false);
+                for (short slot = 0; slot < 9; slot++)
+                    Load(sp, nvr, slot, slot % 2 * 2, false);
+                sp.APPLY_ALL = true;
+                DateTime start = Ago(nvr, 120);
+                Search(sp, false, start);
+                var tiles = Tiles(sp);
+                WaitFor(() => tiles.All(t => t.getCurrPlaybackTime() > start));
+                Assert.All(tiles, t => Assert.True(t.getCurrPlaybackTime() < start.AddSeconds(60)));
+                sp.stopPlayback();
+            }
+        }
+
+        /// <summary>Four cameras synchronised: each tile shows its next second only after all have shown the current
+        /// one, so a tile held on its second holds the others.</summary>
+        [Fact]
+        public void SynchronisedTilesWaitForEachOtherEverySecond()
+        {
+            using (var nvr = new NvrServer(NvrServer.FreePort(), "admin", "pw").Start())
+            using (var form = new Form())
+            {
+                var sp = Show(form);
+                sp.createLayout(4, true);
+                for (short slot = 0; slot < 4; slot++)
+                    Load(sp, nvr, slot, slot % 2 * 2, true);
+                DateTime start = Ago(nvr, 120);
+                Search(sp, true, start);
+                var tiles = Tiles(sp);
+                WaitFor(() => tiles.All(t => t.getCurrPlaybackTime() > start.AddSeconds(2)));
+
+                tiles[0].issuePlaybackCommand(CommonLib.PlaybackCmd.Pause, CommonLib.PlaybackSpeed.SpeedNormal);
+                Pump(1500);
+                DateTime held = tiles[0].getCurrPlaybackTime();
+                Pump(2000);
+                Assert.All(tiles, t => Assert.True(t.getCurrPlaybackTime() <= held.AddSeconds(1), t.getCurrPlaybackTime() + " past " + held));
+                tiles[0].issuePlaybackCommand(CommonLib.PlaybackCmd.Play, CommonLib.PlaybackSpeed.SpeedNormal);
+                WaitFor(() => tiles.All(t => t.getCurrPlaybackTime() > held.AddSeconds(2)));
+                sp.stopPlayback();
+            }
+        }
+
         [Fact]
         public void LayoutsPlaceOneTileASlotSideBySide()
         {
