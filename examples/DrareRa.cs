@@ -11,7 +11,8 @@ namespace Examples
 {
     /// <summary>Examples.exe DrareRa [layout, e.g. FourCam] [nvrAddress user password]: 051's ViewControl, the video
     /// wall, on the cameras of the NVR (the stand-in NVR started here when no address is given). Even slots show
-    /// live video, odd slots the last ten minutes of recording; the remote-control panel below drives the slot
+    /// live video, odd slots recordings from 10, 9, 8 ... minutes ago (the Sync button of a recorded tile's tool bar
+    /// plays every recorded slot from that tile's second); the remote-control panel below drives the slot
     /// clicked last (transport, speed, step, time jump; PTZ and presets for a live slot). A stand-in database
     /// (RemotingHost, started here) holds three events of camera 2, which the event timeline of a playback slot of
     /// that camera marks when it is clicked. Buttons: alert on slot 0 (with sound), acknowledge all, print slot 0,
@@ -82,8 +83,9 @@ namespace Examples
                     bool live = slot % 2 == 0;
                     view.init(slot, "http://", user, password, address, cam.ToString(), "Camera " + (cam + 1), "", "NVR", "", 15, "",
                         cam % 2 == 0, false, false, 0, null, CommonLib.VideoCodec.MJPEG, live ? CommonLib.PlayerMode.Live : CommonLib.PlayerMode.RecVideo);
+                    DateTime from = start.AddMinutes(slot / 2);
                     if (!live)
-                        view.setSearchParams(slot, start.Year, start.Month, start.Day, start.Hour, start.Minute, start.Second, start.AddMinutes(10), "");
+                        view.setSearchParams(slot, from.Year, from.Month, from.Day, from.Hour, from.Minute, from.Second, start.AddMinutes(10), "");
                     view.showVideo(slot);
                 }
             };

@@ -330,9 +330,15 @@ namespace CSharp.Tests
             Call("txtMapName_Leave", map, EventArgs.Empty);
         }
 
-        /// <summary>The camera is handed to 051's ViewControl (side panel) and to 024's openCameraCtrl in the hover
-        /// window with the NVR's address, index and name. (The stream itself does not start here: 024's playVideo
-        /// first asks kernel32's GlobalMemoryStatusEx for the free memory, openCameraCtrl.vb:2565.)</summary>
+        private static void WaitFor(Func<bool> condition)
+        {
+            DateTime end = DateTime.Now.AddSeconds(20);
+            while (!condition() && DateTime.Now < end) { Application.DoEvents(); System.Threading.Thread.Sleep(20); }
+            Assert.True(condition());
+        }
+
+        /// <summary>The camera's live video plays in 051's ViewControl (side panel) and in 024's openCameraCtrl in
+        /// the hover window, with the NVR's address, index and name; stop and closing the window end the stream.</summary>
         [Fact]
         public void LiveVideoOfACameraGoesToThePanelAndToTheSpotWindow()
         {
@@ -345,8 +351,10 @@ namespace CSharp.Tests
             Assert.Equal(20, panel.getCAM_FPS(0));
             Assert.Equal("Live Video: Camera 1", F<Label>("lbLiveVideo").Text);
             Assert.True(map.IsPlayingVideo);
+            WaitFor(() => panel.getTridentMJPGImage(0) != null && nvr.LiveUids.Count == 1);
             F<ZButton.ZButton>("btnStop").PerformClick();
             Assert.False(map.IsPlayingVideo);
+            WaitFor(() => nvr.LiveUids.Count == 0);
 
             // In reader mode the mouse over a camera of the map shows it in the hover window.
             files.Enqueue(Picture("floor.png"));
@@ -361,8 +369,10 @@ namespace CSharp.Tests
             Assert.Equal("Camera 2", spot.Text);
             openCamCtrl.openCameraCtrl viewer = (openCamCtrl.openCameraCtrl)spot.Controls["openCamCtrl_Spot"];
             Assert.Equal(new[] { nvr.Address, "1", "Camera 2" }, new[] { viewer.NVR_IPADDR, viewer.CAM_INDEX, viewer.CAM_NAME });
+            WaitFor(() => viewer.getCurrentDispFrame() != null && nvr.LiveUids.Count == 1);
             map.closeSpotWindow();
             Assert.False(spot.Visible);
+            WaitFor(() => nvr.LiveUids.Count == 0);
         }
 
         [Fact]

@@ -110,6 +110,49 @@ namespace CSharp.Tests
             }
         }
 
+        /// <summary>Presses a button of a tile's viewer as the user does (its MouseDown).</summary>
+        private static void Press(Control tile, string button)
+        {
+            Fire(Find(tile, button), "OnMouseDown", new MouseEventArgs(MouseButtons.Left, 1, 2, 2, 0));
+        }
+
+        [Fact]
+        public void SlotsShowLiveAndRecordedVideoSyncAndPrint()
+        {
+            using (var nvr = new NvrServer(NvrServer.FreePort(), "admin", "pw").Start())
+            using (var form = new Form())
+            {
+                var vc = Show(form, ViewControl.ViewLayout.FourCam);
+                DateTime start = nvr.Now.AddMinutes(-2);
+                start = start.AddTicks(-(start.Ticks % TimeSpan.TicksPerSecond));
+                for (short slot = 0; slot < 4; slot++)
+                {
+                    Load(vc, nvr, slot, slot / 2 * 2, slot % 2 == 0 ? CommonLib.PlayerMode.Live : CommonLib.PlayerMode.RecVideo);
+                    if (slot % 2 == 1)
+                        Window(vc, slot, start.AddSeconds(slot * 30), start.AddMinutes(5));
+                    vc.showVideo(slot);
+                }
+                var tiles = Tiles(vc);
+                WaitFor(() => tiles[0].getCurrentDispFrame() != null && tiles[2].getCurrentDispFrame() != null);
+                WaitFor(() => tiles[1].getCurrPlaybackTime() > start.AddSeconds(30) && tiles[3].getCurrPlaybackTime() > start.AddSeconds(90));
+
+                // Sync on slot 3: every playback slot goes on from slot 3's second.
+                DateTime at = tiles[3].getCurrPlaybackTime();
+                Press(tiles[3], "btnSync");
+                WaitFor(() => tiles[1].getCurrPlaybackTime() > at && tiles[3].getCurrPlaybackTime() > at);
+                DateTime one = tiles[1].getCurrPlaybackTime(), three = tiles[3].getCurrPlaybackTime();
+                Assert.True(Math.Abs((one - three).TotalSeconds) < 5, one + " / " + three);
+                WaitFor(() => tiles[1].getCurrPlaybackTime() > one.AddSeconds(1) && tiles[3].getCurrPlaybackTime() > three.AddSeconds(1));
+
+                vc.printContents(1);
+                Form print = Application.OpenForms.Cast<Form>().Single(f => f.Name == "frmPrintFrame");
+                Assert.StartsWith("Video Frame: Camera 1", print.Text);
+                Assert.NotNull(((PictureBox)Find(print, "picCurrentFrame")).Image);
+                print.Close();
+                vc.stopVideo(false);
+            }
+        }
+
         [Fact]
         public void AlertsShowAndAcknowledgePerSlot()
         {
