@@ -16,7 +16,7 @@ namespace Examples
         public static void Run(string[] args)
         {
             bool uninstall = args.Any(a => a.Equals("/u", StringComparison.OrdinalIgnoreCase));
-            string name = args.Last(a => !a.StartsWith("/"));
+            string name = args.Last(a => !a.StartsWith("/") || File.Exists(a));
             Assembly asm = File.Exists(name) ? Assembly.LoadFrom(name) : Assembly.Load(name);
             // Windows' InstallContext drops the leading '/' or '-' of a switch; Mono's keeps it.
             string[] switches = args.Where(a => a.StartsWith("/") && a.Contains("=")).Select(a => a.Substring(1)).ToArray();
@@ -25,6 +25,8 @@ namespace Examples
             {
                 var installer = (Installer)Activator.CreateInstance(type);
                 installer.Context = new InstallContext(null, switches);
+                // Mono's InstallContext lowercases the values too; Windows' keeps them (paths, here).
+                foreach (string s in switches) installer.Context.Parameters[s.Remove(s.IndexOf('='))] = s.Substring(s.IndexOf('=') + 1);
                 try
                 {
                     if (uninstall) installer.Uninstall(null); else installer.Install(new Hashtable());
