@@ -15,7 +15,8 @@ namespace Examples
     /// getLiveViewRTSP_URL); outage: the same, and the NVR goes away after 8 s and comes back 12 s later, the player
     /// reconnects; nvr: the recording of the minute before last, downloaded from the NVR and played; file and
     /// playlist: local MPEG-4 clips named as the NVR names them (cam-yyyy-MM-dd-HH_mm_ss.mp4). Keys: space pause,
-    /// R reverse, F forward, 1-5 speed, N next frame, S next second, T theme, A alert text, P print frame to a file.</summary>
+    /// R reverse, F forward, 1-5 speed, N next frame, S next second, T theme, A alert text, P print frame to a file,
+    /// E fisheye mode (FishEyeCam 0, 1, 2, as the tool bar's fisheye button).</summary>
     public static class ADMpegVideo
     {
         public static void Run(string[] args)
@@ -96,6 +97,7 @@ namespace Examples
                         case Keys.S: player.ShowNextSecond = true; break;
                         case Keys.T: player.THEME = (short)(player.THEME == 1 ? 2 : 1); break;
                         case Keys.A: player.setAlertText("ALERT camera " + cam); player.setAlertTextVisible(true); break;
+                        case Keys.E: player.FishEyeCam = (player.FishEyeCam + 1) % 3; Console.WriteLine("FishEyeCam " + player.FishEyeCam); break;
                         case Keys.P:
                             DateTime shown = DateTime.MinValue;
                             System.Drawing.Bitmap frame = player.getCurrentDispFrame(ref shown);

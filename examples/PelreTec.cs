@@ -7,19 +7,24 @@ using PelneMex;
 
 namespace Examples
 {
-    /// <summary>Examples.exe PelreTec [camIndex] [secondsAgo] [sync] [nvrAddress user password]: recorded playback of one
-    /// camera (of the stand-in NVR started here when no address is given) from secondsAgo (default 60) for 30
+    /// <summary>Examples.exe PelreTec [camIndex] [secondsAgo] [play|sync|ipp|fisheye1|fisheye2] [nvrAddress user password]:
+    /// recorded playback of one camera (of the stand-in NVR started here when no address is given) from secondsAgo (default 60) for 30
     /// seconds, then PbThread_End stops it. The control's tool bar (shown when the mouse is over it) has search,
     /// play, pause, stop, reverse, forward and speed; the buttons below step a frame, toggle the live thumbnail,
     /// the alert text and the theme, zoom in digitally and save the frame on view (getCurrentDispFrame) to a PNG
-    /// file. "sync" plays in synchronised mode, the example answering each FinDisplayingSec with CANDISPSEC.</summary>
+    /// file. "sync" plays in synchronised mode, the example answering each FinDisplayingSec with CANDISPSEC; "ipp" decodes
+    /// through the accelerated JPEG decoder (init's useIpp); "fisheye1"/"fisheye2" set FishEyeCam (horizontal/dome), whose
+    /// frames go through the dewarping engine (both stand-ins in stubs/NativeDlls). The fisheye library is loaded as 039
+    /// loads it, so the control's fisheye button switches the mode.</summary>
     public static class PelreTec
     {
         public static void Run(string[] args)
         {
             int cam = args.Length > 0 ? int.Parse(args[0]) : 0;
             int ago = args.Length > 1 ? int.Parse(args[1]) : 60;
-            bool sync = args.Length > 2 && args[2] == "sync";
+            string mode = args.Length > 2 ? args[2] : "play";
+            bool sync = mode == "sync";
+            int fishEye = mode.StartsWith("fisheye") ? int.Parse(mode.Substring(7)) : 0;
             NvrServer nvr = args.Length > 3 ? null : new NvrServer(NvrServer.FreePort(), "admin", "admin").Start();
             string address = nvr != null ? nvr.Address : args[3], user = args.Length > 4 ? args[4] : "admin", password = args.Length > 5 ? args[5] : "admin";
 
@@ -59,7 +64,7 @@ namespace Examples
             };
             form.Load += (s, e) =>
             {
-                view.init(address, cam, "Camera " + (cam + 1), "", user, password, sync, false, false, 0, false);
+                view.init(address, cam, "Camera " + (cam + 1), "", user, password, sync, mode == "ipp", false, fishEye, true);
                 view.showButtons(true, false, true, true, true, true, true);
                 view.setAlertText("MOTION");
                 view.setRaiseEventForEverySecond(true);

@@ -376,7 +376,7 @@ namespace CSharp.Tests
                 Assert.NotSame(plain, bar.BackgroundImage);
                 Assert.NotNull(bar.BackgroundImage);
 
-                // Fisheye: the mode is kept; LSDotNetSupport (a Windows DLL) is not here and its failure is logged.
+                // Fisheye: the mode is kept (002 makes no source record in the dewarping engine; its frames play as they are).
                 Fire(Part<Button>(player, "btnFishEye"), "OnMouseDown", MouseButtons.Left, 2, 2);
                 Assert.Equal(1, player.FishEyeCam);
 

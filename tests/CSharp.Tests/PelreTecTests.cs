@@ -14,14 +14,14 @@ namespace CSharp.Tests
     public class PelreTecTests
     {
         /// <summary>The control on a shown form, set up as 039 sets it up for camera 0 of the stand-in NVR.</summary>
-        private static PelreTec Show(Form form, NvrServer nvr, bool sync = false)
+        private static PelreTec Show(Form form, NvrServer nvr, bool sync = false, bool useIpp = false, int fishEye = 0)
         {
             CommonLib.Encrypted(false);
             var ctl = new PelreTec { Size = new Size(352, 288) };
             form.ClientSize = ctl.Size;
             form.Controls.Add(ctl);
             form.Show();
-            ctl.init(nvr.Address, 0, "Camera 1", "", "admin", "pw", sync, false, false, 0, false);
+            ctl.init(nvr.Address, 0, "Camera 1", "", "admin", "pw", sync, useIpp, false, fishEye, true);
             return ctl;
         }
 
@@ -263,6 +263,66 @@ namespace CSharp.Tests
                 ctl.setAlertTextVisible(true);
                 Pump(500);
                 Assert.True(redOnScreen() > 20);
+                ctl.stopPlayback();
+            }
+        }
+
+        /// <summary>Pixels of a picture near a colour.</summary>
+        private static int Count(Bitmap b, Color c)
+        {
+            int n = 0;
+            for (int y = 0; y < b.Height; y++)
+                for (int x = 0; x < b.Width; x++)
+                {
+                    Color p = b.GetPixel(x, y);
+                    if (Math.Abs(p.R - c.R) + Math.Abs(p.G - c.G) + Math.Abs(p.B - c.B) < 40) n++;
+                }
+            return n;
+        }
+
+        /// <summary>The frame on view after a second of play: camera 0's shade with its orange mark.</summary>
+        private static Bitmap PlayedFrame(PelreTec ctl)
+        {
+            DateTime start = SecondsAgo(30), t = DateTime.MinValue;
+            Play(ctl, start);
+            WaitFor(() => ctl.CURR_DISP_TIME >= start.AddSeconds(1));
+            ctl.PAUSE = true;
+            Pump(300);
+            Bitmap frame = ctl.getCurrentDispFrame(ref t);
+            Assert.NotNull(frame);
+            Assert.True(Count(frame, Color.FromArgb(40, 60, 90)) > frame.Width * frame.Height / 2);
+            Assert.True(Count(frame, Color.Orange) > frame.Width * frame.Height / 200);
+            return frame;
+        }
+
+        [Fact]
+        public void AFisheyeCameraPlaysThroughTheDewarpingEngine()
+        {
+            using (var nvr = new NvrServer(NvrServer.FreePort(), "admin", "pw").Start())
+            using (var form = new Form())
+            {
+                var ctl = Show(form, nvr, fishEye: 1);
+                using (Bitmap frame = PlayedFrame(ctl))
+                    Assert.Equal(new Size(600, 400), frame.Size);
+                using (var shot = new Bitmap(ctl.Width, 200))
+                {
+                    using (Graphics g = Graphics.FromImage(shot))
+                        g.CopyFromScreen(ctl.PointToScreen(Point.Empty), Point.Empty, shot.Size);
+                    Assert.True(Count(shot, Color.FromArgb(40, 60, 90)) > shot.Width * shot.Height / 2);
+                }
+                ctl.stopPlayback();
+            }
+        }
+
+        [Fact]
+        public void WithUseIppTheAcceleratedDecoderGivesFramesOfTheControlsSize()
+        {
+            using (var nvr = new NvrServer(NvrServer.FreePort(), "admin", "pw").Start())
+            using (var form = new Form())
+            {
+                var ctl = Show(form, nvr, useIpp: true);
+                using (Bitmap frame = PlayedFrame(ctl))
+                    Assert.Equal(ctl.Size, frame.Size);
                 ctl.stopPlayback();
             }
         }
