@@ -299,6 +299,7 @@ Public Class ZButton
         gp.AddLine(rc.Right - CSng(rc.Height / 2.0) - iOffset, CSng(rc.Bottom), _
                     rc.Left + CSng(rc.Height / 2.0) + iOffset, CSng(rc.Bottom))
         gp.AddArc(rc.Left, rc.Top, rc.Height, rc.Height, 90, 180)
+        gp.CloseFigure()
         Return gp
     End Function
     ''' <summary>

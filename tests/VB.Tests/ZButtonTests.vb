@@ -43,4 +43,53 @@ Public Class ZButtonTests
             Assert.Equal(0, bmp.GetPixel(80, 15).A)  ' the image keeps its size, centred; no pill fill
         End Using
     End Sub
+
+    Private Shared Function OnScreen(ByVal btn As ZButton.ZButton, ByVal x As Integer, ByVal y As Integer) As Color
+        Dim p As Point = btn.PointToScreen(New Point(x, y))
+        Using shot As New Bitmap(1, 1)
+            Using g As Graphics = Graphics.FromImage(shot)
+                g.CopyFromScreen(p, Point.Empty, shot.Size)
+            End Using
+            Return shot.GetPixel(0, 0)
+        End Using
+    End Function
+
+    Private Shared Sub WaitFor(ByVal condition As Func(Of Boolean))
+        Dim until As DateTime = DateTime.Now.AddSeconds(5)
+        While Not condition() AndAlso DateTime.Now < until
+            Application.DoEvents()
+            Threading.Thread.Sleep(20)
+        End While
+    End Sub
+
+    <Fact>
+    Public Sub StaysOnScreenWhenRepaintedAfterHoverAndWhenDisabled()
+        ' The first paint sets the button's Region from its outline; the repaints are clipped to it.
+        Using form As New Form()
+            form.BackColor = Color.Green
+            form.StartPosition = FormStartPosition.Manual
+            form.Location = New Point(0, 0)
+            form.ClientSize = New Size(200, 60)
+            Dim btn As New ZButton.ZButton()
+            btn.Text = ""
+            btn.Bounds = New Rectangle(10, 10, 100, 30)
+            btn.BackgroundGradientTopColor = Color.Red
+            btn.BackgroundGradientBottomColor = Color.Red
+            form.Controls.Add(btn)
+            form.Show()
+            Dim red As Func(Of Boolean) = Function() IsNear(OnScreen(btn, 50, 10), Color.Red)
+            WaitFor(red)
+            Assert.True(red(), OnScreen(btn, 50, 10).ToString())
+
+            btn.GetType().GetMethod("OnMouseEnter", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(btn, {EventArgs.Empty})
+            btn.Update()
+            WaitFor(red)
+            Assert.True(red(), "after hover: " & OnScreen(btn, 50, 10).ToString())
+
+            btn.Enabled = False
+            btn.Update()
+            WaitFor(red)
+            Assert.True(red(), "disabled: " & OnScreen(btn, 50, 10).ToString())
+        End Using
+    End Sub
 End Class
