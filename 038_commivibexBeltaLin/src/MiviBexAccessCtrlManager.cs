@@ -242,9 +242,7 @@ namespace com.mivibex.BeltaLin
                 {
                     OnDeviceListAvailable(null, dlArgs);
                 }
-                // This log line reads readers 0 and 1. A controller with fewer than two readers
-                // throws here, before rescan is queued.
-                CommonLib.logDebugInfo(APPNAME, LOG_DIR_NAME, "discoveryRequest()", "Door 0: " + dlArgs.doorReaders[0].mode + " Door 1: " + dlArgs.doorReaders[1].mode);
+                CommonLib.logDebugInfo(APPNAME, LOG_DIR_NAME, "discoveryRequest()", string.Join(" ", dlArgs.doorReaders.ConvertAll(r => "Door " + r.index + ": " + r.mode).ToArray()));
 
             }
 
