@@ -436,6 +436,8 @@ namespace CreateMapActivex
 
         private void cmbCameras_SelectedIndexChanged(object sender, EventArgs e)
         {
+            // Mono raises this with -1 when Delete removes the selected entry (Windows raises nothing then).
+            if (cmbCameras.SelectedIndex < 0) return;
             CurrLabel = (Label)slLabelList[alCameraIdList[cmbCameras.SelectedIndex]];
             if (CurrLabel != null)
             {

@@ -224,6 +224,12 @@ namespace CSharp.Tests
             Assert.False(F<bool>("blblMouseDown"));
             Call("lblMapTag_MouseDown", door, new MouseEventArgs(MouseButtons.Left, 1, 1, 1, 0));
             Assert.True(F<bool>("blblMouseDown"));
+
+            RightClick(camera);
+            Click("mnuDelete");
+            Assert.Equal(new[] { Controller + "-1" }, map.getCameras(map.getCurrentMapId()).Keys.Cast<string>());
+            Assert.Equal(new[] { "Door 2" }, F<ComboBox>("cmbCameras").Items.Cast<string>());
+            Assert.Equal(new[] { door }, F<PictureBox>("picMap").Controls.Cast<Control>());
         }
 
         [Fact]
