@@ -303,6 +303,8 @@ namespace CreateMapActivex
         {
             if (blblMouseDown)
             {
+                // The drag takes the button's release: cleared before it, or a move queued during it starts another.
+                blblMouseDown = false;
                 if (IsMapReader.Equals(false) || ZViewMode)
                 {
                     CurrLabel.DoDragDrop(CurrLabel, DragDropEffects.Move);
@@ -344,7 +346,6 @@ namespace CreateMapActivex
 
                 }
             }
-            blblMouseDown = false;
         }
 
         private void lblMapTag_GotFocus(object sender, System.EventArgs e)
@@ -492,14 +493,14 @@ namespace CreateMapActivex
 		{
 			if (bpicMouseDown)
 			{
+				bpicMouseDown = false;
 				if (IsMapReader.Equals(false))
 				{
-                    picLink.DoDragDrop(picLink.Image, DragDropEffects.Move);
+                    lblMapLink.DoDragDrop(picLink.Image, DragDropEffects.Move);
 				}
                 else
                     showMessageBox(ERR_READERMODE);
 			}
-			bpicMouseDown = false;
 		}
 		
 		private void lblMapLink_Leave(object sender, System.EventArgs e)
@@ -524,12 +525,12 @@ namespace CreateMapActivex
         {
 			if (bpicMouseDown)
 			{
+				bpicMouseDown = false;
 				if (IsMapReader.Equals(false))
 				{
                     ((PictureBox)sender).DoDragDrop((System.Windows.Forms.PictureBox)sender, DragDropEffects.Move);
 				}
 			}
-			bpicMouseDown = false;
 		}
 
 		private void mnuDelete_Click(object sender, System.EventArgs e)

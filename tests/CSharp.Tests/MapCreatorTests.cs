@@ -330,6 +330,57 @@ namespace CSharp.Tests
             Assert.True(map.isCameraInCurrMap(Cam(nvr, 1)));
         }
 
+        /// <summary>Presses the left button on a control and moves the mouse on it, as a drag starts, with the pointer
+        /// at (x, y) of the map, where the drag drops once, as the button's release does (the source is asked again as
+        /// later replies of the map come in). Returns whether another drag started after the drop had landed (asked by
+        /// moving the pointer, and cancelled).</summary>
+        private bool Drag(Control source, string down, string move, int x, int y)
+        {
+            PictureBox pic = F<PictureBox>("picMap");
+            Cursor.Position = pic.PointToScreen(new Point(x, y));
+            bool asked = false, dropped = false, again = false;
+            DragEventHandler landed = (s, e) => dropped = true;
+            QueryContinueDragEventHandler ask = (s, e) =>
+            {
+                again |= dropped;
+                e.Action = !asked ? DragAction.Drop : dropped ? DragAction.Cancel : DragAction.Continue;
+                asked = true;
+            };
+            pic.DragDrop += landed;
+            source.QueryContinueDrag += ask;
+            F<PictureBox>("picLink").QueryContinueDrag += ask;
+            using (var nudge = new System.Windows.Forms.Timer { Interval = 100 })
+            {
+                nudge.Tick += (s, e) => { if (dropped) Cursor.Position = new Point(Cursor.Position.X ^ 1, Cursor.Position.Y); };
+                nudge.Start();
+                Call(down, source, new MouseEventArgs(MouseButtons.Left, 1, 1, 1, 0));
+                Call(move, source, new MouseEventArgs(MouseButtons.Left, 0, 4, 4, 0));
+            }
+            pic.DragDrop -= landed;
+            source.QueryContinueDrag -= ask;
+            F<PictureBox>("picLink").QueryContinueDrag -= ask;
+            return again;
+        }
+
+        [Fact]
+        public void PlacedDevicesAndMapLinksAreDraggedWithTheMouse()
+        {
+            NewMap();
+            Label camera = Place(Cam(nvr, 0), 50, 60);
+            PictureBox pic = F<PictureBox>("picMap");
+
+            Assert.False(Drag(camera, "lblMapTag_MouseDown", "lblMapTag_MouseMove", 200, 150));
+            Assert.Equal(new Point(200, 150), camera.Location);
+            Assert.Equal(200, ((DeviceInfo)map.getCameras(map.getCurrentMapId())[Cam(nvr, 0)]).X);
+
+            // A map link is dragged from the tool box onto the map, then moved on it.
+            Assert.False(Drag(F<Label>("lblMapLink"), "lblMapLink_MouseDown", "lblMapLink_MouseMove", 300, 100));
+            PictureBox link = pic.Controls.OfType<PictureBox>().Single();
+            Assert.Equal(new Point(300, 100), link.Location);
+            Assert.False(Drag(link, "picMapLink_MouseDown", "picMapLink_MouseMove", 100, 250));
+            Assert.Equal(new Point(100, 250), link.Location);
+        }
+
         private void SetMapName(string name)
         {
             F<TextBox>("txtMapName").Text = name;
