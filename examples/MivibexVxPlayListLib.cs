@@ -1,4 +1,5 @@
 using System;
+using System.Linq;
 using Mivibex.VxPlayListLib;
 
 namespace Examples
@@ -17,9 +18,10 @@ namespace Examples
         public static void Run(string[] args)
         {
             DateTime when;
-            string[] files = args.Length > 0 && !DateTime.TryParse(args[args.Length - 1], out when) ? args
+            int clips = DateTime.TryParse(args.Length > 0 ? args[args.Length - 1] : "", out when) ? args.Length - 1 : args.Length;
+            string[] files = clips > 0 ? args.Take(clips).ToArray()
                 : new[] { @"C:\rec\cam1-2024-03-05-10_00_00.acc", @"C:\rec\cam1-2024-03-05-10_10_00.acc", @"C:\rec\cam1-2024-03-05-10_20_00.acc" };
-            if (!DateTime.TryParse(args.Length > 0 ? args[args.Length - 1] : "", out when)) when = new DateTime(2024, 3, 5, 10, 15, 0);
+            if (clips == args.Length) when = new DateTime(2024, 3, 5, 10, 15, 0);
             var list = new VxPlayList();
             foreach (string f in files)
             {

@@ -25,7 +25,13 @@ namespace Examples
                 { "12345", "rtsp://127.0.0.1:5555/camera1.sdp" },
                 { "67890", "rtsp://127.0.0.1:5556/camera2.sdp" },
             }, path, false);
-            foreach (var kv in CommonNetworkingLib.getCachedRTSPSessionInfo(path))
+            var cached = CommonNetworkingLib.getCachedRTSPSessionInfo(path);
+            if (cached == null)
+            {
+                Console.WriteLine("no sessions cached under " + path + " (the cache is kept under HKEY_CURRENT_USER only)");
+                return;
+            }
+            foreach (var kv in cached)
                 Console.WriteLine("cached session " + kv.Key + " " + kv.Value);
             CommonNetworkingLib.removeCachedRTSPSessionInfo(new Dictionary<string, string> { { "12345", "" } }, path, false);
             Console.WriteLine("after removing 12345: " + string.Join(", ", CommonNetworkingLib.getCachedRTSPSessionInfo(path).Keys));

@@ -23,7 +23,7 @@ namespace Examples
             NvrServer nvr = args.Length > 3 ? null : new NvrServer(NvrServer.FreePort(), "admin", "admin").Start();
             string address = nvr != null ? nvr.Address : args[3], user = args.Length > 4 ? args[4] : "admin", password = args.Length > 5 ? args[5] : "admin";
 
-            var form = new Form { Text = "PelreTec - " + address + " camera " + cam, ClientSize = new Size(420, 350) };
+            var form = new Form { Text = "PelreTec - " + address + " camera " + cam, ClientSize = new Size(490, 350) };
             var view = new com.mivibex.Playback.PelreTec { Dock = DockStyle.Fill };
             var buttons = new FlowLayoutPanel { Dock = DockStyle.Bottom, Height = 30 };
             Button step = new Button { Text = "Step" }, live = new Button { Text = "Live" }, alert = new Button { Text = "Alert" },

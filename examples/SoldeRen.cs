@@ -22,7 +22,7 @@ namespace Examples
             NvrServer nvr = args.Length > 2 ? null : new NvrServer(NvrServer.FreePort(), "admin", "admin").Start();
             string address = nvr != null ? nvr.Address : args[2], user = args.Length > 3 ? args[3] : "admin", password = args.Length > 4 ? args[4] : "admin";
 
-            var form = new Form { Text = "MivibexMJPGControl - " + address + " camera " + cam, ClientSize = new Size(420, 330) };
+            var form = new Form { Text = "MivibexMJPGControl - " + address + " camera " + cam, ClientSize = new Size(480, 330) };
             var view = new MivibexMJPGControl { Dock = DockStyle.Fill, TotalReconnAttempts = 3 };
             var buttons = new FlowLayoutPanel { Dock = DockStyle.Bottom, Height = 30 };
             var alert = new Button { Text = "Alert" };

@@ -13,9 +13,17 @@ namespace Examples
         {
             NvrServer nvr = args.Length < 3 ? new NvrServer(NvrServer.FreePort(), "admin", "admin").Start() : null;
             CommonLib.Encrypted(false);
-            var list = nvr != null ? new TXVZCameraList(nvr.Address, nvr.User, nvr.Password, false, 3000)
-                                   : new TXVZCameraList(args[0], args[1], args[2], false, 3000);
-            Console.WriteLine(list.Count + " cameras:" + list);
+            try
+            {
+                var list = nvr != null ? new TXVZCameraList(nvr.Address, nvr.User, nvr.Password, false, 3000)
+                                       : new TXVZCameraList(args[0], args[1], args[2], false, 3000);
+                Console.WriteLine(list.Count + " cameras:" + list);
+            }
+            catch (System.Net.WebException e)
+            {
+                // A refused login, an error status or a timeout: the list throws and is not built.
+                Console.WriteLine("no camera list: " + e.Message);
+            }
             if (nvr != null) nvr.Stop();
         }
     }
