@@ -85,7 +85,7 @@ namespace Examples
             }
         }
 
-        private static void CreateHandles(Control c)
+        internal static void CreateHandles(Control c)
         {
             IntPtr handle = c.Handle;
             foreach (Control child in c.Controls) CreateHandles(child);

@@ -1,5 +1,6 @@
 using System;
 using System.Drawing;
+using System.IO;
 using System.Windows.Forms;
 using NvrStandIn;
 using PelneMex;
@@ -7,21 +8,23 @@ using PelneMex;
 namespace Examples
 {
     /// <summary>Examples.exe openCamCtrl [MJPEG|MPEG|ACC] [camIndex [address user password]]: 024's camera tile for one
-    /// camera of the stand-in NVR started here (or of the given NVR), set up as a host does it (init, playVideo).
-    /// Under Mono playVideo stops at its memory check (kernel32's GlobalMemoryStatusEx is not there, and the error
-    /// handler then throws on the exception's empty TargetSite), so "Recorded" starts the search of the last minute (setSearchParams,
-    /// showVideoOnPlayback) and the Live button of the playback tool bar (shown under the pointer) switches an
-    /// MJPEG camera to live video. The other buttons: playback commands, the NVR clock and status bar, recording and
-    /// lock status, an alert (right-click its icon to play its video or acknowledge it), PTZ, print, and the
-    /// "not logged in" picture in the browser viewer.</summary>
+    /// camera of the stand-in NVR started here (or of the given NVR), set up as a host does it (init, playVideo): live
+    /// video. For MPEG and ACC the NVR runs on 127.0.0.1:80 (003 BelmeTra takes a plain address and probes RTSP port
+    /// 5554 + camera on it). "Recorded" plays the last minute (setSearchParams, playVideo; MPEG/ACC clips are
+    /// downloaded to the temp folder), "Live" goes back to live video (switchToLive). The other buttons: playback
+    /// commands, the NVR clock and status bar, recording and lock status, an alert (right-click its icon to play its
+    /// video or acknowledge it), PTZ, print, and the "not logged in" picture in the browser viewer.</summary>
     public static class openCamCtrl
     {
         public static void Run(string[] args)
         {
             var codec = args.Length > 0 ? (CommonLib.VideoCodec)Enum.Parse(typeof(CommonLib.VideoCodec), args[0], true) : CommonLib.VideoCodec.MJPEG;
             int cam = args.Length > 1 ? int.Parse(args[1]) : 0;
-            NvrServer nvr = args.Length > 2 ? null : new NvrServer(NvrServer.FreePort(), "admin", "admin").Start();
-            string address = nvr != null ? nvr.Address : args[2], user = args.Length > 3 ? args[3] : "admin", password = args.Length > 4 ? args[4] : "admin";
+            bool plain = codec != CommonLib.VideoCodec.MJPEG;
+            NvrServer nvr = args.Length > 2 ? null : new NvrServer(plain ? 80 : NvrServer.FreePort(), "admin", "admin").Start();
+            if (nvr != null && codec == CommonLib.VideoCodec.ACC) nvr.Camera(cam).Codec = "acc";
+            if (codec == CommonLib.VideoCodec.ACC) ComStandIns.ComServers.Register();   // 023's ACC player reads clips through them
+            string address = nvr != null ? (plain ? "127.0.0.1" : nvr.Address) : args[2], user = args.Length > 3 ? args[3] : "admin", password = args.Length > 4 ? args[4] : "admin";
             CommonLib.Encrypted(false);
 
             var form = new Form { Text = "openCamCtrl - " + address + " camera " + cam, ClientSize = new Size(560, 400) };
@@ -40,9 +43,10 @@ namespace Examples
                 DateTime start = DateTime.Now.AddMinutes(-1);
                 tile.CurrPlayerMode = CommonLib.PlayerMode.RecVideo;
                 tile.setViewerType((short)(codec == CommonLib.VideoCodec.MJPEG ? 3 : 4));
-                tile.setSearchParams(start, start.AddSeconds(50), "");
-                tile.showVideoOnPlayback();
+                tile.setSearchParams(start, start.AddSeconds(50), Path.GetTempPath());
+                tile.playVideo();
             });
+            add("Live", () => tile.switchToLive());
             add("Pause", () => tile.issuePlaybackCommand(CommonLib.PlaybackCmd.Pause, CommonLib.PlaybackSpeed.SpeedNormal));
             add("Play", () => tile.issuePlaybackCommand(CommonLib.PlaybackCmd.Play, CommonLib.PlaybackSpeed.SpeedNormal));
             add("Reverse", () => tile.issuePlaybackCommand(CommonLib.PlaybackCmd.Rewind, CommonLib.PlaybackSpeed.SpeedNormal));
@@ -76,12 +80,12 @@ namespace Examples
             tile.PlaybackFinishedDisplayingSec += (s, t) => Console.WriteLine("displayed " + t);
             form.Load += (s, e) =>
             {
+                BelmeTra.CreateHandles(tile);   // as in the BelmeTra example: 003's status label gets its handle here
                 tile.init(false, user, password, address, cam.ToString(), "Camera " + (cam + 1), "", "NVR", "Model", 10,
                           CommonLib.EPtzType.Optical, false, false, 0, codec, CommonLib.PlayerMode.Live);
                 tile.showButtons(true, false, true, true, true, false, true, true, true);
                 tile.setToolBarHover(true);
-                try { tile.playVideo(); }
-                catch (NullReferenceException ex) { Console.WriteLine("playVideo: " + ex.Message + " (its memory check needs kernel32)"); }
+                tile.playVideo();
             };
             form.FormClosed += (s, e) => { tile.stopVideo(); if (nvr != null) nvr.Stop(); };
             Application.Run(form);

@@ -2252,10 +2252,10 @@ Public Class openCameraCtrl
                 ' FormatException is swallowed and nothing plays.
                 strTime = mVZCGICtrl.getZerverTime(0)
                 If strTime IsNot Nothing And Len(strTime) <> 0 Then
-                    dtAlertTime = Date.Parse(strTime)
+                    dtAlertTime = Date.Parse(strTime).AddMinutes(-1)
                     setSearchParams(dtAlertTime.Year, dtAlertTime.Month, dtAlertTime.Day, _
-                                    dtAlertTime.Hour, dtAlertTime.Minute - 1, 0, _
-                                    dtAlertTime.AddMinutes(1))
+                                    dtAlertTime.Hour, dtAlertTime.Minute, 0, _
+                                    dtAlertTime.AddMinutes(2))
                     ' The mode is set before the viewer switch so the overlays are hidden for
                     ' recorded video.
                     CurrPlayerMode = PelneMex.CommonLib.PlayerMode.RecVideo

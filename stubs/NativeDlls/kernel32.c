@@ -1,7 +1,9 @@
 /* Stand-in for the Windows system DLL kernel32, built as libkernel32.so (Mono loads DllImport("kernel32")
    and Declare ... Lib "kernel32" under that name). Only the functions that the parts call:
    GlobalMemoryStatusEx (024 openCameraCtrl, the memory check before playing), Sleep (036 and 017
-   sysFunctions) and GetLocaleInfoA with LOCALE_SENGLANGUAGE (024 winAPICalls.GetLocaleString). */
+   sysFunctions) and GetLocaleInfoA with LOCALE_SENGLANGUAGE (024 winAPICalls.GetLocaleString).
+   The memory figures come from /proc/meminfo, or from a file in its format that the environment variable
+   KERNEL32_MEMINFO names (set by a test only, to give 024 a low figure). */
 #include <stdio.h>
 #include <stdlib.h>
 #include <string.h>
@@ -37,11 +39,12 @@ static unsigned long long proc_figure(const char *path, const char *name)
     return kb * 1024;
 }
 
-/* The machine's memory from /proc/meminfo; the page file is memory and swap together, the virtual
-   figures are the 47-bit user address space of a 64-bit process and what this process has not mapped. */
+/* The machine's memory from /proc/meminfo (or KERNEL32_MEMINFO's file); the page file is memory and swap
+   together, the virtual figures are the 47-bit user address space of a 64-bit process and what this
+   process has not mapped. */
 int GlobalMemoryStatusEx(MEMORYSTATUSEX *m)
 {
-    const char *info = "/proc/meminfo";
+    const char *info = getenv("KERNEL32_MEMINFO") ? getenv("KERNEL32_MEMINFO") : "/proc/meminfo";
     unsigned long long swapTotal, swapFree;
     if (!m || m->dwLength != sizeof(MEMORYSTATUSEX))
         return 0;

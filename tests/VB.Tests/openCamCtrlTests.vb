@@ -1,3 +1,4 @@
+Imports System.Collections.Generic
 Imports System.Drawing
 Imports System.IO
 Imports System.Reflection
@@ -17,11 +18,24 @@ Public Class openCamCtrlTests
         form.ClientSize = ctl.Size
         form.Controls.Add(ctl)
         form.Show()
+        CreateHandles(ctl)
         Return ctl
     End Function
 
+    ''' <summary>Mono's InvokeRequired is false for a control without a handle, so 003's status label first shown from
+    ''' its live thread would get its handle there (and its showStatus then invokes itself until the stack overflows);
+    ''' the handles are made on the UI thread, as Windows' Invoke would marshal them.</summary>
+    Private Shared Sub CreateHandles(ByVal c As Control)
+        Dim handle As IntPtr = c.Handle
+        For Each child As Control In c.Controls
+            CreateHandles(child)
+        Next
+    End Sub
+
+    ''' <summary>An NVR on port 80 is given as a plain address, as 003's BelmeTra (MPEG and ACC) takes it: it probes
+    ''' the RTSP port 5554 + camera there.</summary>
     Private Shared Sub Init(ByVal ctl As openCameraCtrl, ByVal nvr As NvrServer, ByVal codec As CommonLib.VideoCodec, ByVal mode As CommonLib.PlayerMode, Optional ByVal cam As Integer = 0)
-        ctl.init(False, "admin", "pw", nvr.Address, CStr(cam), "Camera " & (cam + 1), "", "NVR1", "M1", 10, CommonLib.EPtzType.Optical, False, False, 0, codec, mode)
+        ctl.init(False, "admin", "pw", If(nvr.Port = 80, "127.0.0.1", nvr.Address), CStr(cam), "Camera " & (cam + 1), "", "NVR1", "M1", 10, CommonLib.EPtzType.Optical, False, False, 0, codec, mode)
     End Sub
 
     Private Shared Sub WaitFor(ByVal condition As Func(Of Boolean), Optional ByVal ms As Integer = 30000)
@@ -56,17 +70,15 @@ Public Class openCamCtrlTests
         Dim start As Date = nvr.Now.AddSeconds(-60)
         start = start.AddMilliseconds(-start.Millisecond)
         ctl.setSearchParams(start, start.AddSeconds(30), "")
-        ctl.showVideoOnPlayback()
+        ctl.playVideo()
         WaitFor(Function() ctl.getCurrPlaybackTime() > start)
         Return start
     End Function
 
-    ''' <summary>Live video of camera 0 as the user gets it here: recorded play, then the Live button of the
-    ''' playback viewer (playVideo's memory check calls kernel32, which Mono lacks).</summary>
+    ''' <summary>Live video of camera 0, as a host starts it.</summary>
     Private Shared Sub ShowLive(ByVal ctl As openCameraCtrl, ByVal nvr As NvrServer)
-        Init(ctl, nvr, CommonLib.VideoCodec.MJPEG, CommonLib.PlayerMode.RecVideo)
-        PlayRecorded(ctl, nvr)
-        Press(ctl, "btnLiveVideo")
+        Init(ctl, nvr, CommonLib.VideoCodec.MJPEG, CommonLib.PlayerMode.Live)
+        ctl.playVideo()
         WaitFor(Function() ctl.getCurrentDispFrame() IsNot Nothing)
     End Sub
 
@@ -96,6 +108,108 @@ Public Class openCamCtrlTests
             Assert.Equal(1S, ctl.getViewerType())
             Assert.False(Part(ctl, "MJPGLiveVideoCtrl").Visible)
             WaitFor(Function() nvr.LiveUids.Count = 0)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub TheStringsAreReadInTheUsersLanguage()
+        Using form As New Form()
+            Dim ctl = Tile(form)
+            ' English (offset 200) from kernel32's GetLocaleInfo, read before the first string in the constructor.
+            Assert.Equal(200S, GetType(openCameraCtrl).Assembly.GetType("openCamCtrl.OpenCamCtrlResStrings").GetField("CURR_OFFSET").GetValue(Nothing))
+            Assert.Equal("REC:", Part(ctl, "currRecStatus_Txt").Text)
+        End Using
+    End Sub
+
+    ''' <summary>The kernel32 stand-in reads the memory figures from the file that KERNEL32_MEMINFO names.</summary>
+    <Fact>
+    Public Sub PlayVideoShowsLiveMjpegOrTheBrowserPageWhenEnoughMemoryIsFree()
+        Dim meminfo As String = Path.GetTempFileName()
+        Using nvr As NvrServer = New NvrServer(NvrServer.FreePort(), "admin", "pw").Start(), form As New Form()
+            Dim ctl = Tile(form)
+            Init(ctl, nvr, CommonLib.VideoCodec.MJPEG, CommonLib.PlayerMode.Live)
+            File.WriteAllText(meminfo, "MemTotal: 8000000 kB" & vbLf & "MemAvailable: 400000 kB" & vbLf)
+            Environment.SetEnvironmentVariable("KERNEL32_MEMINFO", meminfo)
+            Try
+                ctl.playVideo()
+            Finally
+                Environment.SetEnvironmentVariable("KERNEL32_MEMINFO", Nothing)
+                File.Delete(meminfo)
+            End Try
+            Dim status As Control = Part(Part(ctl, "MJPGLiveVideoCtrl"), "mLblStatus")
+            Assert.Equal("Error Displaying Video: High Memory Usage", status.Text)
+            Pause(500)
+            Assert.Empty(nvr.LiveUids)
+
+            ctl.playVideo()
+            WaitFor(Function() ctl.getCurrentDispFrame() IsNot Nothing)
+            Assert.Single(nvr.LiveUids)
+
+            ctl.setViewerType(1S)
+            ctl.playVideo()
+            Dim browser = ctl.Controls.OfType(Of AxSHDocVw.AxWebBrowser)().Single()
+            Assert.True(browser.Visible)
+            Assert.StartsWith("http://" & nvr.Address & "/vz-cgi/singleCam?camIndex=0&", CStr(Field(browser, "location")))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub PlayVideoShowsMpegAndAccThroughBelmeTra()
+        Dim dest As String = Path.Combine(Path.GetTempPath(), "openCamCtrl" & Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(dest)
+        Using nvr As NvrServer = New NvrServer(80, "admin", "pw").Start(), form As New Form()
+            Dim ctl = Tile(form)
+            Init(ctl, nvr, CommonLib.VideoCodec.MPEG, CommonLib.PlayerMode.Live, 1)
+            ctl.playVideo()
+            WaitFor(Function() ctl.getCurrentDispFrame() IsNot Nothing)
+
+            ' The recording of three minutes ago; each second shown is raised to the host.
+            Dim seconds As New List(Of Date)
+            AddHandler ctl.PlaybackFinishedDisplayingSec, Sub(sender, t) seconds.Add(t)
+            Init(ctl, nvr, CommonLib.VideoCodec.MPEG, CommonLib.PlayerMode.RecVideo, 1)
+            ctl.setRaiseEventForEverySecond(True)
+            Dim start As Date = nvr.Now.AddMinutes(-3)
+            start = New Date(start.Year, start.Month, start.Day, start.Hour, start.Minute, 0)
+            ctl.setSearchParams(start, start.AddMinutes(1), dest)
+            ctl.playVideo()
+            WaitFor(Function() seconds.Count > 1)
+            Assert.InRange(seconds(0), start, start.AddMinutes(1))
+
+            nvr.Camera(1).Codec = "acc"
+            Init(ctl, nvr, CommonLib.VideoCodec.ACC, CommonLib.PlayerMode.Live, 1)
+            ctl.playVideo()
+            Dim acc As Control = Part(ctl, "ACCLiveVideoCtrl")
+            WaitFor(Function() acc.Visible AndAlso Bright(acc))
+            ctl.stopVideo()
+        End Using
+        Directory.Delete(dest, True)
+    End Sub
+
+    ''' <summary>The middle of the upper half of the control's picture is bright (the NVR's test picture).</summary>
+    Private Shared Function Bright(ByVal c As Control) As Boolean
+        Using bm As New Bitmap(c.Width, c.Height)
+            c.DrawToBitmap(bm, New Rectangle(0, 0, c.Width, c.Height))
+            Return bm.GetPixel(c.Width \ 2, c.Height \ 4).GetBrightness() > 0.3F
+        End Using
+    End Function
+
+    ''' <summary>The panic button of the live viewer plays from the minute before the NVR's time; here the NVR's clock
+    ''' is in the first minute of an hour.</summary>
+    <Fact>
+    Public Sub PanicPlaysTheLastMinutesAndSwitchToLiveGoesBack()
+        Using nvr As NvrServer = New NvrServer(NvrServer.FreePort(), "admin", "pw").Start(), form As New Form()
+            Dim hour As Date = Date.Today.AddHours(Date.Now.Hour)
+            nvr.ClockOffset = hour.AddSeconds(20) - Date.Now
+            Dim ctl = Tile(form)
+            ShowLive(ctl, nvr)
+            Press(Part(ctl, "MJPGLiveVideoCtrl"), "btnPanic")
+            Assert.Equal(CommonLib.PlayerMode.RecVideo, ctl.CurrPlayerMode)
+            WaitFor(Function() ctl.getCurrPlaybackTime() > hour.AddMinutes(-1) AndAlso ctl.getCurrPlaybackTime() < hour)
+
+            ctl.switchToLive()
+            Assert.Equal(CommonLib.PlayerMode.Live, ctl.CurrPlayerMode)
+            Assert.Equal(2S, ctl.getViewerType())
+            WaitFor(Function() nvr.LiveUids.Count = 1 AndAlso ctl.getCurrentDispFrame() IsNot Nothing)
         End Using
     End Sub
 
