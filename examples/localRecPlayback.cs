@@ -9,8 +9,8 @@ namespace Examples
     /// folder\yyyy\mm\dd\hh\mm\ss\*.jpg (by default the one the localRecPlaybackn example writes), with MPEG or ACC
     /// clips folder\yyyy\mm\dd\hh\*.mp4 chosen by their names, or container folders. On load it finds the
     /// recording's first and last time (autoTraverseBaseFolder); with "iso" it plays from the start, otherwise its
-    /// search button searches between the times set. Its MJPEG search and play stop after the first frame at
-    /// kernel32's Sleep (a Windows DLL); pause, then single step, to go through the seconds.</summary>
+    /// search button searches between the times set (showing each frame it finds), then play, pause, reverse, speed
+    /// and single step go through the frames found.</summary>
     public static class localRecPlayback
     {
         public static void Run(string[] args)
@@ -25,14 +25,7 @@ namespace Examples
             {
                 ctrl.VIDEO_PATH = folder;
                 ctrl.ISO_PLAYBACK_MODE = args.Length > 1 && args[1] == "iso";
-                try
-                {
-                    ctrl.autoTraverseBaseFolder();
-                }
-                catch (DllNotFoundException ex)
-                {
-                    Console.WriteLine("stopped at " + ex.Message);
-                }
+                ctrl.autoTraverseBaseFolder();
                 Console.WriteLine(ctrl.Controls.Find("TimeSpan_Lbl", true)[0].Text);
             };
             Application.Run(form);

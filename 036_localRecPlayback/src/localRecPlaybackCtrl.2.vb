@@ -196,12 +196,14 @@ Partial Public Class localRecPlaybackCtrl
         ' Only files inside subfolders are collected, never files directly in folderStr. Each
         ' subfolder's own files are added before the method recurses into that subfolder.
         directoryList = Directory.GetDirectories(folderStr)
+        Array.Sort(directoryList)
 
 
         For itemCount = 0 To directoryList.Length - 1
             dirPath = directoryList(itemCount)
 
             Dim pFiles() As String = Directory.GetFiles(dirPath, fileExtension)
+            Array.Sort(pFiles)
 
             For Each pfileName In pFiles
                 oPlayListItem = New Mivibex.VxPlayListLib.VxPlayListItem
@@ -455,7 +457,7 @@ Partial Public Class localRecPlaybackCtrl
                         ' For mp4 recordings the first file in the first hour folder supplies the
                         ' start minute and second. If it is missing or cannot be parsed, both stay
                         ' 0 or come from DateTime.MinValue.
-                        fileNameStr = Directory.GetFiles(recFileName).GetValue(0)
+                        fileNameStr = Directory.GetFiles(recFileName).Min()
                         firstStartTime = parseFileNameGetStartTime(fileNameStr)
                         startMinutes2 = firstStartTime.Minute
                         startSecondss2 = firstStartTime.Second
@@ -507,9 +509,9 @@ Partial Public Class localRecPlaybackCtrl
                 Try
                     Dim fileNames() As String = Directory.GetFiles(recFileName)
                     If fileNames.Length > 0 Then
-                        ' The last file returned for the last hour folder supplies the end minute
+                        ' The last file by name in the last hour folder supplies the end minute
                         ' and second, even though the variable is named firstStartTime.
-                        Dim firstStartTime As DateTime = parseFileNameGetStartTime(fileNames(fileNames.Length - 1))
+                        Dim firstStartTime As DateTime = parseFileNameGetStartTime(fileNames.Max())
                         endMinutes2 = firstStartTime.Minute
                         endSecondss2 = firstStartTime.Second
                     End If

@@ -244,9 +244,8 @@ Public Class localRecPlaybacknTests
 End Class
 
 ''' <summary>
-''' 036's MJPEG search and play loops pause between frames through kernel32's Sleep (sysFunctions.vb), a Windows
-''' DLL that Mono lacks: they stop after the first frame with DllNotFoundException, which the control reports.
-''' The tests follow each job up to there and allow no other error.
+''' 036's jobs on a shown form. Its search and play loops wait between frames through kernel32's Sleep
+''' (sysFunctions.vb, the stand-in in stubs/NativeDlls).
 ''' </summary>
 Public Class localRecPlaybackTests
     Private Shared ReadOnly T0 As New DateTime(2026, 12, 15, 10, 0, 0)
@@ -260,8 +259,17 @@ Public Class localRecPlaybackTests
         Return form
     End Function
 
-    Private Shared Sub OnlyWindowsDllErrors(ByVal tree As RecordingTree)
-        Assert.True(tree.Messages.All(Function(m) m.Contains("kernel32")), String.Join(" | ", tree.Messages))
+    Private Shared Sub Click(ByVal ctrl As Control, ByVal button As String)
+        CType(Child(ctrl, button), Button).PerformClick()
+    End Sub
+
+    Private Shared Sub WaitFor(ByVal condition As Func(Of Boolean))
+        Dim until As DateTime = DateTime.Now.AddSeconds(30)
+        While Not condition() AndAlso DateTime.Now < until
+            Application.DoEvents()
+            Threading.Thread.Sleep(5)
+        End While
+        Assert.True(condition())
     End Sub
 
     ''' <summary>A container recording: root\yyyy\mm\dd\hh\mm\rSS, each a run of header (20 bytes, the image size at 16) and JPEG.</summary>
@@ -281,8 +289,12 @@ Public Class localRecPlaybackTests
         End Using
     End Sub
 
+    Private Shared Function Grey(ByVal ctrl As Control) As Integer
+        Return CType(CType(Child(ctrl, "jpegVideo_Picture"), PictureBox).Image, Bitmap).GetPixel(5, 5).R
+    End Function
+
     <Fact>
-    Public Sub SearchFindsTheFirstFrameInTheRangeAndTellsWhenThereIsNone()
+    Public Sub SearchShowsEachFrameInTheRangeAndTellsWhenThereIsNone()
         Using tree As New RecordingTree(T0, T0.AddMilliseconds(500), T0.AddHours(1)),
               form As Form = Show(New localRecPlayback.localRecPlaybackCtrl())
             Dim ctrl = CType(form.Controls(0), localRecPlayback.localRecPlaybackCtrl)
@@ -291,51 +303,88 @@ Public Class localRecPlaybackTests
             ctrl.VZ_MAC_ADDRESS = "00:11"
             ctrl.CAMERA_INDEX = "1"
             SetRange(ctrl, T0.AddHours(-1), T0.AddMinutes(-1))
-            CType(Child(ctrl, "zbtnSearch"), Button).PerformClick()
+            Click(ctrl, "zbtnSearch")
             Assert.Equal("Folder not found - No recording found for this camera", label.Text)
 
             ctrl.VIDEO_PATH = tree.Root
-            CType(Child(ctrl, "zbtnSearch"), Button).PerformClick()
+            Click(ctrl, "zbtnSearch")
             Assert.Equal("No recordings found in the given time period", label.Text)
             Assert.Equal(352, CType(Child(ctrl, "jpegVideo_Picture"), PictureBox).Image.Width)  ' blank.jpg
-            Assert.Empty(tree.Messages)
 
             SetRange(ctrl, T0, T0.AddMinutes(30))
-            CType(Child(ctrl, "zbtnSearch"), Button).PerformClick()
+            Click(ctrl, "zbtnSearch")
             Dim found = CType(Field(ctrl, "SEARCH_RESULTS_COLLECTION"), Collection)
-            Assert.EndsWith("c1-12-15-2026-10_00_00_000.jpg", CStr(found(1)))
-            Assert.Equal("Searching: Date: 12-15-2026 Time: 10:00:00-000 [C1]", label.Text)
-            Assert.Equal(32, CType(Child(ctrl, "jpegVideo_Picture"), PictureBox).Image.Width)
-            Assert.NotEmpty(tree.Messages)  ' stopped after the first frame at kernel32's Sleep
-            OnlyWindowsDllErrors(tree)
+            Assert.Equal(2, found.Count)  ' not 11:00
+            Assert.Equal("Searching: Date: 12-15-2026 Time: 10:00:00-500 [C1]", label.Text)
+            Assert.InRange(Grey(ctrl), 12, 28)
+            Assert.Empty(tree.Messages)
         End Using
     End Sub
 
     <Fact>
-    Public Sub IsoModeFindsTheRecordingsSpanAndStepsThroughItsSeconds()
-        Using tree As New RecordingTree(T0.AddSeconds(2), T0.AddSeconds(3), T0.AddSeconds(4), T0.AddMinutes(1).AddSeconds(7)),
+    Public Sub PlaysTheFramesFoundForwardAndBackWithPauseAndSpeed()
+        Using tree As New RecordingTree(T0, T0.AddSeconds(1), T0.AddSeconds(2), T0.AddSeconds(3), T0.AddSeconds(4), T0.AddSeconds(5)),
+              form As Form = Show(New localRecPlayback.localRecPlaybackCtrl())
+            Dim ctrl = CType(form.Controls(0), localRecPlayback.localRecPlaybackCtrl)
+            Dim label As Control = Child(ctrl, "timeStamp_Txt")
+            ctrl.VIDEO_PATH = tree.Root
+            ctrl.VZ_MAC_ADDRESS = "00:11"
+            ctrl.CAMERA_INDEX = "1"
+            SetRange(ctrl, T0, T0.AddMinutes(1))
+            Click(ctrl, "zbtnSearch")
+            Click(ctrl, "zbtnPause")
+
+            ' At 1 frame a second each frame shows for 250 ms: paused at the third, Play goes on from there.
+            Dim watch = Diagnostics.Stopwatch.StartNew()
+            Using ClickAtFrame(ctrl, "zbtnPause", 3)
+                Click(ctrl, "zbtnPlay")
+            End Using
+            Assert.InRange(watch.ElapsedMilliseconds, 450, 5000)
+            Assert.Equal(" >>>   Date: 12-15-2026 Time: 10:00:01-000 [C1] [Paused]", label.Text)
+            Click(ctrl, "zbtnPlay")
+            Assert.Contains("10:00:05", label.Text)
+            Assert.InRange(Grey(ctrl), 92, 108)
+
+            ' Paused at the end, back to the first frame at 4 frames a second.
+            Click(ctrl, "zbtnPause")
+            CType(Child(ctrl, "frameRate_Slider"), TrackBar).Value = 4
+            watch.Restart()
+            Click(ctrl, "zbtnRewind")
+            Assert.InRange(watch.ElapsedMilliseconds, 0, 1000)
+            Assert.Equal(" <<<   Date: 12-15-2026 Time: 10:00:00-000 [C1]", label.Text)
+            Assert.InRange(Grey(ctrl), 0, 8)
+            Click(ctrl, "zbtnForward")
+            Assert.Contains(" >>> ", label.Text)
+            Assert.Contains("10:00:05", label.Text)
+            Assert.Empty(tree.Messages)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub IsoModeFindsTheRecordingsSpanPlaysItAndStepsThroughItsSeconds()
+        Using tree As New RecordingTree(T0.AddSeconds(2), T0.AddSeconds(3), T0.AddSeconds(4), T0.AddSeconds(7)),
               form As Form = Show(New localRecPlayback.localRecPlaybackCtrl())
             Dim ctrl = CType(form.Controls(0), localRecPlayback.localRecPlaybackCtrl)
             ctrl.VIDEO_PATH = tree.Root
             ctrl.autoTraverseBaseFolder()
             Assert.Equal(T0.AddSeconds(2), CType(Child(ctrl, "startTime_DT"), DateTimePicker).Value)
-            Assert.Equal(T0.AddMinutes(1).AddSeconds(7), CType(Child(ctrl, "endTime_DT"), DateTimePicker).Value)
-            Assert.StartsWith("Duration: 1 Minutes, 5 Seconds", Child(ctrl, "TimeSpan_Lbl").Text)
+            Assert.Equal(T0.AddSeconds(7), CType(Child(ctrl, "endTime_DT"), DateTimePicker).Value)
+            Assert.StartsWith("Duration: 0 Minutes, 5 Seconds", Child(ctrl, "TimeSpan_Lbl").Text)
             Assert.False(ctrl.IS_CONTAINER_MODE)
 
-            ' In ISO mode the top panel hides and the span plays a second at a time from its first second.
+            ' In ISO mode the top panel hides and the span plays a second at a time, to its last frame.
             ctrl.ISO_PLAYBACK_MODE = True
             Assert.False(Child(ctrl, "PanelTop").Visible)
             ctrl.autoTraverseBaseFolder()
-            Assert.StartsWith("Error# 19:kernel32", Child(ctrl, "timeStamp_Txt").Text)
+            Assert.Contains("10:00:07", Child(ctrl, "timeStamp_Txt").Text)
             ' Paused, single steps show the next seconds' frames.
-            CType(Child(ctrl, "zbtnPause"), Button).PerformClick()
-            CType(Child(ctrl, "zBtnSingleStep"), Button).PerformClick()
+            Click(ctrl, "zbtnPause")
+            Click(ctrl, "zBtnSingleStep")
             Assert.Contains("10:00:03", Child(ctrl, "timeStamp_Txt").Text)
-            CType(Child(ctrl, "zBtnSingleStep"), Button).PerformClick()
+            Click(ctrl, "zBtnSingleStep")
             Assert.Contains("10:00:04", Child(ctrl, "timeStamp_Txt").Text)
-            Assert.InRange(CType(CType(Child(ctrl, "jpegVideo_Picture"), PictureBox).Image, Bitmap).GetPixel(5, 5).R, 32, 48)
-            OnlyWindowsDllErrors(tree)
+            Assert.InRange(Grey(ctrl), 32, 48)
+            Assert.Empty(tree.Messages)
         End Using
     End Sub
 
@@ -344,54 +393,93 @@ Public Class localRecPlaybackTests
         Using tree As New RecordingTree(),
               form As Form = Show(New localRecPlayback.localRecPlaybackCtrl())
             WriteContainer(tree.Root, T0, 200, 100)
-            WriteContainer(tree.Root, T0.AddMinutes(2), 50)
+            WriteContainer(tree.Root, T0.AddSeconds(30), 50)
             Dim ctrl = CType(form.Controls(0), localRecPlayback.localRecPlaybackCtrl)
             ' Written as on Windows, so that the time stamp finds its eight path segments.
             ctrl.VIDEO_PATH = tree.Root.Replace("/", "\")
             ctrl.ISO_PLAYBACK_MODE = True
             ctrl.autoTraverseBaseFolder()
             Assert.True(ctrl.IS_CONTAINER_MODE)
-            Assert.Equal(T0.AddMinutes(2).AddSeconds(59), CType(Child(ctrl, "endTime_DT"), DateTimePicker).Value)
-            Assert.StartsWith("Duration: 2 Minutes, 59 Seconds", Child(ctrl, "TimeSpan_Lbl").Text)
-            ' The first frame of r00 is shown before the play loop stops at kernel32's Sleep.
-            Assert.InRange(CType(CType(Child(ctrl, "jpegVideo_Picture"), PictureBox).Image, Bitmap).GetPixel(5, 5).R, 192, 208)
-            Assert.Contains("10:00:00", Child(ctrl, "timeStamp_Txt").Text & Child(ctrl, "TimeSpan_Lbl").Text)
-            OnlyWindowsDllErrors(tree)
+            Assert.Equal(T0.AddSeconds(59), CType(Child(ctrl, "endTime_DT"), DateTimePicker).Value)
+            Assert.StartsWith("Duration: 0 Minutes, 59 Seconds", Child(ctrl, "TimeSpan_Lbl").Text)
+            ' Every frame of the span is shown in turn, the last that of 10:00:30.
+            Assert.InRange(Grey(ctrl), 42, 58)
+            Assert.Empty(tree.Messages)
+        End Using
+    End Sub
+
+    ''' <summary>A recording tree root\yyyy\mm\dd\hh of copies of the test clip, named prefix-yyyy-MM-dd-HH_mm_ss.mp4 from the
+    ''' given seconds after T0.</summary>
+    Private Shared Sub WriteClips(ByVal root As String, ByVal prefix As String, ByVal ParamArray seconds() As Integer)
+        Dim data As New DirectoryInfo(AppDomain.CurrentDomain.BaseDirectory)
+        While Not File.Exists(Path.Combine(data.FullName, "tests", "data", "testsrc-mpeg4.mp4"))
+            data = data.Parent
+        End While
+        Dim hour As String = Path.Combine(root, "2026", "12", "15", "10")
+        Directory.CreateDirectory(hour)
+        For Each s As Integer In seconds
+            File.Copy(Path.Combine(data.FullName, "tests", "data", "testsrc-mpeg4.mp4"), Path.Combine(hour, prefix & T0.AddSeconds(s).ToString("-yyyy-MM-dd-HH_mm_ss") & ".mp4"))
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub SearchesAndPlaysMpegRecordingsThroughTheMpegPlayer()
+        Using tree As New RecordingTree(),
+              form As Form = Show(New localRecPlayback.localRecPlaybackCtrl())
+            WriteClips(tree.Root, "m1", 0, 6)
+            Dim ctrl = CType(form.Controls(0), localRecPlayback.localRecPlaybackCtrl)
+            Dim label As Control = Child(ctrl, "timeStamp_Txt")
+            ctrl.VIDEO_PATH = tree.Root
+            ' The "m" files choose the MPEG player and the tree's mp4 files make its playlist.
+            ctrl.autoTraverseBaseFolder()
+            Assert.True(Child(ctrl, "AdMpegVideoCtrl").Visible)
+            Assert.False(Child(ctrl, "jpegVideo_Picture").Visible)
+            Assert.StartsWith("Duration: 0 Minutes, 6 Seconds", Child(ctrl, "TimeSpan_Lbl").Text)
+
+            ' The search plays the playlist from the start time; each second shown is on the label.
+            SetRange(ctrl, T0.AddSeconds(4), T0.AddSeconds(12))
+            Click(ctrl, "zbtnSearch")
+            WaitFor(Function() label.Text.Contains("10:00:08"))
+            Click(ctrl, "zbtnPause")
+            Dim player = CType(Child(ctrl, "AdMpegVideoCtrl"), PelneMex.VideoControls.ADMpegVideo)
+            Assert.True(player.PAUSE)
+            ' Play plays the playlist from its first clip.
+            Click(ctrl, "zbtnPlay")
+            WaitFor(Function() label.Text.Contains("10:00:02"))
+            Click(ctrl, "zbtnStop")
+            Assert.Empty(tree.Messages)
         End Using
     End Sub
 
     <Fact>
-    Public Sub PlaysAnMpegRecordingThroughTheMpegPlayer()
+    Public Sub SearchesAndPlaysAccRecordingsThroughTheAccPlayer()
+        ComStandIns.ComServers.Register()
         Using tree As New RecordingTree(),
               form As Form = Show(New localRecPlayback.localRecPlaybackCtrl())
-            Dim data As New DirectoryInfo(AppDomain.CurrentDomain.BaseDirectory)
-            While Not File.Exists(Path.Combine(data.FullName, "tests", "data", "testsrc-mpeg4.mp4"))
-                data = data.Parent
-            End While
             Dim hour As String = Path.Combine(tree.Root, "2026", "12", "15", "10")
             Directory.CreateDirectory(hour)
-            File.Copy(Path.Combine(data.FullName, "tests", "data", "testsrc-mpeg4.mp4"), Path.Combine(hour, "m1-2026-12-15-10_00_00.mp4"))
+            For Each start As DateTime In {T0, T0.AddSeconds(3)}
+                Using w As New StreamWriter(Path.Combine(hour, "a1" & start.ToString("-yyyy-MM-dd-HH_mm_ss") & ".mp4"))
+                    w.Write("VELNERIO EXPORT" & vbLf & "TIMEZONE 0" & vbLf & "STREAM VIDEO 0 Gate" & vbLf)
+                    For i As Integer = 0 To 5
+                        w.Write("FRAME " & start.AddMilliseconds(i * 500).ToString("yyyy-MM-ddTHH:mm:ss.ff", Globalization.CultureInfo.InvariantCulture) & " K" & vbLf)
+                    Next
+                End Using
+            Next
             Dim ctrl = CType(form.Controls(0), localRecPlayback.localRecPlaybackCtrl)
             Dim label As Control = Child(ctrl, "timeStamp_Txt")
             ctrl.VIDEO_PATH = tree.Root
-            ' The "m" file chooses the MPEG player and the tree's mp4 files make its playlist; the wait after that
-            ' (kernel32's Sleep, BuildPlayListForBaseDir) throws here.
-            Assert.Throws(Of DllNotFoundException)(Sub() ctrl.autoTraverseBaseFolder())
-            Assert.True(Child(ctrl, "AdMpegVideoCtrl").Visible)
-            Assert.False(Child(ctrl, "jpegVideo_Picture").Visible)
+            ctrl.autoTraverseBaseFolder()
+            Assert.True(Child(ctrl, "AccPlayback").Visible)
 
-            CType(Child(ctrl, "zbtnPlay"), Button).PerformClick()
-            Dim until As DateTime = DateTime.Now.AddSeconds(30)
-            While Not label.Text.Contains("10:00:02") AndAlso DateTime.Now < until
-                Application.DoEvents()
-                Threading.Thread.Sleep(5)
-            End While
-            Assert.Contains("10:00:02", label.Text)  ' each second shown, from the file's name on
-            CType(Child(ctrl, "zbtnPause"), Button).PerformClick()
-            Dim player = CType(Child(ctrl, "AdMpegVideoCtrl"), PelneMex.VideoControls.ADMpegVideo)
-            Assert.True(player.PAUSE)
-            CType(Child(ctrl, "zbtnStop"), Button).PerformClick()
-            OnlyWindowsDllErrors(tree)
+            SetRange(ctrl, T0.AddSeconds(1), T0.AddSeconds(10))
+            Click(ctrl, "zbtnSearch")
+            WaitFor(Function() label.Text.Contains("10:00:05"))
+            Click(ctrl, "zbtnPause")
+            Dim player = CType(Child(ctrl, "AccPlayback"), ACCPlaybackUIWrapperCtrl.ACCPlaybackUIWrapperCtrl)
+            Assert.True(player.IsPaused)
+            Click(ctrl, "zbtnStop")
+            Assert.Empty(tree.Messages)
         End Using
     End Sub
 
