@@ -418,15 +418,17 @@ namespace PelneMex.VideoControls
                                 if (bmpSrc != null)
                                 {
                                     firstPass = true;
-                                    lock (mOSecSync)
+                                    // The thread waits on mOSecSync while PAUSE is set.
+                                    // Whatever clears PAUSE has to pulse mOSecSync, or this
+                                    // thread stays blocked. The status is shown outside the lock:
+                                    // it waits for the UI thread, which takes the lock to set PAUSE.
+                                    while (PAUSE)
                                     {
-                                        // The thread waits on mOSecSync while PAUSE is set.
-                                        // Whatever clears PAUSE has to pulse mOSecSync, or this
-                                        // thread stays blocked.
-                                        while (PAUSE)
+                                        setStatusBarText(PAUSED + CURR_DISP_TIME.ToString() + "-" + imageCt.ToString());
+                                        lock (mOSecSync)
                                         {
-                                            setStatusBarText(PAUSED + CURR_DISP_TIME.ToString() + "-" + imageCt.ToString());
-                                            Monitor.Wait(mOSecSync);
+                                            if (PAUSE)
+                                                Monitor.Wait(mOSecSync);
                                         }
                                     }
 

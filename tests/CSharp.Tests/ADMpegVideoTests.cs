@@ -166,9 +166,9 @@ namespace CSharp.Tests
                 Part<ComboBox>(player, "cmbSpeed").SelectedIndex = 3;
                 Assert.Equal(2, player.CURRSPEED);
                 player.FORWARD = false;
-                // Messages are handled between the two, as between two clicks: the paused display
-                // thread updates the status bar by Invoke while it holds the lock that PAUSE takes.
-                Pump(500);
+                // No messages are handled before the resume: the paused display thread waits for
+                // this thread to show its status, and must not hold the lock that PAUSE takes.
+                Thread.Sleep(500);
                 player.PAUSE = false;
                 WaitFor(() => Count(seconds) > paused + 4);
                 DateTime back = Last(seconds);
