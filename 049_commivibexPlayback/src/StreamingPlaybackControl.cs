@@ -353,25 +353,23 @@ namespace com.mivibex.Playback
 										bOnlyPBaseThere = true;
 										// mOSecSync guards the pause. Clearing PAUSE or setting
 										// the abort flag must be followed by a pulse on this
-										// monitor, or the thread keeps waiting.
-										Monitor.Enter(mOSecSync);
-										try
+										// monitor, or the thread keeps waiting. The status is
+										// shown outside the lock: it waits for the UI thread,
+										// which takes the lock to set PAUSE.
+										while (PAUSE && !bAbortDisplayThread)
 										{
-											while (PAUSE && !bAbortDisplayThread)
+											setStatusBarText(PAUSED + CURR_DISP_TIME.ToString()+ "-"+imgNum.ToString());
+											lock (mOSecSync)
 											{
-												setStatusBarText(PAUSED + CURR_DISP_TIME.ToString()+ "-"+imgNum.ToString());
-												Monitor.Wait(mOSecSync);
-											}
-
-											if (bAbortDisplayThread == true)
-											{
-												bIsDisplayThreadAlive = false;
-												return;
+												if (PAUSE && !bAbortDisplayThread)
+													Monitor.Wait(mOSecSync);
 											}
 										}
-										finally
+
+										if (bAbortDisplayThread == true)
 										{
-											Monitor.Exit(mOSecSync);
+											bIsDisplayThreadAlive = false;
+											return;
 										}
 						
 										int nbmpWidth = 0;

@@ -235,7 +235,12 @@ namespace CSharp.Tests
                 Play(ctl, start);
                 WaitFor(() => ctl.CURR_DISP_TIME >= start.AddSeconds(1));
                 ctl.PAUSE = true;
-                Pump(300);
+                WaitFor(() => Find(ctl, "lblTime").Text.Contains("Paused: "));
+                // Paused again, with no messages handled until the resume below: the woken display
+                // thread waits for this thread to show its status, and must not hold the lock that
+                // PAUSE takes.
+                ctl.PAUSE = true;
+                Thread.Sleep(300);
                 using (Bitmap frame = ctl.getCurrentDispFrame(ref t))
                 {
                     Assert.Equal(new Size(352, 240), frame.Size);
