@@ -760,13 +760,17 @@ namespace PelneMex.VideoControls
 
                     if (displayBM != null)
                     {
-                        if (mBMImageBuffer != null)
-                        {
-                            mBMImageBuffer.Dispose();
-                        }
                         // A copy is kept in the image buffer because displayBM is disposed at the
-                        // end of this method.
-                        mBMImageBuffer = displayBM.Clone() as Bitmap;
+                        // end of this method. It is swapped under lock(this), under which
+                        // getCurrentDispFrame draws on it from the UI thread.
+                        lock (this)
+                        {
+                            if (mBMImageBuffer != null)
+                            {
+                                mBMImageBuffer.Dispose();
+                            }
+                            mBMImageBuffer = displayBM.Clone() as Bitmap;
+                        }
 
                         // The zoom rectangle is in control coordinates and is scaled to bitmap
                         // pixels. For example, TLX 100 on a control 600 wide with a bitmap 1200

@@ -604,28 +604,33 @@ namespace PelneMex.VideoControls
             Bitmap tempImg = null;
             try
             {
-                if (mBMImageBuffer != null)//having mBmImageBuffer means that we are printing even if video is NOT playing 
+                // The buffer is drawn on under lock(this), under which the display threads
+                // replace and dispose it.
+                lock (this)
                 {
-                    // The captions are drawn onto the buffer itself, so the copy taken below
-                    // includes the camera name and time.
-                    Image temp = mBMImageBuffer;
+                    if (mBMImageBuffer != null)//having mBmImageBuffer means that we are printing even if video is NOT playing 
+                    {
+                        // The captions are drawn onto the buffer itself, so the copy taken below
+                        // includes the camera name and time.
+                        Image temp = mBMImageBuffer;
 
-                    Graphics gTemp = Graphics.FromImage(temp);
-                    // Live frames are stamped with the local clock, and recorded frames with the
-                    // playback display time.
-                    if (mbPlayerMode.Equals(PelneMex.CommonLib.PlayerMode.Live))
-                        dtCurrDispTime = DateTime.Now;
-                    else
-                        dtCurrDispTime = CURR_DISP_TIME;
+                        Graphics gTemp = Graphics.FromImage(temp);
+                        // Live frames are stamped with the local clock, and recorded frames with the
+                        // playback display time.
+                        if (mbPlayerMode.Equals(PelneMex.CommonLib.PlayerMode.Live))
+                            dtCurrDispTime = DateTime.Now;
+                        else
+                            dtCurrDispTime = CURR_DISP_TIME;
 
-                    gTemp.DrawString(CameraName, mAlertFont, mAlertBrush, new PointF(this.Left, mBMImageBuffer.Height - MEANVALUE), mDrawFormat);
-                    gTemp.DrawString(dtCurrDispTime.ToString(), mAlertFont, mAlertBrush, new PointF(this.Left, (mBMImageBuffer.Height - 25)), mDrawFormat);
+                        gTemp.DrawString(CameraName, mAlertFont, mAlertBrush, new PointF(this.Left, mBMImageBuffer.Height - MEANVALUE), mDrawFormat);
+                        gTemp.DrawString(dtCurrDispTime.ToString(), mAlertFont, mAlertBrush, new PointF(this.Left, (mBMImageBuffer.Height - 25)), mDrawFormat);
                     
-                    tempImg = new Bitmap(temp);
+                        tempImg = new Bitmap(temp);
 
-                    // temp is the shown buffer itself, not a copy: it stays for the next redraw.
-                    gTemp.Dispose();
+                        // temp is the shown buffer itself, not a copy: it stays for the next redraw.
+                        gTemp.Dispose();
 
+                    }
                 }
             }
             catch (Exception ex)

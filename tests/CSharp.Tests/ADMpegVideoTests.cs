@@ -117,6 +117,9 @@ namespace CSharp.Tests
                 player.playLiveVideo(url);
                 DateTime t = DateTime.MinValue;
                 WaitFor(() => player.PlayingVideo && decoder.DecodedFrameCtr > 10 && Status(player) == "" && player.getCurrentDispFrame(ref t) != null, 45000);
+                // Printed again and again while the display thread replaces the frame on view.
+                for (DateTime end = DateTime.Now.AddSeconds(1); DateTime.Now < end; )
+                    using (Bitmap frame = player.getCurrentDispFrame(ref t)) Assert.NotNull(frame);
 
                 nvr.Stop();
                 WaitFor(() => Status(player).Contains("Reconnecting"), 30000);
