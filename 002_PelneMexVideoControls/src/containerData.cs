@@ -176,26 +176,31 @@ namespace PelneMex.VideoControls
         /// <summary>
         /// The fetch thread is joined before bitmaps are disposed, so it cannot write into a bitmap
         /// being freed. After Clear the buffer is empty until initSecondData runs, and getNext then
-        /// throws EndOfBufferException.
+        /// throws EndOfBufferException. The display thread (at the end of a container) and the UI
+        /// thread (stopPlayback, FORWARD) can clear one container at once; the lock lets only one
+        /// of them dispose the bitmaps.
         /// </summary>
         public void clearContainer()
         {//clears all second data in the container object
-            mAbortContainerFetch = true;
-
-            if (mTFetchThread != null)
+            lock (alBuffer)
             {
-                mTFetchThread.Join();
-                mTFetchThread = null;
-            }
+                mAbortContainerFetch = true;
 
-            for (int i = 0; i < alBuffer.Count; i++)
-            {
-                if (alBuffer[i] != null)
+                if (mTFetchThread != null)
                 {
-                    ((secondData)(alBuffer[i])).DisposeImageData();
+                    mTFetchThread.Join();
+                    mTFetchThread = null;
                 }
+
+                for (int i = 0; i < alBuffer.Count; i++)
+                {
+                    if (alBuffer[i] != null)
+                    {
+                        ((secondData)(alBuffer[i])).DisposeImageData();
+                    }
+                }
+                alBuffer.Clear();
             }
-            alBuffer.Clear();
         }
         internal void fetchVideo(int startPtr, bool bForward)
         {//fetches video for the required seconds and fills container obj with image data
