@@ -117,6 +117,9 @@ namespace CSharp.Tests
                 player.playLiveVideo(url);
                 DateTime t = DateTime.MinValue;
                 WaitFor(() => player.PlayingVideo && decoder.DecodedFrameCtr > 10 && Status(player) == "" && player.getCurrentDispFrame(ref t) != null, 45000);
+                // Printed again and again while the display thread replaces the frame on view.
+                for (DateTime end = DateTime.Now.AddSeconds(1); DateTime.Now < end; )
+                    using (Bitmap frame = player.getCurrentDispFrame(ref t)) Assert.NotNull(frame);
 
                 nvr.Stop();
                 WaitFor(() => Status(player).Contains("Reconnecting"), 30000);
@@ -166,9 +169,9 @@ namespace CSharp.Tests
                 Part<ComboBox>(player, "cmbSpeed").SelectedIndex = 3;
                 Assert.Equal(2, player.CURRSPEED);
                 player.FORWARD = false;
-                // Messages are handled between the two, as between two clicks: the paused display
-                // thread updates the status bar by Invoke while it holds the lock that PAUSE takes.
-                Pump(500);
+                // No messages are handled before the resume: the paused display thread waits for
+                // this thread to show its status, and must not hold the lock that PAUSE takes.
+                Thread.Sleep(500);
                 player.PAUSE = false;
                 WaitFor(() => Count(seconds) > paused + 4);
                 DateTime back = Last(seconds);
