@@ -878,6 +878,8 @@ namespace PelneMex.VideoControls
                                     }
                                 }
                             }
+                            // This thread draws outside any paint, so the frame is sent on to the window here.
+                            mGVideoGraphics.Flush();
                         }
                         displayBM.Dispose();
                     }

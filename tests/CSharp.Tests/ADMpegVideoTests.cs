@@ -117,6 +117,11 @@ namespace CSharp.Tests
                 player.playLiveVideo(url);
                 DateTime t = DateTime.MinValue;
                 WaitFor(() => player.PlayingVideo && decoder.DecodedFrameCtr > 10 && Status(player) == "" && player.getCurrentDispFrame(ref t) != null, 45000);
+                // On screen the picture moves while no event is handled: the display thread sends its frames on.
+                Rectangle shown = player.RectangleToScreen(player.ClientRectangle);
+                ulong[] first = XScreen.Pixels(shown);
+                Thread.Sleep(1500);
+                Assert.NotEqual(first, XScreen.Pixels(shown));
 
                 nvr.Stop();
                 WaitFor(() => Status(player).Contains("Reconnecting"), 30000);
