@@ -137,6 +137,9 @@ namespace PelneMex.VideoControls
             mPicThumbNail.MouseUp += handleMouseUp;
             mPicThumbNail.MouseDown += handleMouseDown;
             mPicThumbNail.MouseMove += handleMouseMove;
+            // Under Mono a hidden control's window keeps its old size until it is shown, so the graphics made at a
+            // resize while hidden are made again when it is shown.
+            this.VisibleChanged += (s, e) => mGVideoGraphics = this.CreateGraphics();
 
             // Opaque and UserPaint stop the background from being erased, so directly drawn frames
             // do not flicker.

@@ -2646,6 +2646,10 @@ namespace PelneMex.VideoControls
         }
         private void BelmeTra_Load(object sender, EventArgs e)
         {
+            // The player made its window in its constructor and was added hidden before this control had one; Mono
+            // moves such a window into its parent's only when the parent is shown with it visible, so it is added again.
+            Controls.Remove(adMpegCtrl);
+            Controls.Add(adMpegCtrl);
             adMpegCtrl.Dock = DockStyle.Fill;
             mLblStatus.Dock = DockStyle.Fill;
         }

@@ -91,6 +91,12 @@ namespace CSharp.Tests
                 // The NVR's test picture has its colour bars in the upper half.
                 Color c = frame.GetPixel(frame.Width / 2, frame.Height / 4);
                 Assert.True(c.R + c.G + c.B > 100);
+                // On screen the picture fills the view and moves while no event is handled: the last eighth of the view
+                // shows the lower part of the test picture's colour band (at 82-94 % of its height), moving each frame.
+                Rectangle bottom = h.View.RectangleToScreen(new Rectangle(0, h.View.Height * 7 / 8, h.View.Width, h.View.Height / 8));
+                ulong[] first = XScreen.Pixels(bottom);
+                System.Threading.Thread.Sleep(1500);
+                Assert.NotEqual(first, XScreen.Pixels(bottom));
             }
         }
 
