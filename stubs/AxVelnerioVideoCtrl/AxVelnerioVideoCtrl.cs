@@ -3,8 +3,9 @@
 // AxInterop.NVRVIDEOLib, with the members that 003 BelmeTra and the event multicaster use. AddCamera plays the
 // camera's live RTSP stream from the NVR (the stand-in NVR serves it, stubs/Nvr/Rtsp.cs), decoded by Debian's
 // ffmpeg to BGR24 pictures read from its pipe, and draws each picture in the window position with the virtual
-// monitor text over it. A stream that ends without RemoveAllCameras raises OnUnexpectedDroppedConnection, and
-// the control then retries each second, raising OnCameraRetry before each attempt. A click selects the pane
+// monitor text over it. A stream that brought pictures and ends without RemoveAllCameras raises
+// OnUnexpectedDroppedConnection (an attempt that brings none is no dropped connection), and the control then
+// retries each second, raising OnCameraRetry before each attempt. A click selects the pane
 // (OnPaneSelect), text dropped on it raises OnIncidentDrop, and its handle raises OnCreated and OnDestroyed; the
 // events go through AxVelnerioVideoCtrlEventMulticaster as the control's connection point would. DirectDraw,
 // EnableRtClickMenu, ShowOverlay, KeepAlive and SetMode are kept as set and change nothing here.
@@ -127,12 +128,13 @@ namespace AxNVRVIDEOLib
             new Thread(() => Read(p, started)) { IsBackground = true, Name = "AxVelnerioVideoCtrl" }.Start();
         }
 
-        /// <summary>Reads ffmpeg's pictures until the stream ends; an end that no RemoveAllCameras asked for is a
-        /// dropped connection, and the control retries after a second.</summary>
+        /// <summary>Reads ffmpeg's pictures until the stream ends; an end that no RemoveAllCameras asked for, of a
+        /// stream that brought pictures, is a dropped connection; the control retries after a second.</summary>
         private void Read(Process p, int started)
         {
             Stream output = p.StandardOutput.BaseStream;
             byte[] buffer = new byte[PictureWidth * PictureHeight * 3];
+            bool played = false;
             try
             {
                 while (true)
@@ -149,6 +151,7 @@ namespace AxNVRVIDEOLib
                         if (started != generation) return;
                         picture = bm;
                     }
+                    played = true;
                     Repaint();
                 }
             }
@@ -162,7 +165,7 @@ namespace AxNVRVIDEOLib
                 droppedUrl = url;
                 droppedPort = port;
             }
-            OnUiThread(() => eventMulticaster.OnUnexpectedDroppedConnection(droppedUrl));
+            if (played) OnUiThread(() => eventMulticaster.OnUnexpectedDroppedConnection(droppedUrl));
             Thread.Sleep(1000);
             lock (sync) if (started != generation) return;
             OnUiThread(() => eventMulticaster.OnCameraRetry(droppedUrl, droppedPort, 0, 0));

@@ -111,16 +111,17 @@ namespace CSharp.Tests
                 h.View.playVideo(CommonLib.PlayerMode.Live);
                 var acc = h.Field<AxNVRVIDEOLib.AxVelnerioVideoCtrl>("ACCLiveVideoCtrl");
                 acc.OnUnexpectedDroppedConnection += (s, e) => dropped.Add(e.bstrURL);
-                Assert.True(h.Wait(() => acc.Visible && Bright(acc) > 0 && h.Status == ""), "no picture, or status still " + h.Status);
+                Assert.True(h.Wait(() => acc.Visible && Coloured(acc) > 0 && h.Status == ""), "no picture, or status still " + h.Status);
 
                 h.Nvr.Stop();
-                Assert.True(h.Wait(() => h.Status.StartsWith("Retrying-")), "status " + h.Status);
-                // Each failed retry drops again: the first drop names the camera's stream.
-                Assert.Equal("rtsp://127.0.0.1:5555/camera1.sdp", dropped[0]);
+                Assert.True(h.Wait(() => h.Status.StartsWith("Retrying-2")), "status " + h.Status);
+                // One drop, of the camera's stream: a retry that brings no picture drops no connection.
+                Assert.Equal(new[] { "rtsp://127.0.0.1:5555/camera1.sdp" }, dropped);
             }
         }
 
-        private static int Bright(Control c)
+        /// <summary>Coloured points of the control's drawing: the camera's picture, not the white monitor text.</summary>
+        private static int Coloured(Control c)
         {
             using (var bm = new Bitmap(c.Width, c.Height))
             {
@@ -128,7 +129,7 @@ namespace CSharp.Tests
                 int n = 0;
                 for (int x = 0; x < bm.Width; x += 8)
                     for (int y = 0; y < bm.Height; y += 8)
-                        if (bm.GetPixel(x, y).GetBrightness() > 0.3f) n++;
+                        if (bm.GetPixel(x, y).GetSaturation() > 0.5f) n++;
                 return n;
             }
         }
