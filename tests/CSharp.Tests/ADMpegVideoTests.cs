@@ -120,6 +120,11 @@ namespace CSharp.Tests
                 // Printed again and again while the display thread replaces the frame on view.
                 for (DateTime end = DateTime.Now.AddSeconds(1); DateTime.Now < end; )
                     using (Bitmap frame = player.getCurrentDispFrame(ref t)) Assert.NotNull(frame);
+                // On screen the picture moves while no event is handled: the display thread sends its frames on.
+                Rectangle shown = player.RectangleToScreen(player.ClientRectangle);
+                ulong[] first = XScreen.Pixels(shown);
+                Thread.Sleep(1500);
+                Assert.NotEqual(first, XScreen.Pixels(shown));
 
                 nvr.Stop();
                 WaitFor(() => Status(player).Contains("Reconnecting"), 30000);
