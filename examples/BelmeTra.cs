@@ -41,9 +41,6 @@ namespace Examples
                 };
                 form.Shown += (s, e) =>
                 {
-                    // Mono's InvokeRequired is false for a control without a handle, so the handles are made here on
-                    // the UI thread before BelmeTra's live thread shows its status (Windows marshals through the parent).
-                    CreateHandles(view);
                     view.init("127.0.0.1", 1, cam.Name, "", nvr.User, nvr.Password, 10,
                         mode == "digital" ? CommonLib.EPtzType.Digital : CommonLib.EPtzType.Optical, false, 0, false, codec, playerMode, "NVR");
                     view.RaiseEventForEverySecond = true;
@@ -83,12 +80,6 @@ namespace Examples
                 form.FormClosing += (s, e) => view.stopVideo();
                 Application.Run(form);
             }
-        }
-
-        internal static void CreateHandles(Control c)
-        {
-            IntPtr handle = c.Handle;
-            foreach (Control child in c.Controls) CreateHandles(child);
         }
 
         /// <summary>The panic button's press, as the mouse gives it.</summary>

@@ -80,7 +80,6 @@ namespace Examples
             tile.PlaybackFinishedDisplayingSec += (s, t) => Console.WriteLine("displayed " + t);
             form.Load += (s, e) =>
             {
-                BelmeTra.CreateHandles(tile);   // as in the BelmeTra example: 003's status label gets its handle here
                 tile.init(false, user, password, address, cam.ToString(), "Camera " + (cam + 1), "", "NVR", "Model", 10,
                           CommonLib.EPtzType.Optical, false, false, 0, codec, CommonLib.PlayerMode.Live);
                 tile.showButtons(true, false, true, true, true, false, true, true, true);

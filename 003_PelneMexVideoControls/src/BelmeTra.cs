@@ -2650,6 +2650,8 @@ namespace PelneMex.VideoControls
             // moves such a window into its parent's only when the parent is shown with it visible, so it is added again.
             Controls.Remove(adMpegCtrl);
             Controls.Add(adMpegCtrl);
+            // Mono's InvokeRequired asks no parent, so the status label that the live thread shows gets its window here.
+            IntPtr statusWindow = mLblStatus.Handle;
             adMpegCtrl.Dock = DockStyle.Fill;
             mLblStatus.Dock = DockStyle.Fill;
         }

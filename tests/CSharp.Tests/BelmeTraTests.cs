@@ -26,17 +26,7 @@ namespace CSharp.Tests
             {
                 Form.Controls.Add(View);
                 Form.Show();
-                CreateHandles(View);
                 Application.DoEvents();
-            }
-
-            /// <summary>Mono's InvokeRequired is false for a control without a handle (it does not ask the parent), so
-            /// a status label first shown from BelmeTra's live thread would get its handle on that thread; the
-            /// handles are made here on the UI thread, as Windows' Invoke would marshal them.</summary>
-            private static void CreateHandles(Control c)
-            {
-                IntPtr handle = c.Handle;
-                foreach (Control child in c.Controls) CreateHandles(child);
             }
 
             public void Init(CommonLib.VideoCodec codec, CommonLib.PlayerMode mode, CommonLib.EPtzType ptz = CommonLib.EPtzType.Optical)

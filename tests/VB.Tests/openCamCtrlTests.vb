@@ -18,19 +18,8 @@ Public Class openCamCtrlTests
         form.ClientSize = ctl.Size
         form.Controls.Add(ctl)
         form.Show()
-        CreateHandles(ctl)
         Return ctl
     End Function
-
-    ''' <summary>Mono's InvokeRequired is false for a control without a handle, so 003's status label first shown from
-    ''' its live thread would get its handle there (and its showStatus then invokes itself until the stack overflows);
-    ''' the handles are made on the UI thread, as Windows' Invoke would marshal them.</summary>
-    Private Shared Sub CreateHandles(ByVal c As Control)
-        Dim handle As IntPtr = c.Handle
-        For Each child As Control In c.Controls
-            CreateHandles(child)
-        Next
-    End Sub
 
     ''' <summary>An NVR on port 80 is given as a plain address, as 003's BelmeTra (MPEG and ACC) takes it: it probes
     ''' the RTSP port 5554 + camera there.</summary>
