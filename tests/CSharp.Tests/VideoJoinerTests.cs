@@ -102,7 +102,8 @@ namespace CSharp.Tests
             string[] clips = { Clip("a.mp4", "mpeg4", 0), Clip("b.mp4", "mpeg4", 1) };
             string dest = Path.Combine(dir, "joined.mp4");
             joiner.StartCombiningMpeg4ACC(clips, dest, CommonLib.VideoCodec.ACC);
-            Assert.True(WaitFor(() => completed.Count > 0 && !joiner.IsConverting), string.Join(" | ", labels));
+            // The exporter's thread clears IsConverting and then waits for the UI thread to show the closing label.
+            Assert.True(WaitFor(() => completed.Count > 0 && !joiner.IsConverting && !labels[labels.Count - 1].StartsWith("Exporting")), string.Join(" | ", labels));
             Assert.Equal("\"" + dest + "\"", completed[0]);
             Assert.Contains("Exporting combined clip to AVI Started", labels);
             Assert.Equal("Export to AVI Completed..100%", labels[labels.Count - 1]);
