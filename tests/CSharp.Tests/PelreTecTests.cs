@@ -266,8 +266,8 @@ namespace CSharp.Tests
                 Assert.Equal(0, redOnScreen());
                 ctl.setAlertText("ALERT");
                 ctl.setAlertTextVisible(true);
-                Pump(500);
-                Assert.True(redOnScreen() > 20);
+                // The alert is drawn with the next frame that the display thread draws.
+                WaitFor(() => redOnScreen() > 20);
                 ctl.stopPlayback();
             }
         }
@@ -289,6 +289,9 @@ namespace CSharp.Tests
         private static Bitmap PlayedFrame(PelreTec ctl)
         {
             DateTime start = SecondsAgo(30), t = DateTime.MinValue;
+            // The mark moves 20 px a second across the 352 px picture and wraps: a start at which it stays whole
+            // (35 px) for the next 4 seconds.
+            while (start.TimeOfDay.TotalSeconds * 20 % 352 > 352 - 35 - 80) start = start.AddSeconds(-1);
             Play(ctl, start);
             WaitFor(() => ctl.CURR_DISP_TIME >= start.AddSeconds(1));
             ctl.PAUSE = true;
