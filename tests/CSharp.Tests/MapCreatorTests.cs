@@ -332,7 +332,8 @@ namespace CSharp.Tests
 
         /// <summary>Presses the left button on a control and moves the mouse on it, as a drag starts, with the pointer
         /// at (x, y) of the map, where the drag drops once, as the button's release does (the source is asked again as
-        /// later replies of the map come in). Returns whether another drag started after the drop had landed (asked by
+        /// later replies of the map come in), and waits until the drop has landed: the map may handle the drop message
+        /// after DoDragDrop has returned. Returns whether another drag started after the drop had landed (asked by
         /// moving the pointer, and cancelled).</summary>
         private bool Drag(Control source, string down, string move, int x, int y)
         {
@@ -355,6 +356,7 @@ namespace CSharp.Tests
                 nudge.Start();
                 Call(down, source, new MouseEventArgs(MouseButtons.Left, 1, 1, 1, 0));
                 Call(move, source, new MouseEventArgs(MouseButtons.Left, 0, 4, 4, 0));
+                WaitFor(() => dropped);
             }
             pic.DragDrop -= landed;
             source.QueryContinueDrag -= ask;
