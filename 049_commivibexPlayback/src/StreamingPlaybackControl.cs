@@ -540,6 +540,7 @@ namespace com.mivibex.Playback
 													{
 														mGPlaybackGraphics.DrawString(mAlertText, mAlertFont, mAlertBrush, mAlertRect, mDrawFormat);
 													}
+													mGPlaybackGraphics.Flush();
 												}
 
 												

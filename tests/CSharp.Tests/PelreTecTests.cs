@@ -331,6 +331,9 @@ namespace CSharp.Tests
                 var ctl = Show(form, nvr, useIpp: true);
                 using (Bitmap frame = PlayedFrame(ctl))
                     Assert.Equal(ctl.Size, frame.Size);
+                // On screen (read past the program's own X connection) the frame shows, not a black control.
+                ulong[] shown = XScreen.Pixels(ctl.RectangleToScreen(new Rectangle(0, 0, ctl.Width, 200)));
+                Assert.True(Array.FindAll(shown, p => Math.Abs((int)(p >> 16 & 255) - 40) + Math.Abs((int)(p >> 8 & 255) - 60) + Math.Abs((int)(p & 255) - 90) < 40).Length > shown.Length / 2);
                 ctl.stopPlayback();
             }
         }

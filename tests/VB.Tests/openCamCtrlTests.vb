@@ -10,9 +10,11 @@ Imports PelneMex
 Imports Xunit
 
 Public Class openCamCtrlTests
-    ''' <summary>The tile on a shown form, as 051 and 010 place it.</summary>
+    ''' <summary>The tile on a shown form, as 051 and 010 place it, with the pointer away from it: the pointer over the
+    ''' live video hides the overlays (the C# tests, run before on the same screen, leave it where they moved it).</summary>
     Private Shared Function Tile(ByVal form As Form) As openCameraCtrl
         CommonLib.Encrypted(False)
+        Cursor.Position = New Point(Screen.PrimaryScreen.Bounds.Right - 1, Screen.PrimaryScreen.Bounds.Bottom - 1)
         Dim ctl As New openCameraCtrl()
         ctl.Size = New Size(360, 280)
         form.ClientSize = ctl.Size
