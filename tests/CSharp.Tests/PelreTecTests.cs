@@ -278,11 +278,13 @@ namespace CSharp.Tests
             int n = 0;
             for (int y = 0; y < b.Height; y++)
                 for (int x = 0; x < b.Width; x++)
-                {
-                    Color p = b.GetPixel(x, y);
-                    if (Math.Abs(p.R - c.R) + Math.Abs(p.G - c.G) + Math.Abs(p.B - c.B) < 40) n++;
-                }
+                    if (Near(b.GetPixel(x, y), c)) n++;
             return n;
+        }
+
+        private static bool Near(Color p, Color c)
+        {
+            return Math.Abs(p.R - c.R) + Math.Abs(p.G - c.G) + Math.Abs(p.B - c.B) < 40;
         }
 
         /// <summary>The frame on view after a second of play: camera 0's shade with its orange mark.</summary>
@@ -333,7 +335,7 @@ namespace CSharp.Tests
                     Assert.Equal(ctl.Size, frame.Size);
                 // On screen (read past the program's own X connection) the frame shows, not a black control.
                 ulong[] shown = XScreen.Pixels(ctl.RectangleToScreen(new Rectangle(0, 0, ctl.Width, 200)));
-                Assert.True(Array.FindAll(shown, p => Math.Abs((int)(p >> 16 & 255) - 40) + Math.Abs((int)(p >> 8 & 255) - 60) + Math.Abs((int)(p & 255) - 90) < 40).Length > shown.Length / 2);
+                Assert.True(Array.FindAll(shown, p => Near(Color.FromArgb((int)p), Color.FromArgb(40, 60, 90))).Length > shown.Length / 2);
                 ctl.stopPlayback();
             }
         }
