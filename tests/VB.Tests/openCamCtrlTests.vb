@@ -46,6 +46,14 @@ Public Class openCamCtrlTests
         End While
     End Sub
 
+    ''' <summary>Answers each modal form that opens (a message box, the browser's login prompt) as the user does, until disposed.</summary>
+    Private Shared Function OnDialog(ByVal answer As Action(Of Form)) As IDisposable
+        Dim t As New System.Windows.Forms.Timer With {.Interval = 50}
+        AddHandler t.Tick, Sub() Array.ForEach(Application.OpenForms.Cast(Of Form)().Where(Function(f) f.Modal).ToArray(), answer)
+        t.Start()
+        Return t
+    End Function
+
     Private Shared Function Part(ByVal ctl As Control, ByVal name As String) As Control
         Return ctl.Controls.Find(name, True)(0)
     End Function
@@ -109,6 +117,29 @@ Public Class openCamCtrlTests
             ' English (offset 200) from kernel32's GetLocaleInfo, read before the first string in the constructor.
             Assert.Equal(200S, GetType(openCameraCtrl).Assembly.GetType("openCamCtrl.OpenCamCtrlResStrings").GetField("CURR_OFFSET").GetValue(Nothing))
             Assert.Equal("REC:", Part(ctl, "currRecStatus_Txt").Text)
+        End Using
+
+        ' German, Spanish, Italian and French read the ids of their offsets (100, 500, 300, 400), without a message box.
+        Dim boxes As New List(Of String)
+        Dim closeBox As Action(Of Form) = Sub(box)
+                                              boxes.Add(box.Text)
+                                              box.Close()
+                                          End Sub
+        Using closer = OnDialog(closeBox), nvr As NvrServer = New NvrServer(NvrServer.FreePort(), "admin", "pw").Start()
+            Try
+                For Each lang As String In New String() {"de_DE", "es_ES", "it_IT", "fr_FR"}
+                    Environment.SetEnvironmentVariable("LC_ALL", lang & ".UTF-8")
+                    Using form As New Form()
+                        Dim ctl = Tile(form)
+                        Init(ctl, nvr, CommonLib.VideoCodec.MJPEG, CommonLib.PlayerMode.Live)
+                        ctl.setStatusBarVisible(True)
+                        Assert.Equal("Camera 1 [M1] on NVR1", ctl.STATUSBAR_TXT)
+                    End Using
+                Next
+            Finally
+                Environment.SetEnvironmentVariable("LC_ALL", Nothing)
+            End Try
+            Assert.Empty(boxes)
         End Using
     End Sub
 
