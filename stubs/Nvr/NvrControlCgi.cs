@@ -30,8 +30,9 @@ namespace NvrStandIn
             r.Reply("TRUE");
         }
 
+        /// <summary>pan= and tilt= name a point of the picture, 0-100 across and down, 50/50 its centre: the camera turns by the point's offset from the centre.</summary>
         [Cgi("/vz-cgi/moveCamBy")]
-        void MoveCamBy(NvrRequest r) { OnCamera(r, c => { c.Pan += r.Int("pan", 0); c.Tilt += r.Int("tilt", 0); }); }
+        void MoveCamBy(NvrRequest r) { OnCamera(r, c => { c.Pan += r.Int("pan", 50) - 50; c.Tilt -= r.Int("tilt", 50) - 50; }); }
 
         [Cgi("/vz-cgi/moveCamToCoord")]
         void MoveCamToCoord(NvrRequest r)

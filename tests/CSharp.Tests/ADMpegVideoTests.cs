@@ -287,8 +287,8 @@ namespace CSharp.Tests
                 Fire(player, "OnMouseDown", MouseButtons.Left, 88, 144);
                 Fire(player, "OnMouseUp", MouseButtons.Left, 88, 144);
                 WaitFor(() => cam.Pan != pan);
-                Assert.Equal(pan + 25, cam.Pan);
-                Assert.Equal(tilt + 50, cam.Tilt);
+                Assert.Equal(pan - 25, cam.Pan);   // a quarter of the picture left of its centre, on its middle line
+                Assert.Equal(tilt, cam.Tilt);
                 Assert.Equal(0, player.mfDZoomValue);
             }
         }

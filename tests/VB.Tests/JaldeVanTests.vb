@@ -29,8 +29,8 @@ Public Class JaldeVanTests
             Dim cam = nvr.Camera(0)
             Assert.Equal("True", cgi.moveCamera(0S, "", "LEFT"))
             cgi.moveCamera(0S, "ZIN", "")
-            Assert.Equal("TRUE", cgi.moveCamera(0S, 5, -5, 1S))
-            Assert.Equal(New Integer() {-5, -5, 2}, New Integer() {cam.Pan, cam.Tilt, cam.Zoom})
+            Assert.Equal("TRUE", cgi.moveCamera(0S, 55, 45, 1S))   ' a point right of and above the centre (50, 50) of the picture
+            Assert.Equal(New Integer() {-5, 5, 2}, New Integer() {cam.Pan, cam.Tilt, cam.Zoom})
             Assert.Equal("TRUE", cgi.moveCameraToCoord(0S, 30, 10, 4, 1S))
             Assert.Equal(New Integer() {30, 10, 4}, New Integer() {cam.Pan, cam.Tilt, cam.Zoom})
             Assert.True(cgi.setAxisMoveSpeed(0, "pan", 70))
