@@ -13,7 +13,8 @@ namespace Examples
     /// 5554 + camera on it). "Recorded" plays the last minute (setSearchParams, playVideo; MPEG/ACC clips are
     /// downloaded to the temp folder), "Live" goes back to live video (switchToLive). The other buttons: playback
     /// commands, the NVR clock and status bar, recording and lock status, an alert (right-click its icon to play its
-    /// video or acknowledge it), PTZ, print, and the "not logged in" picture in the browser viewer.</summary>
+    /// video or acknowledge it), PTZ, print, the "not logged in" picture in the browser viewer, and the browser viewer
+    /// (the NVR's live page).</summary>
     public static class openCamCtrl
     {
         public static void Run(string[] args)
@@ -29,7 +30,7 @@ namespace Examples
 
             var form = new Form { Text = "openCamCtrl - " + address + " camera " + cam, ClientSize = new Size(560, 400) };
             var tile = new global::openCamCtrl.openCameraCtrl { Dock = DockStyle.Fill };
-            var buttons = new FlowLayoutPanel { Dock = DockStyle.Bottom, Height = 62 };
+            var buttons = new FlowLayoutPanel { Dock = DockStyle.Bottom, Height = 92 };
             form.Controls.Add(tile);
             form.Controls.Add(buttons);
             Action<string, Action> add = (text, click) =>
@@ -75,6 +76,7 @@ namespace Examples
             add("Preset 1", () => tile.gotoCamPreset(1));
             add("Print", () => tile.printContents());
             add("Not logged in", () => tile.showNotLoggedInMsg());
+            add("Browser", () => { tile.setViewerType(1); tile.playVideo(); });
             tile.Alert_Acknowledged += s => Console.WriteLine("alert acknowledged");
             tile.ButtonMouseDown += (s, type, e) => Console.WriteLine("button " + type);
             tile.PlaybackFinishedDisplayingSec += (s, t) => Console.WriteLine("displayed " + t);

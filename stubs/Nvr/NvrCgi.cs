@@ -1,4 +1,4 @@
-// NvrStandIn: the NVR's clock, camera list, snapshots and user checks (the CGIs of 026 JaldeVan and its users).
+// NvrStandIn: the NVR's clock, camera list, snapshots, live page and user checks (the CGIs of 026 JaldeVan and its users).
 using System;
 using System.Globalization;
 using System.Security;
@@ -40,6 +40,14 @@ namespace NvrStandIn
         {
             if (r.Camera == null) { r.Fail(404, "No such camera"); return; }
             r.Reply(r.Camera.DrawFrame(Now), "image/jpeg");
+        }
+
+        /// <summary>The live page of a camera (026's getLiveVideoUrl): its picture now, at the asked width and height.</summary>
+        [Cgi("/vz-cgi/singleCam")]
+        void SingleCam(NvrRequest r)
+        {
+            if (r.Camera == null) { r.Fail(404, "No such camera"); return; }
+            r.Reply(r.Camera.DrawFrame(Now, r.Int("width", 0), r.Int("height", 0)), "image/jpeg");
         }
 
         /// <summary>The recorded frame of a camera at a time (minute given as minute= or min=); none in the future.</summary>

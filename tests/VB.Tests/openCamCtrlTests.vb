@@ -54,6 +54,13 @@ Public Class openCamCtrlTests
         Return t
     End Function
 
+    ''' <summary>Types the NVR's user name and this password into the browser's login prompt and presses OK.</summary>
+    Private Shared Sub Login(ByVal prompt As Form, ByVal password As String)
+        prompt.Controls("user").Text = "admin"
+        prompt.Controls("password").Text = password
+        CType(prompt.AcceptButton, Button).PerformClick()
+    End Sub
+
     Private Shared Function Part(ByVal ctl As Control, ByVal name As String) As Control
         Return ctl.Controls.Find(name, True)(0)
     End Function
@@ -167,11 +174,22 @@ Public Class openCamCtrlTests
             WaitFor(Function() ctl.getCurrentDispFrame() IsNot Nothing)
             Assert.Single(nvr.LiveUids)
 
+            ' The NVR's live page asks for the user's name and password: a wrong password keeps the refusal on screen,
+            ' the right one shows the camera's picture at the browser's size.
             ctl.setViewerType(1S)
-            ctl.playVideo()
+            Using OnDialog(Sub(prompt) Login(prompt, "wrong"))
+                ctl.playVideo()
+            End Using
             Dim browser = ctl.Controls.OfType(Of AxSHDocVw.AxWebBrowser)().Single()
             Assert.True(browser.Visible)
             Assert.StartsWith("http://" & nvr.Address & "/vz-cgi/singleCam?camIndex=0&", CStr(Field(browser, "location")))
+            Assert.Null(Field(browser, "picture"))
+            Using OnDialog(Sub(prompt) Login(prompt, "pw"))
+                ctl.playVideo()
+            End Using
+            Dim picture = CType(Field(browser, "picture"), Image)
+            Assert.NotNull(picture)
+            Assert.Equal(browser.Size, picture.Size)
         End Using
     End Sub
 
