@@ -36,10 +36,11 @@ Partial Public Class localRecPlaybackCtrl
         timeStamp_Txt.Text = "Loading.."
         PRE_SEARCH_COMPLETE = False
         PRE_SEARCH_COLLECTION = New Collection
+        imgFileName = startDayPath & "\" & appendZeroToInteger(hourStartFolder) & "\" & appendZeroToInteger(minuteStartFolder) & "\" & appendZeroToInteger(secondsStartFolder)
         PRE_SEARCH_COLLECTION.Add(imgFileName, CStr(SECONDS_COUNT))
         SECONDS_COUNT += 1
         ' End is inclusive: the check runs before the increment, so the last name added is the end
-        ' second. For example, 10:00:58 to 10:01:01 adds the entry from the line above plus
+        ' second. For example, 10:00:58 to 10:01:01 adds the start second from the line above plus
         ' 10:00:59, 10:01:00 and 10:01:01.
         While (hourStartFolderInt <= CInt(hourEndFolder))
             If ((hourStartFolderInt = hourEndFolder) And (minuteStartFolderInt = minuteEndFolder) And (secondsStartFolderInt = secondsEndFolder)) Then

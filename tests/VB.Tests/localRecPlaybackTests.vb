@@ -389,6 +389,21 @@ Public Class localRecPlaybackTests
     End Sub
 
     <Fact>
+    Public Sub IsoModePlaysTheRecordingsFirstSecond()
+        Using tree As New RecordingTree(T0, T0.AddSeconds(1)),
+              form As Form = Show(New localRecPlayback.localRecPlaybackCtrl())
+            Dim ctrl = CType(form.Controls(0), localRecPlayback.localRecPlaybackCtrl)
+            Dim shown As New List(Of String)
+            AddHandler Child(ctrl, "timeStamp_Txt").TextChanged, Sub(s, e) shown.Add(CType(s, Control).Text)
+            ctrl.VIDEO_PATH = tree.Root
+            ctrl.ISO_PLAYBACK_MODE = True
+            ctrl.autoTraverseBaseFolder()
+            Assert.Contains(shown, Function(t) t.Contains("10:00:00"))
+            Assert.Empty(tree.Messages)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub ContainerModeReadsTheFramesOfAContainerFile()
         Using tree As New RecordingTree(),
               form As Form = Show(New localRecPlayback.localRecPlaybackCtrl())
