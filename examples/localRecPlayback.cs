@@ -15,6 +15,7 @@ namespace Examples
     {
         public static void Run(string[] args)
         {
+            ComStandIns.ComServers.Register();   // 023's ACC player reads clips through them
             string folder = args.Length > 0 ? args[0] : localRecPlaybackn.WriteTree(Path.Combine(Path.GetTempPath(), "localrec-example"), new DateTime(2026, 12, 15, 10, 0, 0), 20, 2);
             var ctrl = new global::localRecPlayback.localRecPlaybackCtrl { Dock = DockStyle.Fill, VZ_MAC_ADDRESS = "00:11:22:33:44:55", CAMERA_INDEX = "1" };
             var form = new Form { Text = "localRecPlaybackCtrl - " + folder, ClientSize = new Size(640, 520) };

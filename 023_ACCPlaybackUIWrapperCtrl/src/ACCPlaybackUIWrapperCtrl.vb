@@ -895,6 +895,7 @@ Public Class ACCPlaybackUIWrapperCtrl
     End Sub
 
     Public Sub SetPlayList(ByVal oPlayList As VxPlayListLib.VxPlayList)
+        Me.VelnerioPlaybackInteropCtrl.Visible = True
         If mPlayList Is Nothing Then
             mPlayList = New VxPlayListLib.VxPlayList
         Else

@@ -130,6 +130,14 @@ Public Class ACCPlaybackUIWrapperCtrlTests
     End Sub
 
     <Fact>
+    Public Sub APlayListPlaysOnThePlayerShown()
+        SetPlayList(WriteClip(T0, 5, 10), WriteClip(T0.AddSeconds(1), 5, 10))
+        mCtrl.StartPlayFromPlayListFromTime(T0)
+        WaitFor(Function() mSeconds.Count > 0)
+        Assert.True(mCtrl.Controls.OfType(Of AxNVRPLAYERUILib.AxVelnerioPlayerUI)().Single().Visible)
+    End Sub
+
+    <Fact>
     Public Sub PlaysAFileForwardAndThePlayListInReverse()
         Dim clips() As String = {WriteClip(T0, 6, 10), WriteClip(T0.AddSeconds(1), 6, 10)}
         mCtrl.StartPlayFile(clips(1))
