@@ -8,6 +8,7 @@ using System.Linq;
 using System.Reflection;
 using System.Runtime.Serialization.Formatters.Binary;
 using System.Text;
+using System.Threading.Tasks;
 using System.Windows.Forms;
 using CreateMapActivex;
 using LorlaTra.CamData;
@@ -39,6 +40,7 @@ namespace CSharp.Tests
         private readonly Dictionary<Form, int> dialogs = new Dictionary<Form, int>();
         private readonly Queue<Action<Form>> forms = new Queue<Action<Form>>();
         private readonly System.Windows.Forms.Timer closer = new System.Windows.Forms.Timer { Interval = 50 };
+        private Task thumbnails = Task.FromResult(0);
 
         /// <summary>The icons are read from the program folder, which under the test host is the host's.</summary>
         private readonly string images = Path.Combine(Application.StartupPath, "images");
@@ -88,7 +90,16 @@ namespace CSharp.Tests
                     {
                         // The file is typed and Open pressed. A dialog that opens in a folder that is gone answers
                         // with a message box of its own; then the file's folder is typed first, as a user would.
-                        // The file is taken when the dialog closes.
+                        // The file is taken when the dialog closes. Mono's file view makes thumbnails of the
+                        // folder's pictures on a thread that Invokes the dialog under a lock, which Open takes on
+                        // this thread to stop it: the two would wait for each other, so it is stopped elsewhere first.
+                        FileDialog dialog = (FileDialog)open.GetType().GetField("owner", Private).GetValue(open);
+                        object view = typeof(FileDialog).GetField("mwfFileView", Private).GetValue(dialog);
+                        if (view.GetType().GetField("thumbCreator", Private).GetValue(view) != null)
+                        {
+                            if (thumbnails.IsCompleted) thumbnails = Task.Run(() => view.GetType().GetMethod("StopThumbnailCreation", Private).Invoke(view, null));
+                            continue;
+                        }
                         int tries;
                         dialogs.TryGetValue(open, out tries);
                         if (tries == 0)
@@ -98,7 +109,6 @@ namespace CSharp.Tests
                             open.FormClosed += closed;
                         }
                         dialogs[open] = tries + 1;
-                        FileDialog dialog = (FileDialog)open.GetType().GetField("owner", Private).GetValue(open);
                         ((ComboBox)typeof(FileDialog).GetField("fileNameComboBox", Private).GetValue(dialog)).Text = tries % 2 == 1 ? Path.GetDirectoryName(files.Peek()) : files.Peek();
                         open.BeginInvoke((Action)((Button)typeof(FileDialog).GetField("openSaveButton", Private).GetValue(dialog)).PerformClick);
                     }
