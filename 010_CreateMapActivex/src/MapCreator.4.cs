@@ -597,8 +597,7 @@ namespace CreateMapActivex
 
 				if (dlgOpenFile.ShowDialog() == DialogResult.OK)
 				{
-					Stream strmReadStream = dlgOpenFile.OpenFile();
-
+					using (Stream strmReadStream = dlgOpenFile.OpenFile())
 					if (strmReadStream != null)
 					{
                         if (objLinkInfo.getMapId() != null)

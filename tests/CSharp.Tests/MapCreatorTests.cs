@@ -325,8 +325,16 @@ namespace CSharp.Tests
             Call("picMap_DragDrop", pic, new DragEventArgs(new DataObject(DataFormats.Bitmap, F<PictureBox>("picLink").Image), 0, screen.X, screen.Y, DragDropEffects.Copy, DragDropEffects.Copy));
             PictureBox link = pic.Controls.OfType<PictureBox>().Single();
             Call("picMapLink_MouseDown", link, new MouseEventArgs(MouseButtons.Right, 1, 1, 1, 0));
+            // A map whose key is already here is refused; the chosen file, refused or linked, is saved over at once.
+            string upper = Path.Combine(dir, prefix + "upper.TMF");
+            map.saveMap(upper);
+            files.Enqueue(upper);
+            Click("mnuLinkMap");
+            Assert.Contains("Map with this map key exists, map not linked", boxes);
+            Assert.True(map.saveMap(upper));
             files.Enqueue(lower);
             Click("mnuLinkMap");
+            Assert.True(map.saveMap(lower));
 
             TreeNode upperNode = MapTree()[0];
             Assert.Equal("Upper floor", upperNode.Text);
