@@ -82,11 +82,12 @@ namespace PelneMex.VideoControls
                         VxMPEGPlayListItem ourTrack = (VxMPEGPlayListItem)mPlayList.SearchForTrackWithinTime(StartTime, ref trackIndex);
                         if (ourTrack != null)
                         {
-                            // The caller's playlist is positioned on the matched track, while
-                            // playback itself uses the internal copy.
+                            // The caller's playlist and the internal copy that playback uses are
+                            // positioned on the matched track; the file's time is the track's start.
                             Playlist.Seek(trackIndex, false);
+                            mPlayList.Seek(trackIndex, false);
                             mdtCurrFetchTime = StartTime;
-                            mdtFileTime = mdtCurrFetchTime;
+                            mdtFileTime = ourTrack.TrackStartTime;
                             playFromFile(ourTrack.GetPlaylistItemName(), FORWARD);
                         }
                         else

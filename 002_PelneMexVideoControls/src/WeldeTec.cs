@@ -596,9 +596,7 @@ namespace PelneMex.VideoControls
             }
             set
             {
-                // bPlayingVideo is derived from the pause state held before this assignment,
-                // because bPause is only replaced further down.
-                if (bPause.Equals(true)) // App is paused
+                if (value.Equals(true)) // App is paused
                 {
                     bPlayingVideo = false;
                 }

@@ -451,6 +451,55 @@ Public Class localRecPlaybackTests
         End Using
     End Sub
 
+    ''' <summary>Clips of 6 s at 10:00:00 and 10:00:20. A search from inside the first plays it from its start with its own
+    ''' seconds, then the next one; Play after Pause plays the list once more, as one playback. The seconds shown go up in
+    ''' order.</summary>
+    <Fact>
+    Public Sub MpegSearchFromInsideAClipAndPlayAfterPauseShowTheClipsInOrder()
+        Using tree As New RecordingTree(),
+              form As Form = Show(New localRecPlayback.localRecPlaybackCtrl())
+            WriteClips(tree.Root, "m1", 0, 20)
+            Dim ctrl = CType(form.Controls(0), localRecPlayback.localRecPlaybackCtrl)
+            ctrl.VIDEO_PATH = tree.Root
+            ctrl.autoTraverseBaseFolder()
+            Dim player = CType(Child(ctrl, "AdMpegVideoCtrl"), PelneMex.VideoControls.ADMpegVideo)
+            Dim seconds As New List(Of DateTime)
+            AddHandler player.FinDisplayingSec, Sub(s, t)
+                                                    SyncLock seconds
+                                                        seconds.Add(t)
+                                                    End SyncLock
+                                                End Sub
+            Dim shown = Function(t As DateTime)
+                            SyncLock seconds
+                                Return seconds.Contains(t)
+                            End SyncLock
+                        End Function
+            Dim inOrderFromT0 = Sub()
+                                    SyncLock seconds
+                                        Assert.Equal(T0, seconds(0))
+                                        Assert.Equal(seconds.OrderBy(Function(t) t), seconds)
+                                        seconds.Clear()
+                                    End SyncLock
+                                End Sub
+            SetRange(ctrl, T0.AddSeconds(2), T0.AddSeconds(40))
+            Click(ctrl, "zbtnSearch")
+            WaitFor(Function() shown(T0.AddSeconds(25)) AndAlso Not player.PlayingVideo)
+            inOrderFromT0()
+
+            ' Paused in the first clip.
+            Click(ctrl, "zbtnPlay")
+            WaitFor(Function() shown(T0.AddSeconds(1)))
+            Click(ctrl, "zbtnPause")
+            SyncLock seconds
+                seconds.Clear()
+            End SyncLock
+            Click(ctrl, "zbtnPlay")
+            WaitFor(Function() shown(T0.AddSeconds(25)) AndAlso Not player.PlayingVideo)
+            inOrderFromT0()
+            Assert.Empty(tree.Messages)
+        End Using
+    End Sub
+
     <Fact>
     Public Sub SearchesAndPlaysAccRecordingsThroughTheAccPlayer()
         ComStandIns.ComServers.Register()
