@@ -75,6 +75,9 @@ namespace PelneMex.VideoControls
 			this.MegaPixelCamera	= pbMegaPixelCamera;
 			this.PTZType			= pePtzType;	
 			
+			// A live stream is stopped before the mode leaves Live: stopVideo picks its branch from the mode.
+			if( CommonLib.PlayerMode.Live.Equals(mbPlayerMode) && ! CommonLib.PlayerMode.Live.Equals(Mode) )
+				stopVideo();
 			mbPlayerMode            = Mode;
 			
 			initAlertParams();

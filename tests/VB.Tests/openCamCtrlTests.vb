@@ -154,10 +154,12 @@ Public Class openCamCtrlTests
             ctl.playVideo()
             WaitFor(Function() ctl.getCurrentDispFrame() IsNot Nothing)
 
-            ' The recording of three minutes ago; each second shown is raised to the host.
+            ' The recording of three minutes ago, switched to as the alert's playback does it (mode, then viewer); each
+            ' second shown is raised to the host.
             Dim seconds As New List(Of Date)
             AddHandler ctl.PlaybackFinishedDisplayingSec, Sub(sender, t) seconds.Add(t)
-            Init(ctl, nvr, CommonLib.VideoCodec.MPEG, CommonLib.PlayerMode.RecVideo, 1)
+            ctl.CurrPlayerMode = CommonLib.PlayerMode.RecVideo
+            ctl.setViewerType(4S)
             ctl.setRaiseEventForEverySecond(True)
             Dim start As Date = nvr.Now.AddMinutes(-3)
             start = New Date(start.Year, start.Month, start.Day, start.Hour, start.Minute, 0)
@@ -165,6 +167,15 @@ Public Class openCamCtrlTests
             ctl.playVideo()
             WaitFor(Function() seconds.Count > 1)
             Assert.InRange(seconds(0), start, start.AddMinutes(1))
+            ' Paused, the recording stays on view: the live stream's 5 s check, left running, took the pause for a lost
+            ' connection and brought the live video back over it.
+            ctl.issuePlaybackCommand(CommonLib.PlaybackCmd.Pause, CommonLib.PlaybackSpeed.SpeedNormal)
+            Dim status As Control = Part(Part(ctl, "adMpegCtrl"), "mLblStatus")
+            Dim until As Date = Date.Now.AddSeconds(12)
+            While Date.Now < until
+                Pause(100)
+                Assert.DoesNotContain("econnect", status.Text)
+            End While
 
             nvr.Camera(1).Codec = "acc"
             Init(ctl, nvr, CommonLib.VideoCodec.ACC, CommonLib.PlayerMode.Live, 1)
