@@ -490,6 +490,7 @@ Public Class localRecPlaybackTests
             Click(ctrl, "zbtnPlay")
             WaitFor(Function() shown(T0.AddSeconds(1)))
             Click(ctrl, "zbtnPause")
+            WaitFor(Function() Child(player, "lblTime").Text.Contains("Paused"))
             SyncLock seconds
                 seconds.Clear()
             End SyncLock
