@@ -186,15 +186,18 @@ namespace com.mivibex.Playback
                                     }
                                 }
 
-                                lock (mOSecSync)
+                                // The status is shown outside the lock: it waits for the UI
+                                // thread, which takes the lock to set PAUSE.
+                                while (PAUSE)
                                 {
-                                    while (PAUSE)
+                                    setStatusBarText(PAUSED + CURR_DISP_TIME.ToString() + "-" + iFrame);
+                                    lock (mOSecSync)
                                     {
-                                        setStatusBarText(PAUSED + CURR_DISP_TIME.ToString() + "-" + iFrame);
-                                        System.Threading.Monitor.Wait(mOSecSync);
+                                        if (PAUSE)
+                                            System.Threading.Monitor.Wait(mOSecSync);
                                     }
-                                    PAUSE = false;
                                 }
+                                PAUSE = false;
 
                                 byImageArray = imgData.IMAGEBYTES;
 

@@ -292,8 +292,10 @@ namespace com.mivibex.Playback
 			{
 				if (lblStatus.InvokeRequired)
 				{
+					// Not waited for: the display threads call this holding mOImageSync, which the UI
+					// thread takes in stopPlayback and showVideo.
 					SetDebugTextCallback d = new SetDebugTextCallback(setDebugText);
-					Invoke(d, new object[] { pstrDebugInfo });
+					BeginInvoke(d, new object[] { pstrDebugInfo });
 				}
 				else
 				{

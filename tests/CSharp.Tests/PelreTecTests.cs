@@ -169,6 +169,34 @@ namespace CSharp.Tests
         }
 
         [Fact]
+        public void SyncPlaybackResumesWhenPlayIsPressedAsThePauseShows()
+        {
+            using (var nvr = new NvrServer(NvrServer.FreePort(), "admin", "pw").Start())
+            using (var form = new Form())
+            {
+                var ctl = Show(form, nvr, true);
+                DateTime start = SecondsAgo(70);
+                start = start.AddSeconds(3 - start.Second);
+                int finished = 0;
+                var resumed = new ManualResetEvent(false);
+                ctl.FinDisplayingSec += (s, v) => { if (++finished == 2) resumed.Set(); };
+                Play(ctl, start);
+                WaitFor(() => finished == 1);
+                Control bar = Find(ctl, "lblTime");
+                bar.TextChanged += (s, e) => { if (bar.Text.Contains("Paused: ")) ctl.PAUSE = false; };
+                ctl.PAUSE = true;
+                // A hang is freed by aborting the display thread, so that the test can fail.
+                var thread = Field<Thread>(ctl, "mTDispSyncThread");
+                bool hung = false;
+                new Thread(() => { if (!resumed.WaitOne(20000)) { hung = true; thread.Abort(); } }).Start();
+                ctl.CANDISPSEC = true;
+                WaitFor(() => finished == 2 || hung, 30000);
+                Assert.False(hung, "Play waited for the display thread");
+                ctl.stopPlayback();
+            }
+        }
+
+        [Fact]
         public void LiveThumbnailShowsTheLiveStreamUntilStopped()
         {
             using (var nvr = new NvrServer(NvrServer.FreePort(), "admin", "pw").Start())

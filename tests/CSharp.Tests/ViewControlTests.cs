@@ -7,6 +7,7 @@ using System.Net.Sockets;
 using System.Reflection;
 using System.Threading;
 using System.Windows.Forms;
+using com.mivibex.Playback;
 using DrareRa;
 using Mivibex.Controls;
 using MivibexRemoteControl;
@@ -150,6 +151,35 @@ namespace CSharp.Tests
                 Assert.NotNull(((PictureBox)Find(print, "picCurrentFrame")).Image);
                 print.Close();
                 vc.stopVideo(false);
+            }
+        }
+
+        [Fact]
+        public void TheLayoutChangesWhileRecordedSlotsBuffer()
+        {
+            using (var nvr = new NvrServer(NvrServer.FreePort(), "admin", "pw").Start())
+            using (var form = new Form())
+            {
+                var vc = Show(form, ViewControl.ViewLayout.FourCam);
+                DateTime start = nvr.Now.AddMinutes(-2);
+                for (short slot = 0; slot < 4; slot++)
+                {
+                    Load(vc, nvr, slot, 0, CommonLib.PlayerMode.RecVideo);
+                    Window(vc, slot, start, start.AddMinutes(5));
+                    vc.showVideo(slot);
+                }
+                // The UI thread is busy while the display threads start buffering.
+                var threads = Tiles(vc).Select(t => Field<Thread>(Field<PelreTec>(t, "MJPGPlaybackCtrl"), "mTDisplayThread")).ToArray();
+                var end = DateTime.Now.AddSeconds(10);
+                while (threads.Any(t => (t.ThreadState & ThreadState.WaitSleepJoin) == 0) && DateTime.Now < end) Thread.Sleep(10);
+                // A layout change that hangs is freed by aborting the display threads, so that the test can fail.
+                var changed = new ManualResetEvent(false);
+                bool hung = false;
+                new Thread(() => { if (!changed.WaitOne(20000)) { hung = true; foreach (var t in threads) t.Abort(); } }).Start();
+                vc.CamViewLayout = ViewControl.ViewLayout.NineCam;
+                changed.Set();
+                Assert.False(hung, "the layout change waited for the display threads");
+                Assert.Equal(9, Tiles(vc).Count(t => t.Visible));
             }
         }
 
