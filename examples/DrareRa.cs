@@ -36,7 +36,7 @@ namespace Examples
                 db.Db.insertEventDetails("ev" + i, 2, address, start.AddSeconds(i * 150), "Motion", "motion " + i);
 
             CommonLib.Encrypted(false);
-            var form = new Form { Text = "ViewControl - " + address, ClientSize = new Size(1000, 760), KeyPreview = true };
+            var form = new JoystickForm { Text = "ViewControl - " + address, ClientSize = new Size(1000, 760) };
             var view = new ViewControl { Dock = DockStyle.Fill, ShowRemoteControl = true };
             var buttons = new FlowLayoutPanel { Dock = DockStyle.Bottom, Height = 30 };
             Button alert = new Button { Text = "Alert 0" }, ack = new Button { Text = "Ack all" }, print = new Button { Text = "Print 0" },
@@ -57,9 +57,9 @@ namespace Examples
                 view.executeDBQueryForSearchParams((short)slot);
                 Console.WriteLine("slot " + slot + " selected");
             };
-            form.KeyDown += (s, e) =>
+            form.Joystick = key =>
             {
-                switch (e.KeyCode)
+                switch (key & Keys.KeyCode)
                 {
                     case Keys.Left: view.JoystickMoved(0, 50); break;
                     case Keys.Right: view.JoystickMoved(100, 50); break;
@@ -69,9 +69,9 @@ namespace Examples
                     case Keys.Escape: view.JoystickRightClicked(); break;
                     case Keys.Add: case Keys.Oemplus: view.JoystickRotated(90); break;
                     case Keys.Subtract: case Keys.OemMinus: view.JoystickRotated(10); break;
-                    default: return;
+                    default: return false;
                 }
-                e.Handled = true;
+                return true;
             };
             form.Load += (s, e) =>
             {
@@ -91,6 +91,18 @@ namespace Examples
             };
             form.FormClosed += (s, e) => { view.stopVideo(false); db.Dispose(); if (nvr != null) nvr.Stop(); };
             Application.Run(form);
+        }
+
+        /// <summary>The window takes the joystick keys before the focused control: the arrows would move the focus
+        /// between the tiles' controls and Enter would click the focused button.</summary>
+        private class JoystickForm : Form
+        {
+            public Func<Keys, bool> Joystick = key => false;
+
+            protected override bool ProcessCmdKey(ref Message msg, Keys keyData)
+            {
+                return Joystick(keyData) || base.ProcessCmdKey(ref msg, keyData);
+            }
         }
     }
 }
