@@ -55,9 +55,12 @@ namespace CSharp.Tests
             return vc.Controls.OfType<openCameraCtrl>().OrderBy(t => Convert.ToInt32(t.Tag)).ToArray();
         }
 
+        /// <summary>The wall on a shown form, with the pointer away from it: resting on a recorded tile's top edge, it
+        /// makes 049's hover toolbar show and hide without end (noted, not mended).</summary>
         private static ViewControl Show(Form form, ViewControl.ViewLayout layout)
         {
             CommonLib.Encrypted(false);
+            Cursor.Position = new Point(Screen.PrimaryScreen.Bounds.Right - 1, Screen.PrimaryScreen.Bounds.Bottom - 1);
             var vc = new ViewControl { Size = new Size(900, 700) };
             form.ClientSize = vc.Size;
             form.Controls.Add(vc);
