@@ -199,11 +199,13 @@ namespace PelneMex.VideoControls
 			try
 			{
 				// Label updates can come from worker threads, so the call is passed to the UI
-				// thread.
+				// thread. It is not waited for, here and in the helpers below that stopPlayback
+				// calls: at the end of a list the display thread runs stopPlayback, which holds the
+				// control's lock that a stop on the UI thread waits for.
 				if( mLblStatus.InvokeRequired )
 				{
 					SetLabelCallback d = new SetLabelCallback(showStatus);
-					this.Invoke(d, new object[]  { sStatus } );
+					this.BeginInvoke(d, new object[]  { sStatus } );
 				}
 				else
 				{
@@ -213,6 +215,9 @@ namespace PelneMex.VideoControls
 			}
 			catch ( System.Threading.ThreadAbortException)
 			{
+				// Rethrown: Mono does not raise the abort again at the end of this block once
+				// the thread has caught another exception, and the display thread would play on.
+				throw;
 			}
 			catch ( Exception e )
 			{
@@ -226,7 +231,7 @@ namespace PelneMex.VideoControls
 				if( mPicThumbNail.InvokeRequired )
 				{
 					ShowThumbNailCallback d = new ShowThumbNailCallback(showThumbnail);
-					this.Invoke(d, new object[]  { bShow } );
+					this.BeginInvoke(d, new object[]  { bShow } );
 				}
 				else
 				{
@@ -267,6 +272,7 @@ namespace PelneMex.VideoControls
 			}
 			catch ( System.Threading.ThreadAbortException)
 			{
+				throw;
 			}
 			catch ( Exception e )
 			{
@@ -280,7 +286,7 @@ namespace PelneMex.VideoControls
 				if( lblTime.InvokeRequired )
 				{
 					SetStatusTextCallback d = new SetStatusTextCallback(setStatusBarText);
-					this.Invoke(d, new object[]  { pstrStatus } );
+					this.BeginInvoke(d, new object[]  { pstrStatus } );
 				}
 				else
 				{
@@ -310,6 +316,7 @@ namespace PelneMex.VideoControls
 			}
 			catch ( System.Threading.ThreadAbortException)
 			{
+				throw;
 			}
 			catch ( Exception e )
 			{
@@ -323,7 +330,7 @@ namespace PelneMex.VideoControls
 				if( lblStatus.InvokeRequired )
 				{
 					SetDebugTextCallback d = new SetDebugTextCallback(setDebugText);
-					this.Invoke(d, new object[]  { pstrDebugInfo } );
+					this.BeginInvoke(d, new object[]  { pstrDebugInfo } );
 				}
 				else
 				{
@@ -332,6 +339,7 @@ namespace PelneMex.VideoControls
 			}
 			catch ( System.Threading.ThreadAbortException)
 			{
+				throw;
 			}
 			catch ( Exception e )
 			{

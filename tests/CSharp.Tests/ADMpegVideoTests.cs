@@ -206,12 +206,36 @@ namespace CSharp.Tests
                     item.SetParams(Clip(t), "", "");
                     list.AddTrack(item);
                 }
-                player.init(CommonLib.PlayerMode.FromPlaylist);
+                // As 036 starts a list: the mode decides what the end of the list does.
+                player.init("", 0, "", "", "", "", false, false, CommonLib.PlayerMode.FromPlaylist, CommonLib.EPtzType.None);
                 lock (seconds) seconds.Clear();
                 player.showVideo(CommonLib.PlayerMode.FromPlaylist, "", list, DateTime.MinValue, DateTime.MinValue, "", "");
                 WaitFor(() => Count(seconds) > 0 && Last(seconds) >= second, 30000);
                 Assert.Equal(first, seconds[0]);
+                // The list ends after its last second while this thread is busy: the display thread
+                // stops the playback, and must not wait for this thread while it holds the lock that
+                // the stop below takes. A hang is freed by aborting the display thread, so that the
+                // test can fail.
+                WaitFor(() => Last(seconds) == second.AddSeconds(5));
+                var display = (Thread)typeof(ADMpegVideo).GetField("mTDisplayThread", BindingFlags.NonPublic | BindingFlags.Instance).GetValue(player);
+                var stopped = new ManualResetEvent(false);
+                bool hung = false;
+                new Thread(() => { if (!stopped.WaitOne(20000)) { hung = true; while (!stopped.WaitOne(500)) display.Abort(); } }).Start();
+                Thread.Sleep(1000);
                 player.stopPlayback();
+                stopped.Set();
+                Assert.False(hung, "The stop waited for the display thread");
+
+                // Stopped while the display thread, past a clip's end, waits for this busy thread:
+                // the stop ends that thread, and the status bar keeps the stop's text.
+                player.init(CommonLib.PlayerMode.FromPlaylist);
+                player.showVideo(CommonLib.PlayerMode.FromPlaylist, "", list, DateTime.MinValue, DateTime.MinValue, "", "");
+                WaitFor(() => Last(seconds) < second);
+                WaitFor(() => Last(seconds) >= second, 30000);
+                Thread.Sleep(1500);
+                player.stopPlayback();
+                Pump(2000);
+                Assert.StartsWith("Ready", Part<Label>(player, "lblTime").Text);
             }
         }
 
