@@ -97,8 +97,13 @@ namespace com.mivibex.Playback
 			HttpWebRequest webRequest = mWebRequest;
 			if (webRequest != null)
 				webRequest.Abort();
-			if (mTFetchThread != null && mTFetchThread != Thread.CurrentThread)
+			// Under Mono the request's Abort does not always wake a Read under way, which then ends only
+			// at the 5-minute ReadWriteTimeout: a fetch thread still there after a second is aborted.
+			if (mTFetchThread != null && mTFetchThread != Thread.CurrentThread && !mTFetchThread.Join(1000))
+			{
+				mTFetchThread.Abort();
 				mTFetchThread.Join();
+			}
 			mTFetchThread = null;
 		}
 
