@@ -359,7 +359,8 @@ namespace PelneMex
                     // Keys are session ids and values are RTSP URLs. The URL's host and port pick
                     // the decoder to connect to.
                     Uri rtspAddr = new Uri(kvp.Value);
-                    TcpClient _tcpClient = new TcpClient();
+                    using (TcpClient _tcpClient = new TcpClient())
+                    {
                     _tcpClient.ReceiveTimeout = TCP_CLIENT_READ_TIMEOUT;
                     if (isHostReachable(_tcpClient, rtspAddr.Host, rtspAddr.Port))
                     {
@@ -370,6 +371,7 @@ namespace PelneMex
                             // cached for a later attempt.
                             close_session_info.Add(kvp.Key, kvp.Value);
                         }
+                    }
                     }
                 }
                 catch (ArgumentNullException argNullExp)
@@ -410,7 +412,7 @@ namespace PelneMex
                 /*
                  * Ref: https://en.wikipedia.org/wiki/Real_Time_Streaming_Protocol
                  * */
-                string rtspRequest = @"TEARDOWN  " + rtspUrl + " RTSP/1.0" + "\r\n" + @"CSeq: " + rtsp_seq  +"\r\n" + @"Session: " + sessionId + "\r\n" + "\r\n";
+                string rtspRequest = @"TEARDOWN " + rtspUrl + " RTSP/1.0" + "\r\n" + @"CSeq: " + rtsp_seq  +"\r\n" + @"Session: " + sessionId + "\r\n" + "\r\n";
                 //  Translate the passed message into ASCII and store it as a Byte array.
                 Byte[] data = System.Text.Encoding.ASCII.GetBytes(rtspRequest);
                 NetworkStream stream = tcpClient.GetStream();
