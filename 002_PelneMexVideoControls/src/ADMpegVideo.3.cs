@@ -17,8 +17,8 @@ namespace PelneMex.VideoControls
 		{
 			mPBConnectionProgress.Width = this.Width/3;
 			mPBConnectionProgress.Height = 20;
-			mPBConnectionProgress.Top = this.Bottom - 5;
-			mPBConnectionProgress.Left = this.Left+40;
+			mPBConnectionProgress.Top = this.ClientSize.Height - mPBConnectionProgress.Height - 5;
+			mPBConnectionProgress.Left = 40;
 			mLblStatus.Width = this.Width;
 			mLblStatus.Height = this.Height;
 			mLblStatus.Top = mLblStatus.Left = 0;
@@ -26,9 +26,17 @@ namespace PelneMex.VideoControls
 			mPicThumbNail.Height = this.Height/5;	
 			mPicThumbNail.Top = mPicThumbNail.Left = 0;
 			// Graphics objects are created anew on every resize so drawing uses the current client
-			// size; the previous ones are replaced without being disposed here.
-			mGVideoGraphics = this.CreateGraphics();
-			mGThumbnailGraphics = mPicThumbNail.CreateGraphics();
+			// size; the previous ones are disposed before being replaced, under the lock that the
+			// display threads draw under.
+			lock (this)
+			{
+				if (mGVideoGraphics != null)
+					mGVideoGraphics.Dispose();
+				if (mGThumbnailGraphics != null)
+					mGThumbnailGraphics.Dispose();
+				mGVideoGraphics = this.CreateGraphics();
+				mGThumbnailGraphics = mPicThumbNail.CreateGraphics();
+			}
 			iDrawAreaHeight = this.Height;
 			// A negative zoom value resets digital zoom, so every resize discards any zoom window.
 			this.setDigitalZoomValue(-1);

@@ -1074,8 +1074,8 @@ namespace com.mivibex.Playback
 		{
 			mPBConnectionProgress.Width = this.Width/3;
 			mPBConnectionProgress.Height = ADSTEPVALUE;
-			mPBConnectionProgress.Top = this.Bottom - 5;
-			mPBConnectionProgress.Left = this.Left + 40;
+			mPBConnectionProgress.Top = this.ClientSize.Height - mPBConnectionProgress.Height - 5;
+			mPBConnectionProgress.Left = 40;
 
 			mLblStatus.Width = this.Width;
 			mLblStatus.Height = this.Height;
@@ -1085,9 +1085,17 @@ namespace com.mivibex.Playback
 			mPicThumbNail.Height = this.Height/5;
 			mPicThumbNail.Top = mPicThumbNail.Left = 0;
 			// Graphics objects are recreated on every resize because CreateGraphics is tied to the
-			// current size. Resetting the zoom to -1 turns digital zoom off.
-			mGPlaybackGraphics = this.CreateGraphics();
-			mGThumbnailGraphics = mPicThumbNail.CreateGraphics();
+			// current size; the previous ones are disposed under the lock that the display threads
+			// draw under. Resetting the zoom to -1 turns digital zoom off.
+			lock (this)
+			{
+				if (mGPlaybackGraphics != null)
+					mGPlaybackGraphics.Dispose();
+				if (mGThumbnailGraphics != null)
+					mGThumbnailGraphics.Dispose();
+				mGPlaybackGraphics = this.CreateGraphics();
+				mGThumbnailGraphics = mPicThumbNail.CreateGraphics();
+			}
 			iDrawAreaHeight = this.Height;
 
 			setDigitalZoomValue(-1.0f);
