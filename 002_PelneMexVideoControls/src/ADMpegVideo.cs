@@ -241,21 +241,11 @@ namespace PelneMex.VideoControls
 
                     resetLiveVideoData(rtspUrl);
 
-                    // A plain TCP probe is made first. The stream is then loaded on its own
-                    // thread, so loadFile does not hold the UI thread.
-                    if (checkRTSPConnection(rtspUrl))
-                    {
-                        Thread loadRTSPUrlThread = new Thread(new ParameterizedThreadStart(loadRTSPStream));
-                        loadRTSPUrlThread.Name = "loadRTSPUrl";
-                        loadRTSPUrlThread.Start(rtspUrl);
-                    }
-                    else
-                    {
-                        if (OnStreamLoadFailed != null)
-                        {
-                            OnStreamLoadFailed();
-                        }
-                    }
+                    // A plain TCP probe is made first, and the stream is then loaded, both on
+                    // their own thread, so neither the probe nor loadFile holds the UI thread.
+                    Thread loadRTSPUrlThread = new Thread(new ParameterizedThreadStart(loadRTSPStream));
+                    loadRTSPUrlThread.Name = "loadRTSPUrl";
+                    loadRTSPUrlThread.Start(rtspUrl);
                 }
             }
         }
@@ -392,6 +382,7 @@ namespace PelneMex.VideoControls
         {
             bool connectionStatus = (bool)objConnStatus;
             bool delayedConnectionResumption = false;
+            bool reconnectionInProgress = mReconnectionInProgress;
             try
             {
                 // A successful probe is not trusted at once. Resumption needs earlier successes:
@@ -462,26 +453,32 @@ namespace PelneMex.VideoControls
                 else
                 {
                     // On an accepted connection, the current stream is stopped and both counters
-                    // are reset for the next outage.
+                    // are reset for the next outage. A stream stopped during the reconnection is
+                    // not restarted: the block below swaps its decoder.
                     mLiveViewHealthTimer.Enabled = false;
                     mReconnectionInProgress = false;
-                    mCurrRTSPUrl = mRTSPUrl;
-                    stopLiveVideo(false, false);
+                    if (!mVideoStoppedDuringNVRReconnection)
+                    {
+                        mCurrRTSPUrl = mRTSPUrl;
+                        stopLiveVideo(false, false);
+                    }
                     mNumRTSPReconnectionAttempts = 0;
                     mNumSuccessfulRTSPConnectionAttempts = 0;
                 }
                 // The decoder is swapped, and then either the remembered URL is replayed or Ready
                 // is shown.
-                if (mVideoStoppedDuringNVRReconnection && mReconnectionInProgress)
+                if (mVideoStoppedDuringNVRReconnection && reconnectionInProgress)
                 {
                     switchToBackupDecoder();
                     mVideoStoppedDuringNVRReconnection = false;
-                    OnStopVideoDuringReconnect(this, new EventArgsNVRReconnect(false));
+                    if (OnStopVideoDuringReconnect != null)
+                        OnStopVideoDuringReconnect(this, new EventArgsNVRReconnect(false));
                     if (mPlayVideoDuringNVRReconnection)
                     {
                         mPlayVideoDuringNVRReconnection = false;
                         mReconnectionInProgress = false;
-                        OnSetStatusMsg(this, new EventArgsNVRReconnect(""));
+                        if (OnSetStatusMsg != null)
+                            OnSetStatusMsg(this, new EventArgsNVRReconnect(""));
                         authenticateRTSP(mCurrRTSPUrl);
                         CommonLib.logDebugInfo(VEMpeg4DecoderCtrl.LOG_DEBUG_INFO, MODULE_NAME,
                             "stopLiveVideo", "Calling playLiveVideo from connectionCallback");
@@ -638,6 +635,14 @@ namespace PelneMex.VideoControls
             if (mAbortLiveStreamLoadThread)
             {
                 Thread.CurrentThread.Abort();
+            }
+            if (!checkRTSPConnection(realRtspUrl))
+            {
+                if (OnStreamLoadFailed != null)
+                {
+                    OnStreamLoadFailed();
+                }
+                return;
             }
             bool isLoaded = veMpeg4DecoderCtrl1.loadFile(realRtspUrl, this.Width, this.Height);
             if (isLoaded)

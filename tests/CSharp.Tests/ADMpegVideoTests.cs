@@ -139,6 +139,30 @@ namespace CSharp.Tests
         }
 
         [Fact]
+        public void LiveViewStoppedWhileItReconnectsStaysStoppedWhenTheNvrIsBack()
+        {
+            using (var form = new Form())
+            {
+                var player = Show(form, 1, CommonLib.PlayerMode.Live);
+                string url = new VZCGIControl(nvr.Address) { USERNAME = nvr.User, PASSWORD = nvr.Password }.getLiveViewRTSP_URL(1);
+                player.playLiveVideo(url.Substring(url.IndexOf("rtsp:")));
+                WaitFor(() => player.PlayingVideo && Status(player) == "" && nvr.RtspSessions.Count == 1, 45000);
+                Pump(6000); // the health check counts the frames before it takes their stop for a lost NVR
+
+                nvr.Stop();
+                WaitFor(() => Status(player).Contains("Reconnecting"), 30000);
+                nvr.Start();
+                // Two probes that reach the NVR again are only counted; Stop is pressed before the third, which resumes.
+                FieldInfo successes = typeof(ADMpegVideo).GetField("mNumSuccessfulRTSPConnectionAttempts", BindingFlags.NonPublic | BindingFlags.Instance);
+                WaitFor(() => (int)successes.GetValue(player) == 2, 30000);
+                player.stopVideo();
+                WaitFor(() => Status(player) == "Ready", 15000);
+                Pump(4000);
+                Assert.Empty(nvr.RtspSessions);
+            }
+        }
+
+        [Fact]
         public void NvrPlaybackPlaysTheDownloadedRecordingWithPauseStepsAndDirection()
         {
             using (var form = new Form())
