@@ -86,9 +86,9 @@ namespace PelneMex.VideoControls
                         miCurrFetchSec = miCurrFetchSec - BUFFERSIZE;
                         tmpContainer.fetchVideo(miCurrFetchSec, FORWARD);
                     }
-                    // The condition stops at CurrContainerId + 1, so that container is not
-                    // refetched in backward mode.
-                    for (int i = iNoOfContainers - 1; i > CurrContainerId + 1; i--)
+                    // The loop wraps round from the last container down to CurrContainerId + 1,
+                    // so that container is also refetched in backward mode.
+                    for (int i = iNoOfContainers - 1; i > CurrContainerId; i--)
                     {
                         miCurrFetchSec = miCurrFetchSec - BUFFERSIZE;
                         containerData tmpContainer = (containerData)htContainers[i];
