@@ -654,6 +654,7 @@ namespace CreateMapActivex
 							// The template is written in ASCII, so icon paths added later with
 							// non-ASCII characters must keep to what this encoding allows.
 							xmlWriter = new XmlTextWriter(value, System.Text.Encoding.ASCII);
+							xmlWriter.Formatting = System.Xml.Formatting.Indented;
 
 							xmlWriter.WriteStartElement("root");
 							xmlWriter.WriteStartElement(XmlCustom);
