@@ -362,7 +362,7 @@ namespace CreateMapActivex
                     bNewMap = false;
                     sMapFileName = popenFileDialog1.FileName;
                     Stream myStream = null;
-                    myStream = File.Open(sMapFileName, FileMode.Open, FileAccess.ReadWrite);
+                    myStream = File.Open(sMapFileName, FileMode.Open, FileAccess.Read, FileShare.ReadWrite);
                     if (myStream != null)
                     {
                         myStream.Close();
@@ -412,8 +412,6 @@ namespace CreateMapActivex
                             sMapFileName = psaveFileDialog.FileName;
                         }
                     }
-                    bSave = false;
-                    bNewMap = false;
                 }
                 else
                 {

@@ -796,7 +796,7 @@ namespace CreateMapActivex
             {
                 this.sMapFileName = dialog.FileName;               
                 System.IO.Stream FileStream = System.IO.File.Open(this.sMapFileName, 
-                    System.IO.FileMode.Open, System.IO.FileAccess.ReadWrite);
+                    System.IO.FileMode.Open, System.IO.FileAccess.Read, System.IO.FileShare.ReadWrite);
                 if (FileStream != null)
                 {                   
                     FileStream.Close();

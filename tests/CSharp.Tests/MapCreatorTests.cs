@@ -109,6 +109,11 @@ namespace CSharp.Tests
                             open.FormClosed += closed;
                         }
                         dialogs[open] = tries + 1;
+                        if (files.Peek() == null) // a null file: Cancel
+                        {
+                            open.BeginInvoke((Action)((Button)typeof(FileDialog).GetField("cancelButton", Private).GetValue(dialog)).PerformClick);
+                            continue;
+                        }
                         ((ComboBox)typeof(FileDialog).GetField("fileNameComboBox", Private).GetValue(dialog)).Text = tries % 2 == 1 ? Path.GetDirectoryName(files.Peek()) : files.Peek();
                         open.BeginInvoke((Action)((Button)typeof(FileDialog).GetField("openSaveButton", Private).GetValue(dialog)).PerformClick);
                     }
@@ -207,6 +212,16 @@ namespace CSharp.Tests
             Assert.Equal(new Size(400, 300), F<PictureBox>("picMap").Image.Size);
             Assert.Equal("Untitled", map.getMapFileName());
             Assert.Equal("Untitled", MapTree()[0].Text);
+            Assert.True(map.getMapSave());
+        }
+
+        [Fact]
+        public void ACancelledSaveLeavesTheMapUnsaved()
+        {
+            NewMap();
+            files.Enqueue(null);
+            map.saveAsMap();
+
             Assert.True(map.getMapSave());
         }
 
