@@ -274,7 +274,7 @@ namespace CreateMapActivex
                     else
                         if (OVMode == true)
                         {
-                            if (((LorlaTra.CamData.CameraInfo)objDeviceInfo).getCameraIndex() >= 0)
+                            if (objDeviceInfo is LorlaTra.CamData.CameraInfo && ((LorlaTra.CamData.CameraInfo)objDeviceInfo).getCameraIndex() >= 0)
                             {
                                 IsCurrCamLoggedIn = true;
 
@@ -603,6 +603,9 @@ namespace CreateMapActivex
                         if (objLinkInfo.getMapId() != null)
                         {
                             removeMapObject((LorlaTra.Map.MapInfo)htMapList[(objLinkInfo.getMapId())]);
+                            objLinkInfo.setMapId(null);
+                            objLinkInfo.setLinkName("Not Linked");
+                            toolTipText.SetToolTip(CurrPicBox, objLinkInfo.getLinkName());
                         }
 
 						LorlaTra.Map.MapCollectionInfo mapCollectionInfo = new LorlaTra.Map.MapCollectionInfo();
