@@ -195,15 +195,12 @@ namespace CreateMapActivex
                         elementsByTagName[0].InnerText = pstrPath;
                     }
                 }
+                document.Save(CustomImageXmlPath);
                 return true;
             }
             catch (Exception exception)
             {
                 this.showError("setCameraImage", exception);
-            }
-            finally
-            {
-                document.Save(CustomImageXmlPath);
             }
             return true;
         }
