@@ -433,8 +433,8 @@ namespace CreateMapActivex
         /// <summary>
         /// Limits are checked on the raw tree selection, before the primary camera and already
         /// listed cameras are filtered out. With 3 cameras listed and 3 selected, 6 exceeds 5 and
-        /// the message says only 2 more can be added. Returns false when the association or its
-        /// secondary list is null.
+        /// the message says only 2 more can be added. Returns false when the association is
+        /// null.
         /// </summary>
         private Boolean checkNumSecondaryCamsToAdd(List<CameraInfo> lCamInfo)
         {
@@ -456,7 +456,7 @@ namespace CreateMapActivex
                     " more secondary cameras. You have selected " + lCamInfo.Count + ".");
                 return false;
             }
-            else if (this.assocInfo != null && this.assocInfo.lSecondaryCams != null)
+            else if (this.assocInfo != null)
             {
                 return true;
             }

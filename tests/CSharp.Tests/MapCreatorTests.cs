@@ -549,6 +549,40 @@ namespace CSharp.Tests
         }
 
         [Fact]
+        public void SecondaryCamerasAreAddedToANewAssociation()
+        {
+            int port = NvrServer.FreePort();
+            using (RemotingHost.Host host = RemotingHost.Host.Start(port))
+            {
+                LocalManager manager = new LocalManager("127.0.0.1", port, "127.0.0.1", port);
+                try
+                {
+                    map.LocalMgr = manager;
+                    map.invokeLoadCamera_Click(this, EventArgs.Empty);
+                    Select(Controller + "-0");
+                    // In the dialog: Camera 2 as primary, then Camera 1 as secondary, Done.
+                    forms.Enqueue(dialog =>
+                    {
+                        TreeNodeCollection cams = ((ZTreeViewSearch.ztvSearchCtrl)dialog.Controls.Find("TreeviewCam", true).Single()).ZTreeView1.Nodes[0].Nodes;
+                        cams.Cast<TreeNode>().Single(n => n.Text == "Camera 2").Checked = true;
+                        ((Button)dialog.Controls.Find("addPrimaryCam", true).Single()).PerformClick();
+                        cams.Cast<TreeNode>().Single(n => n.Text == "Camera 1").Checked = true;
+                        ((Button)dialog.Controls.Find("addSecondaryCams", true).Single()).PerformClick();
+                        ((Button)dialog.Controls.Find("btnDone", true).Single()).PerformClick();
+                    });
+                    Click("mnuItmAssocCams");
+
+                    CameraDoorReaderAssocInfo assoc = (CameraDoorReaderAssocInfo)manager.getDeviceAssocInfo(Controller + "-0");
+                    Assert.Equal(new[] { Cam(nvr, 0) }, assoc.lSecondaryCams.Select(c => c.DeviceId));
+                }
+                finally
+                {
+                    manager.dettachHandler();
+                }
+            }
+        }
+
+        [Fact]
         public void ChosenIconLibraryRedrawsTheMap()
         {
             NewMap();
