@@ -501,6 +501,10 @@ namespace DlgVerifyCtrl
                 progBarStreamVerify.PerformStep();
                 AddToDataGrid(item);
             }
+            else
+            {
+                mbPassed = false;
+            }
         }
 
         private void AddToDataGrid(com.ImgVerify.IncVerifyItem item)
@@ -646,6 +650,7 @@ namespace DlgVerifyCtrl
                         lblProcessing.Text = "Stream Information";
                         progBarStreamVerify.Visible = false;
                         dataGridStreamInfo.Visible = true;
+                        lblPassed.Text = mbPassed ? "Passed" : "Failed";
                         lblPassed.Visible = true;
                         eState = eVerify.eBlink;
                         break;

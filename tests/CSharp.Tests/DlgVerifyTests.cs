@@ -35,12 +35,13 @@ namespace CSharp.Tests
         private static void ProcessFile(DlgVerify dlg, string file) =>
             typeof(DlgVerify).GetMethod("processFile", Private).Invoke(dlg, new object[] { file });
 
-        /// <summary>Opens the export as the Open button does and lets the dialog's timer run until Passed shows.</summary>
-        private static DlgVerify OpenSample()
+        /// <summary>Opens the export (the sample unless another is given) as the Open button does and lets the dialog's timer
+        /// run until Passed or Failed shows.</summary>
+        private static DlgVerify OpenSample(string file = null)
         {
             var dlg = new DlgVerify();
             dlg.Show();
-            ProcessFile(dlg, Data("sample.img"));
+            ProcessFile(dlg, file ?? Data("sample.img"));
             Label passed = Field<Label>(dlg, "lblPassed");
             for (DateTime until = DateTime.Now.AddSeconds(20); !passed.Visible && DateTime.Now < until; Thread.Sleep(10))
                 Application.DoEvents();
@@ -65,6 +66,17 @@ namespace CSharp.Tests
                     "Text 01|Barrier log|" + new DateTime(2024, 3, 5, 11, 15, 0, 500) + "|" + new DateTime(2024, 3, 5, 11, 15, 2, 900) + "|2",
                 }, rows);
             }
+        }
+
+        [Fact]
+        public void AStreamThatFailsVerificationShowsFailed()
+        {
+            // The video stream has no key frame, so its verification fails.
+            string file = Path.Combine(Path.GetTempPath(), "DlgVerifyTests-nokey.img");
+            File.WriteAllText(file, "VELNERIO EXPORT\nSITE Gate\nTIMEZONE 0\nSTREAM VIDEO 0 Gate camera\nFRAME 2024-03-05T10:15:00.00 -\n");
+            using (DlgVerify dlg = OpenSample(file))
+                Assert.Equal("Failed", Field<Label>(dlg, "lblPassed").Text);
+            File.Delete(file);
         }
 
         [Fact]
