@@ -70,7 +70,7 @@ namespace KeyBdInterface
                 // The count is taken once, before anything is removed. This is safe only because
                 // the loop breaks right after RemoveAt, so the stale count never indexes past the
                 // new end.
-                int aCnt = m_aEventSinkHelpers.Count;
+                int aCnt = (m_aEventSinkHelpers == null) ? 0 : m_aEventSinkHelpers.Count;
                 for (int aInd = 0; aInd < aCnt; aInd++)
                 {
                     __KeyBdInterfaceControl_SinkHelper sinkHelper = (__KeyBdInterfaceControl_SinkHelper) m_aEventSinkHelpers[aInd];
@@ -126,7 +126,7 @@ namespace KeyBdInterface
         {
             lock(this)
             {
-                int aCnt = m_aEventSinkHelpers.Count;
+                int aCnt = (m_aEventSinkHelpers == null) ? 0 : m_aEventSinkHelpers.Count;
                 for (int aInd = 0; aInd < aCnt; aInd++)
                 {
                     __KeyBdInterfaceControl_SinkHelper sinkHelper = (__KeyBdInterfaceControl_SinkHelper) m_aEventSinkHelpers[aInd];
@@ -168,7 +168,7 @@ namespace KeyBdInterface
         {
             lock(this)
             {
-                int aCnt = m_aEventSinkHelpers.Count;
+                int aCnt = (m_aEventSinkHelpers == null) ? 0 : m_aEventSinkHelpers.Count;
                 for (int aInd = 0; aInd < aCnt; aInd++)
                 {
                     __KeyBdInterfaceControl_SinkHelper sinkHelper = (__KeyBdInterfaceControl_SinkHelper) m_aEventSinkHelpers[aInd];
@@ -210,7 +210,7 @@ namespace KeyBdInterface
         {
             lock(this)
             {
-                int aCnt = m_aEventSinkHelpers.Count;
+                int aCnt = (m_aEventSinkHelpers == null) ? 0 : m_aEventSinkHelpers.Count;
                 for (int aInd = 0; aInd < aCnt; aInd++)
                 {
                     __KeyBdInterfaceControl_SinkHelper sinkHelper = (__KeyBdInterfaceControl_SinkHelper) m_aEventSinkHelpers[aInd];
@@ -252,7 +252,7 @@ namespace KeyBdInterface
         {
             lock(this)
             {
-                int aCnt = m_aEventSinkHelpers.Count;
+                int aCnt = (m_aEventSinkHelpers == null) ? 0 : m_aEventSinkHelpers.Count;
                 for (int aInd = 0; aInd < aCnt; aInd++)
                 {
                     __KeyBdInterfaceControl_SinkHelper sinkHelper = (__KeyBdInterfaceControl_SinkHelper) m_aEventSinkHelpers[aInd];
@@ -294,7 +294,7 @@ namespace KeyBdInterface
         {
             lock(this)
             {
-                int aCnt = m_aEventSinkHelpers.Count;
+                int aCnt = (m_aEventSinkHelpers == null) ? 0 : m_aEventSinkHelpers.Count;
                 for (int aInd = 0; aInd < aCnt; aInd++)
                 {
                     __KeyBdInterfaceControl_SinkHelper sinkHelper = (__KeyBdInterfaceControl_SinkHelper) m_aEventSinkHelpers[aInd];
@@ -336,7 +336,7 @@ namespace KeyBdInterface
         {
             lock(this)
             {
-                int aCnt = m_aEventSinkHelpers.Count;
+                int aCnt = (m_aEventSinkHelpers == null) ? 0 : m_aEventSinkHelpers.Count;
                 for (int aInd = 0; aInd < aCnt; aInd++)
                 {
                     __KeyBdInterfaceControl_SinkHelper sinkHelper = (__KeyBdInterfaceControl_SinkHelper) m_aEventSinkHelpers[aInd];
@@ -378,7 +378,7 @@ namespace KeyBdInterface
         {
             lock(this)
             {
-                int aCnt = m_aEventSinkHelpers.Count;
+                int aCnt = (m_aEventSinkHelpers == null) ? 0 : m_aEventSinkHelpers.Count;
                 for (int aInd = 0; aInd < aCnt; aInd++)
                 {
                     __KeyBdInterfaceControl_SinkHelper sinkHelper = (__KeyBdInterfaceControl_SinkHelper) m_aEventSinkHelpers[aInd];
@@ -420,7 +420,7 @@ namespace KeyBdInterface
         {
             lock(this)
             {
-                int aCnt = m_aEventSinkHelpers.Count;
+                int aCnt = (m_aEventSinkHelpers == null) ? 0 : m_aEventSinkHelpers.Count;
                 for (int aInd = 0; aInd < aCnt; aInd++)
                 {
                     __KeyBdInterfaceControl_SinkHelper sinkHelper = (__KeyBdInterfaceControl_SinkHelper) m_aEventSinkHelpers[aInd];
@@ -462,7 +462,7 @@ namespace KeyBdInterface
         {
             lock(this)
             {
-                int aCnt = m_aEventSinkHelpers.Count;
+                int aCnt = (m_aEventSinkHelpers == null) ? 0 : m_aEventSinkHelpers.Count;
                 for (int aInd = 0; aInd < aCnt; aInd++)
                 {
                     __KeyBdInterfaceControl_SinkHelper sinkHelper = (__KeyBdInterfaceControl_SinkHelper) m_aEventSinkHelpers[aInd];
@@ -504,7 +504,7 @@ namespace KeyBdInterface
         {
             lock(this)
             {
-                int aCnt = m_aEventSinkHelpers.Count;
+                int aCnt = (m_aEventSinkHelpers == null) ? 0 : m_aEventSinkHelpers.Count;
                 for (int aInd = 0; aInd < aCnt; aInd++)
                 {
                     __KeyBdInterfaceControl_SinkHelper sinkHelper = (__KeyBdInterfaceControl_SinkHelper) m_aEventSinkHelpers[aInd];
@@ -546,7 +546,7 @@ namespace KeyBdInterface
         {
             lock(this)
             {
-                int aCnt = m_aEventSinkHelpers.Count;
+                int aCnt = (m_aEventSinkHelpers == null) ? 0 : m_aEventSinkHelpers.Count;
                 for (int aInd = 0; aInd < aCnt; aInd++)
                 {
                     __KeyBdInterfaceControl_SinkHelper sinkHelper = (__KeyBdInterfaceControl_SinkHelper) m_aEventSinkHelpers[aInd];
@@ -588,7 +588,7 @@ namespace KeyBdInterface
         {
             lock(this)
             {
-                int aCnt = m_aEventSinkHelpers.Count;
+                int aCnt = (m_aEventSinkHelpers == null) ? 0 : m_aEventSinkHelpers.Count;
                 for (int aInd = 0; aInd < aCnt; aInd++)
                 {
                     __KeyBdInterfaceControl_SinkHelper sinkHelper = (__KeyBdInterfaceControl_SinkHelper) m_aEventSinkHelpers[aInd];
