@@ -39,7 +39,7 @@ namespace LocalImageCreator
 			}
 		}
 		[DllImport("kernel32", EntryPoint = "GetLocalTime", ExactSpelling = true, CharSet = CharSet.Ansi, SetLastError = true)]
-		public static extern object GetLocalTime(ref SYSTEMTIME lpSystemTime);
+		public static extern void GetLocalTime(ref SYSTEMTIME lpSystemTime);
 		/// <summary>
 		/// Field order and 16-bit widths must match the native SYSTEMTIME layout.
 		/// </summary>
