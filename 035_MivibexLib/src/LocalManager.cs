@@ -85,13 +85,13 @@ namespace Mivibex.Lib
 
             BinaryClientFormatterSinkProvider clientProv = new BinaryClientFormatterSinkProvider();
             BinaryServerFormatterSinkProvider serverProv = new BinaryServerFormatterSinkProvider();
-            serverProv.TypeFilterLevel = TypeFilterLevel.Full;
+            serverProv.TypeFilterLevel = TypeFilterLevel.Low;
 
             System.Collections.IDictionary props = new System.Collections.Hashtable();
             props["port"] = 0;
             String channelName = System.Guid.NewGuid().ToString();
             props["name"] = channelName;
-            props["typeFilterLevel"] = TypeFilterLevel.Full;
+            props["typeFilterLevel"] = TypeFilterLevel.Low;
            
            
             System.Runtime.Remoting.Channels.Tcp.TcpChannel channel = new System.Runtime.Remoting.Channels.Tcp.TcpChannel(
