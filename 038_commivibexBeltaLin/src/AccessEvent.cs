@@ -256,8 +256,8 @@ namespace com.mivibex.BeltaLin
  
 			_description = description;
 			_type = type;
-			_personId = eventDetails[2];
-			_cardNumber = eventDetails[3];
+			_cardNumber = eventDetails[2];
+			_personId = eventDetails[3];
 			_facility = eventDetails[4];
 		}
 
