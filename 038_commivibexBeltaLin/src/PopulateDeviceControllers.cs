@@ -109,7 +109,6 @@ namespace com.mivibex.BeltaLin
                     doorReaderInfo = new string[maxReaders];
                     CpAccessControl_200 ac200Service = ctrlSrvce as CpAccessControl_200;
                     CommonLib.logDebugInfo(MiviBexAccessCtrlManager.APPNAME, MiviBexAccessCtrlManager.LOG_DIR_NAME, "getDoorReaderInfo()", "Getting door reader info from " + mDeviceIP);
-                    ret = Enum_UPnP_INVOKE_STATUS.SUCCESS; 
                     ac200Service.Sync_getAllReaderInfo(out doorReaderInfo[0], 
                                                                 out doorReaderInfo[1], 
                                                                 out doorReaderInfo[2],
@@ -118,6 +117,7 @@ namespace com.mivibex.BeltaLin
                                                                 out doorReaderInfo[5],
                                                                 out doorReaderInfo[6],
                                                                 out doorReaderInfo[7]);
+                    ret = Enum_UPnP_INVOKE_STATUS.SUCCESS;
                     addDoorReaderInfo(doorReaders, doorReaderInfo);
                     CommonLib.logDebugInfo(MiviBexAccessCtrlManager.APPNAME, MiviBexAccessCtrlManager.LOG_DIR_NAME, "getDoorReaderInfo()", "Successfully obtained door reader info from " + mDeviceIP); 
 
@@ -277,7 +277,7 @@ namespace com.mivibex.BeltaLin
                                             out retVal, out doorReaderInfo[0], out doorReaderInfo[1]);
                 if (string.Compare(retVal, MiviBexAccessCtrlManager.RETVAL_OK, true) == 0)
                 {
-                    ret = addDoorReaderInfo_400(devCtrl, idx, doorReaderInfo); 
+                    ret |= addDoorReaderInfo_400(devCtrl, idx, doorReaderInfo);
                 }
                 else
                 {
