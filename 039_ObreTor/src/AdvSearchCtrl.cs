@@ -1163,6 +1163,7 @@ namespace ObreTor
                         this.mivibexStrPlayback1.stopPlayback();
                         this.mivibexStrPlayback1.FORWARD = true;
 
+                        stopSearchThread(); //Stop the previous search before its threads and results are replaced.
                         malSearchStartTime.Clear();
                         malSearchEndTime.Clear();
                         cmbSearchRes.Items.Clear();
@@ -1186,7 +1187,6 @@ namespace ObreTor
                         mdtStartTime = new DateTime(dtPickDate.Value.Year, dtPickDate.Value.Month, dtPickDate.Value.Day, int.Parse(cmbStartHour.Text), int.Parse(cmbStartMin.Text), 0);
                         mdtEndTime = new DateTime(dtPickEndDate.Value.Year, dtPickEndDate.Value.Month, dtPickEndDate.Value.Day, int.Parse(cmbEndHour.Text), int.Parse(cmbEndMin.Text), 0);
 
-                        stopSearchThread(); //Stop existing instances of search for cleanup if previously started.
                         miThreadsCompleted = 0;
 
                         for (int i = 0; i < miThreadCount; i++)
@@ -1327,6 +1327,11 @@ namespace ObreTor
 			{//aborting when the stop button is clicked - no need to log this exception.
 				setSearchStatusText("Search Stopped");
 			}
+			catch (Exception ex)
+			{
+				logError("searchForMotion", ex);
+				setSearchStatusText("Search Stopped");
+			}
 			this.Cursor = Cursors.Default;
 		}
 
@@ -1396,6 +1401,7 @@ namespace ObreTor
 						if(mtSearchThread[i].IsAlive)
 						{
 							mtSearchThread[i].Abort();
+							mtSearchThread[i].Join(TIMEOUT5SEC);
 						}
 					}
 				}

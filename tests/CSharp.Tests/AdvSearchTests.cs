@@ -175,5 +175,23 @@ namespace CSharp.Tests
             WaitFor(() => !Field<Thread[]>("mtSearchThread")[0].IsAlive);
             lock (boxes) Assert.DoesNotContain("Search Complete", boxes);
         }
+
+        [Fact]
+        public void SearchPressedAgainWhileSearchingStopsTheOldSearch()
+        {
+            minute = minute.AddHours(-2);
+            nvr.RecordedSince = minute;
+            nvr.Camera(0).MotionSpans.Add(new KeyValuePair<DateTime, DateTime>(minute.AddSeconds(20), minute.AddSeconds(40)));
+            Init();
+            Search(115);
+            Thread old = Field<Thread[]>("mtSearchThread")[0];
+            Thread.Sleep(1000);
+            Field<Button>("btnHideFill").PerformClick();
+            Search(1);
+            WaitFor(() => { lock (boxes) return boxes.Contains("Search Complete"); });
+            Assert.Equal(new[] { Span(20, 40) }, Results());
+            WaitFor(() => !old.IsAlive, 5000);
+            Field<com.mivibex.Playback.PelreTec>("mivibexStrPlayback1").stopPlayback();
+        }
     }
 }
