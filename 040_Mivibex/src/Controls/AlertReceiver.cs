@@ -686,6 +686,7 @@ namespace Mivibex.Controls
                     //Loop till Server terminates connection
                     while (true)
                     {
+                        Stream stream = null;
                         try
                         {
                             //Create the connection and follow through 
@@ -697,7 +698,7 @@ namespace Mivibex.Controls
                                 new NetworkCredential(strUserName, strPassword);
                             AlertReq.Credentials = myCredentials;
                             AlertReq.Timeout = 65000;
-                            Stream stream = (Stream)AlertReq.GetResponse().GetResponseStream();
+                            stream = (Stream)AlertReq.GetResponse().GetResponseStream();
                             StreamReader sr = new StreamReader(stream);
                             string strIn = "";
                             strIn = sr.ReadLine();
@@ -907,6 +908,11 @@ namespace Mivibex.Controls
                         catch (Exception Err)
                         {
                             logError("requestAlerts", Err);
+                        }
+                        finally
+                        {
+                            if (stream != null)
+                                stream.Close();
                         }
                     }
                 }
