@@ -1,6 +1,8 @@
 using System;
 using System.Collections.Generic;
+using System.IO;
 using System.Linq;
+using System.Runtime.Serialization.Formatters.Binary;
 using System.Threading;
 using Mivibex.Controls;
 using Mivibex.Lib;
@@ -72,6 +74,20 @@ namespace CSharp.Tests
                 }
                 finally { rx.stopPolling(); }
             }
+        }
+
+        [Fact]
+        public void AnAlertKeepsItsCameraKindWhenSerialized()
+        {
+            var alert = new VZAlert();
+            alert.setIsMegaPixel(true);
+            alert.setFishEyeCam(2);
+            var stream = new MemoryStream();
+            new BinaryFormatter().Serialize(stream, alert);
+            stream.Position = 0;
+            var copy = (VZAlert)new BinaryFormatter().Deserialize(stream);
+            Assert.True(copy.getIsMegaPixelCam());
+            Assert.Equal(2, copy.getFishEyeCam());
         }
     }
 }

@@ -554,6 +554,12 @@ namespace Mivibex.Lib
                     sarrEventMarkupData = (string[])info.GetValue("EventMarkupData", typeof(string[]));
                     bIsRemote = (bool)info.GetValue("IsRemote", typeof(bool));
                     Codec = (CommonLib.VideoCodec)info.GetValue("CurrCodec", typeof(CommonLib.VideoCodec));
+                    foreach (SerializationEntry entry in info)
+                    {
+                        if (entry.Name == "MegaPixelCamera") bMegaPixelCamera = info.GetBoolean(entry.Name);
+                        else if (entry.Name == "FishEyeCam") iFishEyeCam = info.GetInt32(entry.Name);
+                        else if (entry.Name == "VZMDRegion") sVZMDRegion = info.GetString(entry.Name);
+                    }
                 }
             #endregion
 
@@ -584,6 +590,9 @@ namespace Mivibex.Lib
                     info.AddValue("EventMarkupData", sarrEventMarkupData);
                     info.AddValue("IsRemote", bIsRemote);
                     info.AddValue("CurrCodec", Codec);
+                    info.AddValue("MegaPixelCamera", bMegaPixelCamera);
+                    info.AddValue("FishEyeCam", iFishEyeCam);
+                    info.AddValue("VZMDRegion", sVZMDRegion);
                 }
             #endregion
             
