@@ -45,9 +45,9 @@ namespace Mivibex.Lib
 
 		public System.Windows.Forms.DialogResult showConfirmExit(string sMessage, string psApplName)
 		{
-			// The message argument is ignored, and only an OK button is offered, so the result is
-			// always OK unless the dialog is closed.
-			return MessageBox.Show("Are you sure you want to Exit?", psApplName, MessageBoxButtons.OK, MessageBoxIcon.Question);
+			// The message argument is ignored. OK and Cancel are offered, so the result is OK only
+			// when the user confirms.
+			return MessageBox.Show("Are you sure you want to Exit?", psApplName, MessageBoxButtons.OKCancel, MessageBoxIcon.Question);
 		}
 
 		public System.Windows.Forms.DialogResult showQueryMessageBox(string sMessage, string psApplName)
