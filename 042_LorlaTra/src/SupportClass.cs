@@ -35,11 +35,11 @@ namespace LorlaTra {
 		}
 
 		/// <summary>
-		/// sMessage is ignored and the prompt text is fixed. Only an OK button is offered, so the
-		/// result is always OK.
+		/// sMessage is ignored and the prompt text is fixed. OK and Cancel buttons are offered, so
+		/// the user may decline.
 		/// </summary>
 		public DialogResult showConfirmExit(String sMessage, String psApplName) {
-			return MessageBox.Show("Are you sure you want to Exit?", psApplName, MessageBoxButtons.OK, MessageBoxIcon.Question);
+			return MessageBox.Show("Are you sure you want to Exit?", psApplName, MessageBoxButtons.OKCancel, MessageBoxIcon.Question);
 		}
 
 		public DialogResult showQueryMessageBox(String sMessage, String psApplName) {
