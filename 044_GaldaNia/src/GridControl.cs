@@ -95,7 +95,7 @@ namespace GaldaNia {
 				// Sizes must be set before mMode changes, because the GridSizeX/GridSizeY setters
 				// throw once the mode is INVESTIGATOR. This yields 20 columns by 15 rows of
 				// whatever size the control has now.
-				if(GaldaNiaMode.INVESTIGATOR == value){//investigator
+				if(GaldaNiaMode.INVESTIGATOR == value && GaldaNiaMode.INVESTIGATOR != mMode){//investigator
 					setInvestigatorGridSizes(20,15);
 				}			
 				this.mMode = value;	

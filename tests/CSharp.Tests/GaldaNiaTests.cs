@@ -59,5 +59,16 @@ namespace CSharp.Tests
                 Assert.Throws<System.InvalidOperationException>(() => grid.GridSizeX = 10);
             }
         }
+
+        [Fact]
+        public void InvestigatorModeSetAgainKeepsTheGrid()
+        {
+            using (var grid = new Grid(GaldaNiaMode.INVESTIGATOR))
+            {
+                grid.mode = GaldaNiaMode.INVESTIGATOR;
+                grid.selectAllCells();
+                Assert.Equal(20 * 15, grid.TotalSelCells);
+            }
+        }
     }
 }
