@@ -301,8 +301,10 @@ namespace com.mivibex.Playback
 
                                             if (UseImgAccl)
                                             {
-                                                gcbmpBytes.Free();
-                                                gcLocalImgBytes.Free();
+                                                if (gcbmpBytes.IsAllocated)
+                                                    gcbmpBytes.Free();
+                                                if (gcLocalImgBytes.IsAllocated)
+                                                    gcLocalImgBytes.Free();
                                             }
                                         }
                                     }
@@ -687,7 +689,10 @@ namespace com.mivibex.Playback
                         }
                         
                         if(bDirectionChanged)
+                        {
                             alFetchBuffer.Clear();
+                            responseStream.Close();
+                        }
 
                         lock (mOImageSync)
                         {
@@ -764,6 +769,7 @@ namespace com.mivibex.Playback
                 }
                 #endregion TRY
                 showStatus("Fetch request failed. Waiting before retry attempt", true);
+                Thread.Sleep(SLEEP);
             }
         }
         #endregion ThreadFunctions

@@ -197,6 +197,24 @@ namespace CSharp.Tests
         }
 
         [Fact]
+        public void SyncPlaybackWaitsBeforeItRetriesAnNvrThatWentDown()
+        {
+            using (var nvr = new NvrServer(NvrServer.FreePort(), "admin", "pw").Start())
+            using (var form = new Form())
+            {
+                var ctl = Show(form, nvr, true);
+                Control status = Find(ctl, "mLblStatus");
+                int retries = 0;
+                status.TextChanged += (s, e) => { if (status.Text.StartsWith("Fetch request failed")) retries++; };
+                Play(ctl, SecondsAgo(70));
+                nvr.GoDown();
+                Pump(3000);
+                ctl.stopPlayback();
+                Assert.InRange(retries, 1, 5);
+            }
+        }
+
+        [Fact]
         public void LiveThumbnailShowsTheLiveStreamUntilStopped()
         {
             using (var nvr = new NvrServer(NvrServer.FreePort(), "admin", "pw").Start())
