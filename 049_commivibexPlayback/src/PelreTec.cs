@@ -435,10 +435,8 @@ namespace com.mivibex.Playback
         {
             set
             {
-                // This tests the pause state from before the assignment, not the new value, so
-                // bPlayingVideo follows the previous state. Example: setting PAUSE to true while
-                // playing leaves bPlayingVideo true until the next set.
-                if (bPause.Equals(true))
+                // This tests the new value, so bPlayingVideo follows the state being set.
+                if (value.Equals(true))
                 {
                     bPlayingVideo = false;
                 }
