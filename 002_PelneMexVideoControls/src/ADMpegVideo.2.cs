@@ -550,8 +550,10 @@ namespace PelneMex.VideoControls
                                                 mOTempMStream = null;
                                             }
 
-                                            gcbmpBytes.Free();
-                                            gcLocalImgBytes.Free();
+                                            if (gcbmpBytes.IsAllocated)
+                                                gcbmpBytes.Free();
+                                            if (gcLocalImgBytes.IsAllocated)
+                                                gcLocalImgBytes.Free();
                                         }
                                     }
 

@@ -423,6 +423,7 @@ namespace com.mivibex.Playback {
 			}
 		}
 
+		[MethodImpl(MethodImplOptions.Synchronized)]
 		public Bitmap getCurrentDispFrame(ref DateTime dtCurrDispTime) {
 			Bitmap bmpDispImage = null;
 			try {

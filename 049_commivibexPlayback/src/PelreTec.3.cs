@@ -221,7 +221,10 @@ namespace com.mivibex.Playback
                                                 try
                                                 {
                                                     objMemStream = new MemoryStream(mDispVideoBMPBytes, 0, iBMPImgSize);
+                                                    Image imgPrevBuffer = mBMImageBuffer;
                                                     mBMImageBuffer = Image.FromStream(objMemStream);
+                                                    if (imgPrevBuffer != null)
+                                                        imgPrevBuffer.Dispose();
                                                 }
                                                 catch (System.ExecutionEngineException excp)
                                                 {
@@ -240,7 +243,10 @@ namespace com.mivibex.Playback
                                             else
                                             {
                                                 objMemStream = new MemoryStream(byImageArray, 0, byImageArray.Length);
+                                                Image imgPrevBuffer = mBMImageBuffer;
                                                 mBMImageBuffer = Image.FromStream(objMemStream);
+                                                if (imgPrevBuffer != null)
+                                                    imgPrevBuffer.Dispose();
                                             }
                                             #endregion changes
                                         }

@@ -405,7 +405,12 @@ namespace com.mivibex.Playback
 														// and is used here as the length in bytes of the
 														// bitmap stream it wrote.
 														imgStream = new MemoryStream(mDispVideoBMPBytes, 0, nbmpWidth);
+														System.Drawing.Image imgPrevBuffer = mBMImageBuffer;
 														mBMImageBuffer = System.Drawing.Image.FromStream(imgStream);
+														if (imgPrevBuffer != null)
+														{
+															imgPrevBuffer.Dispose();
+														}
 														imgStream.Close();
 
 														gcbmpBytes.Free();
@@ -414,7 +419,12 @@ namespace com.mivibex.Playback
 													else
 													{
 														imgStream = new MemoryStream(localImgBytes, 0,localImgBytes.Length);
+														System.Drawing.Image imgPrevBuffer = mBMImageBuffer;
 														mBMImageBuffer = System.Drawing.Image.FromStream(imgStream);
+														if (imgPrevBuffer != null)
+														{
+															imgPrevBuffer.Dispose();
+														}
 		
 														if (FishEyeCam != 0)
 														{
@@ -477,6 +487,7 @@ namespace com.mivibex.Playback
 															// written in front of it so Image.FromStream can
 															// parse it.
 															RebuildBitmap(mDestBMPBytesSerial,mDestBMPBytesSerial.Length,imgStream);
+															imgStream.Position = 0;
 															mBMImageBuffer = System.Drawing.Image.FromStream(imgStream);
 	
 															if (gcSourceBmpBytes.Equals(null) == false)
@@ -575,8 +586,22 @@ namespace com.mivibex.Playback
 													imgStream.Close();
 													imgStream = null;
 												}
-												gcbmpBytes.Free();
-												gcLocalImgBytes.Free();
+												if (gcbmpBytes.IsAllocated)
+												{
+													gcbmpBytes.Free();
+												}
+												if (gcLocalImgBytes.IsAllocated)
+												{
+													gcLocalImgBytes.Free();
+												}
+												if (gcSourceBmpBytes.IsAllocated)
+												{
+													gcSourceBmpBytes.Free();
+												}
+												if (gcDestBmpBytes.IsAllocated)
+												{
+													gcDestBmpBytes.Free();
+												}
 											}
 										}
 
