@@ -768,12 +768,12 @@ namespace PelneMex.VideoControls
                         if (FinDispSecCount < TotalRequestedVideo) return;
                     }
                 }
+                FinDispSecCount = 0;
             }
             // The counter is back at zero before the first view advances, so reports raised during
             // showNextSecond begin a new round.
             for (int i = 0; i < camViewArray.Count; i++)
             {
-                FinDispSecCount = 0;
                 camViewArray[i].showNextSecond();
             }
         }
@@ -2342,7 +2342,8 @@ namespace PelneMex.VideoControls
         /// <summary>
         /// Rebuilds the views for a count of 0, 1, 2, 4, 9 or 16 and resets the slot lists. Sync
         /// mode lays out only 0, 1, 2 and 4. For 9 or 16 it returns after the bar switch made by
-        /// IsSyncPlayback, with views and lists left as they were.
+        /// IsSyncPlayback, with views and lists left as they were and the count set to the views
+        /// held.
         /// </summary>
         public void createLayout(short piTotalCameras, bool pbSyncPlayback)
         {
@@ -2424,7 +2425,7 @@ namespace PelneMex.VideoControls
                         {
                             createNinecamView();
                         }
-                        else return;
+                        else { enumTotalCamera = (NoOfCam)camViewArray.Count; return; }
                         break;
 
                     case 16:
@@ -2432,7 +2433,7 @@ namespace PelneMex.VideoControls
                         {
                             createSixteencamView();
                         }
-                        else return;
+                        else { enumTotalCamera = (NoOfCam)camViewArray.Count; return; }
                         break;
                 }
                 if (IsSyncPlayback.Equals(true))
@@ -3265,8 +3266,8 @@ namespace PelneMex.VideoControls
                     }
                     camViewArray[i].playVideo();
                     // The flag and count feed the barrier in CamControlArray_FinDisplayingSec.
+                    if (!requestVideoArray[i]) TotalRequestedVideo++;
                     requestVideoArray[i] = true;
-                    TotalRequestedVideo++;
                     // From Stop this only records Play; from Pause it also sends PLAY to every
                     // view. The warning below is shown when PlayMode is not Play after this loop.
                     PlayMode = Mode.Play;
@@ -3560,8 +3561,8 @@ namespace PelneMex.VideoControls
                         {
                             camViewArray[i].setSearchParams(StartTime, EndTime, RecDest);
                             camViewArray[i].playVideo();
+                            if (!requestVideoArray[i]) TotalRequestedVideo++;
                             requestVideoArray[i] = true;
-                            TotalRequestedVideo++;
                             SetPlayMode(i, Mode.Play);
                         }
                     }
@@ -3570,8 +3571,8 @@ namespace PelneMex.VideoControls
                 {
                     camViewArray[lbCameras.SelectedIndex].setSearchParams(StartTime, EndTime, RecDest);
                     camViewArray[lbCameras.SelectedIndex].playVideo();
+                    if (!requestVideoArray[lbCameras.SelectedIndex]) TotalRequestedVideo++;
                     requestVideoArray[lbCameras.SelectedIndex] = true;
-                    TotalRequestedVideo++;
                     SetPlayMode(lbCameras.SelectedIndex, Mode.Play);
                 }
             }

@@ -121,6 +121,27 @@ namespace CSharp.Tests
             }
         }
 
+        /// <summary>A second Search while the synchronised tiles play starts them again, and they go on together.</summary>
+        [Fact]
+        public void ASecondSyncSearchWhilePlayingPlaysOn()
+        {
+            using (var nvr = new NvrServer(NvrServer.FreePort(), "admin", "pw").Start())
+            using (var form = new Form())
+            {
+                var sp = Show(form);
+                sp.createLayout(2, true);
+                for (short slot = 0; slot < 2; slot++)
+                    Load(sp, nvr, slot, slot * 2, true);
+                DateTime start = Ago(nvr, 180);
+                Search(sp, true, start);
+                var tiles = Tiles(sp);
+                WaitFor(() => tiles.All(t => t.getCurrPlaybackTime() > start.AddSeconds(1)));
+                Search(sp, true, start.AddMinutes(1));
+                WaitFor(() => tiles.All(t => t.getCurrPlaybackTime() > start.AddMinutes(1).AddSeconds(4)));
+                sp.stopPlayback();
+            }
+        }
+
         [Fact]
         public void LayoutsPlaceOneTileASlotSideBySide()
         {
@@ -138,6 +159,11 @@ namespace CSharp.Tests
                         for (int j = i + 1; j < tiles.Length; j++)
                             Assert.False(tiles[i].Bounds.IntersectsWith(tiles[j].Bounds), "tiles " + i + " and " + j + " overlap");
                 }
+                // Sync mode lays out four at most: asked for nine, it keeps four, which Stop then stops.
+                sp.createLayout(4, true);
+                sp.TotalCameras = SyncPlayback.NoOfCam.Nine;
+                sp.PlayMode = SyncPlayback.Mode.Stop;
+                Assert.Equal(SyncPlayback.NoOfCam.Four, sp.TotalCameras);
                 sp.createLayout(0, false);
                 Assert.Empty(Tiles(sp));
             }
