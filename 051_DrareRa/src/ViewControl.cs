@@ -2904,9 +2904,8 @@ namespace DrareRa
             {
                 if (psiSlotNo < (int)enumTotalCamera)
                 {
-                    // This parses the enum's ToString result. For a named member that is the name,
-                    // not a number, so int.Parse throws and the catch returns -1.
-                    return int.Parse(camViewArray[psiSlotNo].CAM_PTZ_TYPE.ToString());
+                    // This returns the enum's numeric value.
+                    return (int)camViewArray[psiSlotNo].CAM_PTZ_TYPE;
                 }
             }
             catch { return -1; }
