@@ -669,6 +669,10 @@ namespace PelneMex.VideoControls
                                     catch (ThreadInterruptedException)
                                     {
                                         mIsDecodeThreadSleeping = false;
+                                        if (mAbortDecodeThread == false && decode())
+                                        {
+                                            Interlocked.Increment(ref mDecodedFrameCtr);
+                                        }
                                     }
                                     catch (ThreadAbortException)
                                     {
@@ -781,8 +785,8 @@ namespace PelneMex.VideoControls
                 }
                 if (mIsFileLoaded == true)
                 {
-                    // A decode thread that is sleeping or waiting counts as not running here, so a
-                    // new seek can go ahead.
+                    // Only a decode thread that has not started, has stopped or is aborting counts as
+                    // not running here, so a new seek can go ahead.
                     if (isThreadRunning(mDecodeThread) == false)
                     {
                         // The requested start stays in mStartTimestamp for ignoreFrame. Only the
@@ -887,6 +891,10 @@ namespace PelneMex.VideoControls
                         // the loop can see mAbortDecodeThread. It is put back to 0 once the join
                         // has finished or timed out.
                         mFormatCtx.interrupt_state = 1;
+                        if (mIsDecodeThreadSleeping)
+                        {
+                            mDecodeThread.Interrupt();
+                        }
 
                         // Waits at most 5 s. Native buffers are freed only after this, by
                         // resetBuffers below, whether or not the thread ended.
@@ -954,7 +962,10 @@ namespace PelneMex.VideoControls
             else
             {
                 // Resuming interrupts the infinite sleeps in both thread loops.
-                mDecodeThread.Interrupt();
+                if (mDecodeThread != null)
+                {
+                    mDecodeThread.Interrupt();
+                }
                 mDisplayThread.Interrupt();
             }
         }
@@ -968,12 +979,18 @@ namespace PelneMex.VideoControls
         {
             try
             {
-                if (mVideoFrameQueue != null && mVideoFrameQueue.Count > 0)
+                if (mVideoFrameQueue != null)
                 {
-                    // The caller takes over the frame and its bitmap. Once out of the queue, it is
-                    // not disposed by clearVideoQueue.
-                    VideoFrame videoFrame = mVideoFrameQueue.Dequeue();
-                    return videoFrame;
+                    lock (mVideoFrameQueue)
+                    {
+                        if (mVideoFrameQueue.Count > 0)
+                        {
+                            // The caller takes over the frame and its bitmap. Once out of the queue, it is
+                            // not disposed by clearVideoQueue.
+                            VideoFrame videoFrame = mVideoFrameQueue.Dequeue();
+                            return videoFrame;
+                        }
+                    }
                 }
             }
             catch (NullReferenceException e)
@@ -1295,6 +1312,10 @@ namespace PelneMex.VideoControls
                         {
                             mVideoFrameQueue.Enqueue(videoFrame);
                         }
+                        else
+                        {
+                            frmBmpClone.Dispose();
+                        }
                         if (bDisplayVideo)
                         {
                             lock (mLocker)
@@ -1314,7 +1335,10 @@ namespace PelneMex.VideoControls
                         VideoFrame videoFrame = new VideoFrame(timebase, frmBmpClone);
                         videoFrame.PictType = mFrame.PictType.ToString();
                         videoFrame.FrameTimeStamp = mCurrentTimestamp;
-                        mVideoFrameQueue.Enqueue(videoFrame);
+                        lock (mVideoFrameQueue)
+                        {
+                            mVideoFrameQueue.Enqueue(videoFrame);
+                        }
                     }
                 }
             }
@@ -1501,11 +1525,9 @@ namespace PelneMex.VideoControls
             bool result = false;
             if (t != null)
             {
-                // A thread that is sleeping, waiting or joining counts as not running, the same as
-                // an unstarted or stopped one.
+                // A thread that is unstarted, stopped or being aborted counts as not running.
                 if ((t.ThreadState & (System.Threading.ThreadState.Unstarted |
                                      System.Threading.ThreadState.Stopped |
-                                     System.Threading.ThreadState.WaitSleepJoin |
                                      System.Threading.ThreadState.AbortRequested |
                                      System.Threading.ThreadState.Aborted)) == 0)
                 {
@@ -1756,9 +1778,16 @@ namespace PelneMex.VideoControls
                 }
                 else
                 {
-                    if (mVideoFrameQueue.Count > 0)
+                    currFrame = null;
+                    lock (mVideoFrameQueue)
                     {
-                        currFrame = mVideoFrameQueue.Dequeue();
+                        if (mVideoFrameQueue.Count > 0)
+                        {
+                            currFrame = mVideoFrameQueue.Dequeue();
+                        }
+                    }
+                    if (currFrame != null)
+                    {
                         currBmp = currFrame.FrameBmp;
                         showImage(currBmp);
                         currBmp.Dispose();

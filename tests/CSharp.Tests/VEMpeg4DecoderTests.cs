@@ -6,6 +6,7 @@ using System.IO;
 using System.Linq;
 using System.Net;
 using System.Net.Sockets;
+using System.Reflection;
 using System.Threading;
 using System.Windows.Forms;
 using NvrStandIn;
@@ -229,6 +230,51 @@ namespace CSharp.Tests
                 d.pauseDecoding();
                 Assert.True(RtspNvr.WaitFor(() => d.DecodedFrameCtr > held + 3));
                 d.stopDecoding();
+            }
+        }
+
+        [Fact]
+        public void PauseAndResumeLoseNoFrameOfAFile()
+        {
+            using (Form host = new Form())
+            {
+                VEMpeg4DecoderCtrl d = new VEMpeg4DecoderCtrl();
+                host.Controls.Add(d);
+                host.Show();
+                d.init(true, RegPath);
+                // As Open does: load, decode the whole file, then start the display thread.
+                Assert.True(d.loadFile(RtspNvr.Clip, 160, 120));
+                Assert.True(d.startDecoding(0, 6, false));
+                typeof(VEMpeg4DecoderCtrl).GetMethod("startDisplayThread", BindingFlags.NonPublic | BindingFlags.Instance).Invoke(d, null);
+                for (int i = 0; i < 3; i++)
+                {
+                    Thread.Sleep(200);
+                    d.pauseDecoding();
+                    Thread.Sleep(200);
+                    d.pauseDecoding();
+                }
+                Assert.True(RtspNvr.WaitFor(() => d.DecodingDone, 30000));
+                Assert.Equal(150, d.DecodedFrameCtr);
+                d.stopDecoding();
+            }
+        }
+
+        [Fact]
+        public void StopWhilePausedEndsTheDecoderAndPauseAfterStopIsHarmless()
+        {
+            using (Form host = new Form())
+            {
+                VEMpeg4DecoderCtrl d = new VEMpeg4DecoderCtrl();
+                host.Controls.Add(d);
+                host.Show();
+                d.init(true, RegPath);
+                d.Controls["txtBoxLiveURL"].Text = nvr.Url;
+                ((Button)d.Controls["btnPlay"]).PerformClick();
+                Assert.True(RtspNvr.WaitFor(() => d.DecodedFrameCtr > 5));
+                ((Button)d.Controls["btnPause"]).PerformClick();
+                Thread.Sleep(300);
+                Assert.True(d.stopDecoding());
+                ((Button)d.Controls["btnPause"]).PerformClick();
             }
         }
 
