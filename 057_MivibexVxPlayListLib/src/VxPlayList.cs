@@ -74,8 +74,8 @@ namespace Mivibex.VxPlayListLib {
             // Insert throws if the position is outside 0 to Count.
             base.Insert(position, itm);
             itm.OnFinishedPlaying += new VxPlayListItem.FinishedPlayingHandler(HandleFinishedPlayingTrack);
-            if (position == mCurrentTrackPos) {
-                mCurrentTrackPos = position;
+            if (position <= mCurrentTrackPos) {
+                mCurrentTrackPos++;
             }
         }
         /// <summary>
@@ -103,6 +103,8 @@ namespace Mivibex.VxPlayListLib {
                 if (itmPos == mCurrentTrackPos) {
                     // Removing the current item moves the position to the first item.
                     mCurrentTrackPos = 0;
+                } else if (itmPos < mCurrentTrackPos) {
+                    mCurrentTrackPos--;
                 }
                 base.Remove(itm);
                 return true;
@@ -115,6 +117,8 @@ namespace Mivibex.VxPlayListLib {
                 this.RemoveAt(position);
                 if (position == mCurrentTrackPos) {
                     mCurrentTrackPos = 0;
+                } else if (position < mCurrentTrackPos) {
+                    mCurrentTrackPos--;
                 }
             }
         }
@@ -141,7 +145,7 @@ namespace Mivibex.VxPlayListLib {
         /// </summary>
         public void Seek(int position, bool bPlay) {
             if (bPlay) {
-                StopCurrentTrack();
+                if (mCurrentTrackPos != -1) StopCurrentTrack();
                 mCurrentTrackPos = position;
                 PlayCurrentTrack();
             } else mCurrentTrackPos = position;

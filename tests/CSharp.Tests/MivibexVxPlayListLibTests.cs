@@ -57,6 +57,33 @@ namespace CSharp.Tests
         }
 
         [Fact]
+        public void TheCurrentTrackStaysWhenTracksBeforeItAreAddedOrRemoved()
+        {
+            var calls = new List<string>();
+            var list = new VxPlayList();
+            Clip a = new Clip("a.acc", calls), b = new Clip("b.acc", calls), c = new Clip("c.acc", calls);
+            list.AddTrack(a);
+            list.AddTrack(b);
+            list.Seek(1, false);
+            list.AddTrackAt(c, 0);
+            Assert.Same(b, list.GetCurrentTrack());
+            list.RemoveTrack(c);
+            Assert.Same(b, list.GetCurrentTrack());
+            list.RemoveTrackAt(0);
+            Assert.Same(b, list.GetCurrentTrack());
+        }
+
+        [Fact]
+        public void SeekPlaysATrackOfANewList()
+        {
+            var calls = new List<string>();
+            var list = new VxPlayList();
+            list.AddTrack(new Clip("a.acc", calls));
+            list.Seek(0, true);
+            Assert.Equal(new[] { "play a.acc" }, calls);
+        }
+
+        [Fact]
         public void NameWithoutTimeLeavesTheStartTime()
         {
             var list = new VxPlayList();
