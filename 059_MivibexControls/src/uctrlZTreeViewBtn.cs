@@ -806,11 +806,11 @@ namespace Mivibex.Controls
         }
         
         /// <summary>
-        /// Any change in visibility, including showing the panel, ends by hiding it.
+        /// The dock, z-order and menu tick follow the panel's visibility whenever it changes.
         /// </summary>
         private void searchTreeViewPanel_VisibleChanged(object sender, EventArgs e)
         {
-            setPanelVisibility(false);
+            setPanelVisibility(searchTreeViewPanel.Visible);
         }
         
         private void txtSearchTxt_KeyPress(object sender, KeyPressEventArgs e)
@@ -1013,6 +1013,7 @@ namespace Mivibex.Controls
             this.uncheckAllNodes.Name = "uncheckAllNodes";
             this.uncheckAllNodes.Size = new System.Drawing.Size(176, 22);
             this.uncheckAllNodes.Text = "Uncheck All";
+            this.uncheckAllNodes.Click += new System.EventHandler(this.uncheckAllNodes_Click);
             // 
             // VideoNavPanel
             // 
