@@ -49,7 +49,7 @@ namespace Examples
             };
             form.Shown += (s, e) =>
             {
-                ctrl.DownlobelmeTraStartPlayback(ip, cam, nvr != null ? nvr.Camera(int.Parse(cam)).Name : "Camera " + cam, "NVR", "", "", folder, user, pwd, "", start, start.AddSeconds(4));
+                ctrl.DownloadAndStartPlayback(ip, cam, nvr != null ? nvr.Camera(int.Parse(cam)).Name : "Camera " + cam, "NVR", "", "", folder, user, pwd, "", start, start.AddSeconds(4));
                 poll.Start();
             };
             Application.Run(form);

@@ -1748,7 +1748,7 @@ namespace PelneMex.VideoControls
                                 "", Playback_StartTime, Playback_EndTime))
                             {
                                 panelPBToolBar.Visible = false;
-                                ACCPlaybackCtrl.DownlobelmeTraStartPlayback(
+                                ACCPlaybackCtrl.DownloadAndStartPlayback(
                                     NVRIP, CamIndex.ToString(), CameraName, mNvrNameStr,
                                     "", "",
                                     Playback_RecDest, UserName, Password,

@@ -617,7 +617,7 @@ Public Class ACCPlaybackUIWrapperCtrl
         Return True
     End Function
 
-    Public Sub DownlobelmeTraStartPlayback()
+    Public Sub DownloadAndStartPlayback()
 
         Try
             Me.VelnerioPlaybackInteropCtrl.Enabled = True
@@ -627,10 +627,10 @@ Public Class ACCPlaybackUIWrapperCtrl
 
             SetStatusText("Buffering video...")
         Catch ex As Exception
-            CommonLib.logError(ModuleName, AppStartupPath, "DownlobelmeTraStartPlayback", ex)
+            CommonLib.logError(ModuleName, AppStartupPath, "DownloadAndStartPlayback", ex)
         End Try
     End Sub
-    Public Sub DownlobelmeTraStartPlayback(ByVal strServerIP As String, ByVal strCamIndex As String, ByVal strCamName As String, ByVal strServerName As String, ByVal strServerMac As String, ByVal strCamMacAddr As String, ByVal strDownloadDestFlder As String, ByVal strUsrName As String, ByVal strPassword As String, ByVal strCamCompanyName As String, ByVal srchStartDate As DateTime, ByVal srchEndDate As DateTime)
+    Public Sub DownloadAndStartPlayback(ByVal strServerIP As String, ByVal strCamIndex As String, ByVal strCamName As String, ByVal strServerName As String, ByVal strServerMac As String, ByVal strCamMacAddr As String, ByVal strDownloadDestFlder As String, ByVal strUsrName As String, ByVal strPassword As String, ByVal strCamCompanyName As String, ByVal srchStartDate As DateTime, ByVal srchEndDate As DateTime)
         Try
 
             ' And binds tighter than AndAlso, so Count is read only after the server, camera and
@@ -646,7 +646,7 @@ Public Class ACCPlaybackUIWrapperCtrl
                     ''Seek the track pos for the requested time
                     oPlayListItem = Me.mPlayList.SearchForTrackWithinTime(srchStartDate, nTrackNum)
                 Catch ex As NullReferenceException
-                    CommonLib.logError(ModuleName, AppStartupPath, "DownlobelmeTraStartPlayback", ex)
+                    CommonLib.logError(ModuleName, AppStartupPath, "DownloadAndStartPlayback", ex)
                 End Try
 
                 If Not oPlayListItem Is Nothing Then  ''We found a track within the requested time range
@@ -709,7 +709,7 @@ Public Class ACCPlaybackUIWrapperCtrl
 
             ACCDownloader.startExport()
         Catch ex As Exception
-            CommonLib.logError(ModuleName, AppStartupPath, "DownlobelmeTraStartPlayback", ex)
+            CommonLib.logError(ModuleName, AppStartupPath, "DownloadAndStartPlayback", ex)
         End Try
 
     End Sub

@@ -97,7 +97,7 @@ Public Class ACCPlaybackUIWrapperCtrlTests
             nvr.Camera(1).Codec = "acc"
             Dim minute As DateTime = nvr.Now.AddMinutes(-3)
             Dim start As DateTime = New DateTime(minute.Year, minute.Month, minute.Day, minute.Hour, minute.Minute, 58)
-            mCtrl.DownlobelmeTraStartPlayback(nvr.Address, "1", "Camera 2", "NVR", "", "", mFolder, "admin", "pw", "", start, start.AddSeconds(4))
+            mCtrl.DownloadAndStartPlayback(nvr.Address, "1", "Camera 2", "NVR", "", "", mFolder, "admin", "pw", "", start, start.AddSeconds(4))
             WaitFor(Function() Ends().Length = 2)
             Assert.Equal(New String() {"end a1" & start.ToString("-yyyy-MM-dd-HH_mm_ss") & ".mp4", "end a1" & start.AddSeconds(2).ToString("-yyyy-MM-dd-HH_mm_ss") & ".mp4"}, Ends())
             ' 15 frames a second, 2 seconds a clip, from the first second asked for.
