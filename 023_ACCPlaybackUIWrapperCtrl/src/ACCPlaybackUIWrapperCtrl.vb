@@ -613,7 +613,7 @@ Public Class ACCPlaybackUIWrapperCtrl
             Return False
         End If
 
-        ACCDownloader.recordingInit(strServerIP, strCamIndex, strVZName, strVZMac, strCamName, strCamMacAddr, strCamCompanyName, strDownloadDestFlder, strUsrName, strPassword, CType(3, PelneMex.CommonLib.VideoCodec))
+        ACCDownloader.recordingInit(strServerIP, strCamIndex, strVZName, strVZMac, strCamName, strCamMacAddr, strCamCompanyName, strDownloadDestFlder, strUsrName, strPassword, PelneMex.CommonLib.VideoCodec.ACC)
         Return True
     End Function
 
@@ -701,7 +701,7 @@ Public Class ACCPlaybackUIWrapperCtrl
                 Return
             End If
 
-            ACCDownloader.recordingInit(strServerIP, strCamIndex, strServerName, strServerMac, strCamName, strCamMacAddr, strCamCompanyName, strDownloadDestFlder, strUsrName, strPassword, CType(3, PelneMex.CommonLib.VideoCodec))
+            ACCDownloader.recordingInit(strServerIP, strCamIndex, strServerName, strServerMac, strCamName, strCamMacAddr, strCamCompanyName, strDownloadDestFlder, strUsrName, strPassword, PelneMex.CommonLib.VideoCodec.ACC)
 
             ' The range is passed both as dates and as separate hour, minute and second parts, all
             ' taken from the offset-adjusted values.

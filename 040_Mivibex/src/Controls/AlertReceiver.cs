@@ -698,7 +698,7 @@ namespace Mivibex.Controls
                                 new NetworkCredential(strUserName, strPassword);
                             AlertReq.Credentials = myCredentials;
                             AlertReq.Timeout = 65000;
-                            stream = (Stream)AlertReq.GetResponse().GetResponseStream();
+                            stream = AlertReq.GetResponse().GetResponseStream();
                             StreamReader sr = new StreamReader(stream);
                             string strIn = "";
                             strIn = sr.ReadLine();
@@ -945,7 +945,7 @@ namespace Mivibex.Controls
                             PollReq.Credentials = myCredentials;
                             PollReq.Timeout = 60000;
 
-                            Stream stream = (Stream)PollReq.GetResponse().GetResponseStream();
+                            Stream stream = PollReq.GetResponse().GetResponseStream();
                             StreamReader sr = new StreamReader(stream);
                             string strIn = "";
                             strIn = sr.ReadLine();
