@@ -1,7 +1,7 @@
 Option Strict Off
 Option Explicit On
 
-' ePlayDir of VECommonLib, a library that the first commit imports but does not hold: the play direction,
+' ePlayDir of VECommonLib (an outside library): the play direction,
 ' whose value is also the step of the play loops (PLAY_DIR, DIR_FWD 1 and DIR_BACK -1).
 Namespace Global.VECommonLib
     Public Enum ePlayDir

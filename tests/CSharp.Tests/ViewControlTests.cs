@@ -56,7 +56,7 @@ namespace CSharp.Tests
         }
 
         /// <summary>The wall on a shown form, with the pointer away from it: resting on a recorded tile's top edge, it
-        /// makes 049's hover toolbar show and hide without end (noted, not mended).</summary>
+        /// makes 049's hover toolbar show and hide without end.</summary>
         private static ViewControl Show(Form form, ViewControl.ViewLayout layout)
         {
             CommonLib.Encrypted(false);

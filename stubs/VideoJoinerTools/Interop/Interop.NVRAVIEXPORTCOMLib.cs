@@ -1,5 +1,5 @@
 // Interop.NVRAVIEXPORTCOMLib: the interop declaration (tlbimp style) of the AVI export COM server that 056's
-// VideoJoinerUsrCtrl creates; the first commit holds no interop folder for it. Only the members 056 calls are
+// VideoJoinerUsrCtrl creates. Only the members 056 calls are
 // declared, and the GUIDs are this declaration's own. There is no COM under Mono: ../AviExport plugs a managed
 // stand-in in behind `new VelnerioAVIExport()`. Mono does not hand an event's add/remove on a coclass to an
 // event provider, so the event interface is declared as a COM interface that the stand-in implements.
