@@ -5,7 +5,7 @@ namespace PelneMex.VideoControls
         #region Component Designer generated code
 
         /// <summary>
-        /// Creates the child controls declared in WeldeTec.cs (Controls region), the two ImageLists,
+        /// Creates the child controls declared in ADMpegVideo.Declarations.cs (Controls region), the two ImageLists,
         /// the decoder and the recording downloader, and wires their handlers.
         /// </summary>
         private void InitializeComponent()
