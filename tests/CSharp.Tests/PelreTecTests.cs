@@ -252,7 +252,7 @@ namespace CSharp.Tests
                 ctl.doPTZOperation();
                 Assert.Equal(352 - 352 / 1.05f, Field<float>(ctl, "mfDZoomRectTLX"), 2);
 
-                // The + key zooms in, the arrow keys pan (PelreTec.3.cs ProcessCmdKey).
+                // The + key zooms in, the arrow keys pan (PelreTec.SyncThreads.cs ProcessCmdKey).
                 MethodInfo key = typeof(PelreTec).GetMethod("ProcessCmdKey", BindingFlags.NonPublic | BindingFlags.Instance);
                 MethodInfo keyUp = typeof(PelreTec).GetMethod("ProcessKeyPreview", BindingFlags.NonPublic | BindingFlags.Instance);
                 foreach (Keys k in new[] { Keys.Add, Keys.Up })

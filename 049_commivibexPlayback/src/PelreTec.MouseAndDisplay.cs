@@ -11,7 +11,7 @@ using PelneMex.VideoControls;
 namespace com.mivibex.Playback
 {
 	/// <summary>
-	/// Summary description for StreamingPlaybackControl.
+	/// Summary description for PelreTec.
 	/// This is the primary user control which will be 
 	/// embedded into the web browser (IE)
 	/// This will be a video surface, and will provide all the 
