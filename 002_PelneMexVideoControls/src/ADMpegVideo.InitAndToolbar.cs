@@ -587,7 +587,7 @@ namespace PelneMex.VideoControls
 					// A new connection is made every time.
 					webRequest.KeepAlive		= false;
 					webResponse					= (HttpWebResponse)webRequest.GetResponse();
-					responseStream				= (Stream)webResponse.GetResponseStream();
+					responseStream				= webResponse.GetResponseStream();
 					int bound					= 0;
 					while(	! bError )
 					{

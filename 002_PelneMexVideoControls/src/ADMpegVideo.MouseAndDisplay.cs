@@ -682,7 +682,7 @@ namespace PelneMex.VideoControls
             try
             {
 
-                if (!((object)mbPlayerMode).Equals(CommonLib.PlayerMode.FromPlaylist))
+                if (!mbPlayerMode.Equals(CommonLib.PlayerMode.FromPlaylist))
                 {
                     if (FORWARD == true && mPlayList != null)
                     {

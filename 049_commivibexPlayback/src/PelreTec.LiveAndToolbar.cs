@@ -12,8 +12,7 @@ using static PelneMex.CommonLib;
 namespace com.mivibex.Playback
 {
 	/// <summary>
-	/// The members the other pieces call and do not hold: public set-up for the hosts (024, 039),
-	/// the status helpers, the live thumbnail threads, PTZ, the toolbar handlers and the events.
+	/// Public set-up for the hosts (024, 039), the status helpers, the live thumbnail threads, PTZ, the toolbar handlers and the events.
 	/// </summary>
 	public partial class PelreTec : System.Windows.Forms.UserControl
 	{
