@@ -405,12 +405,7 @@ namespace com.mivibex.Playback
 														// and is used here as the length in bytes of the
 														// bitmap stream it wrote.
 														imgStream = new MemoryStream(mDispVideoBMPBytes, 0, nbmpWidth);
-														System.Drawing.Image imgPrevBuffer = mBMImageBuffer;
-														mBMImageBuffer = System.Drawing.Image.FromStream(imgStream);
-														if (imgPrevBuffer != null)
-														{
-															imgPrevBuffer.Dispose();
-														}
+														replaceImageBuffer(imgStream);
 														imgStream.Close();
 
 														gcbmpBytes.Free();
@@ -419,12 +414,7 @@ namespace com.mivibex.Playback
 													else
 													{
 														imgStream = new MemoryStream(localImgBytes, 0,localImgBytes.Length);
-														System.Drawing.Image imgPrevBuffer = mBMImageBuffer;
-														mBMImageBuffer = System.Drawing.Image.FromStream(imgStream);
-														if (imgPrevBuffer != null)
-														{
-															imgPrevBuffer.Dispose();
-														}
+														replaceImageBuffer(imgStream);
 		
 														if (FishEyeCam != 0)
 														{
@@ -761,6 +751,19 @@ namespace com.mivibex.Playback
 
 			bIsDisplayThreadAlive = false;
 		} //end of method
+
+		/// <summary>
+		/// Makes the picture in the stream the frame buffer and disposes the frame it replaces.
+		/// </summary>
+		private void replaceImageBuffer(Stream imgStream)
+		{
+			System.Drawing.Image imgPrevBuffer = mBMImageBuffer;
+			mBMImageBuffer = System.Drawing.Image.FromStream(imgStream);
+			if (imgPrevBuffer != null)
+			{
+				imgPrevBuffer.Dispose();
+			}
+		}
 
 		// Image to byte array
 		internal byte[] imageToByteArray(System.Drawing.Image imageIn)

@@ -221,10 +221,7 @@ namespace com.mivibex.Playback
                                                 try
                                                 {
                                                     objMemStream = new MemoryStream(mDispVideoBMPBytes, 0, iBMPImgSize);
-                                                    Image imgPrevBuffer = mBMImageBuffer;
-                                                    mBMImageBuffer = Image.FromStream(objMemStream);
-                                                    if (imgPrevBuffer != null)
-                                                        imgPrevBuffer.Dispose();
+                                                    replaceImageBuffer(objMemStream);
                                                 }
                                                 catch (System.ExecutionEngineException excp)
                                                 {
@@ -243,10 +240,7 @@ namespace com.mivibex.Playback
                                             else
                                             {
                                                 objMemStream = new MemoryStream(byImageArray, 0, byImageArray.Length);
-                                                Image imgPrevBuffer = mBMImageBuffer;
-                                                mBMImageBuffer = Image.FromStream(objMemStream);
-                                                if (imgPrevBuffer != null)
-                                                    imgPrevBuffer.Dispose();
+                                                replaceImageBuffer(objMemStream);
                                             }
                                             #endregion changes
                                         }
