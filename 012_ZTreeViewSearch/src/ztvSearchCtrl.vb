@@ -308,8 +308,11 @@ Public Class ztvSearchCtrl
     End Sub
 
     Private Sub Panel1_VisibleChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Panel1.VisibleChanged
-        ' This runs on every visibility change, including one made through SearchPanelVisible,
-        ' which keeps the menu checkmark in step with the panel.
+        ' This runs on every visibility change while the parent is shown, including one made
+        ' through SearchPanelVisible, which keeps the menu checkmark in step with the panel.
+        If Panel1.Parent IsNot Nothing AndAlso Not Panel1.Parent.Visible Then
+            Exit Sub
+        End If
         setPanelVisibility(Panel1.Visible)
     End Sub
 

@@ -806,10 +806,13 @@ namespace Mivibex.Controls
         }
         
         /// <summary>
-        /// The dock, z-order and menu tick follow the panel's visibility whenever it changes.
+        /// The dock, z-order and menu tick follow the panel's visibility whenever it changes while
+        /// its parent is shown.
         /// </summary>
         private void searchTreeViewPanel_VisibleChanged(object sender, EventArgs e)
         {
+            if (searchTreeViewPanel.Parent != null && !searchTreeViewPanel.Parent.Visible)
+                return;
             setPanelVisibility(searchTreeViewPanel.Visible);
         }
         
