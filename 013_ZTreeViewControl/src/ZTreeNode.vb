@@ -15,11 +15,12 @@ Implements System.Collections.IDictionaryEnumerator
 ''' </summary>
 Private nodeEntry As DictionaryEntry
 Private enumerator As System.Collections.IEnumerator
+Private enumStarted As Boolean
 
 Public Sub New()
     MyBase.New()
-    ' Only this constructor creates the child enumerator. Current, Reset and MoveNext work
-    ' only on nodes built with New().
+    ' Only this constructor creates the child enumerator up front. The first MoveNext takes a
+    ' fresh one, so Reset works before that only on nodes built with New().
     enumerator = Me.Nodes.GetEnumerator()
 End Sub
 
@@ -79,9 +80,14 @@ End Property
 
 Public Overridable Sub Reset() Implements IDictionaryEnumerator.Reset
     enumerator.Reset()
+    enumStarted = False
 End Sub
 
 Public Overridable Function MoveNext() As Boolean Implements IDictionaryEnumerator.MoveNext
+    If Not enumStarted Then
+        enumerator = Me.Nodes.GetEnumerator()
+        enumStarted = True
+    End If
     Dim success As Boolean = enumerator.MoveNext()
     Return success
 End Function
