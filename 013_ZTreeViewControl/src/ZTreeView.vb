@@ -14,6 +14,8 @@ Imports System.Windows.Forms
     Private Const TVS_NOTOOLTIPS As Integer = &H80
     Private mSearchResFont As Font
     Private mSearchResForeColor As Color
+    Private mDragCursor As Cursor
+    Private mDragCursorFile As String
 
 
     Public Sub New()
@@ -118,7 +120,15 @@ Imports System.Windows.Forms
             e.UseDefaultCursors = False
             ' An empty path or a missing file falls back to the default cursor.
             If Not strCURSOR_FILE = "" And IO.File.Exists(strCURSOR_FILE) Then
-                Cursor.Current = New Cursor(strCURSOR_FILE)
+                If mDragCursor Is Nothing OrElse mDragCursorFile <> strCURSOR_FILE Then
+                    If mDragCursor IsNot Nothing Then
+                        mDragCursor.Dispose()
+                        mDragCursor = Nothing
+                    End If
+                    mDragCursor = New Cursor(strCURSOR_FILE)
+                    mDragCursorFile = strCURSOR_FILE
+                End If
+                Cursor.Current = mDragCursor
             Else
                 Cursor.Current = Cursors.Default
             End If
@@ -127,6 +137,13 @@ Imports System.Windows.Forms
             MessageBox.Show(ex.ToString)
             Cursor.Current = Cursors.Default
         End Try
+    End Sub
+
+    Private Sub ZTreeView_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
+        If mDragCursor IsNot Nothing Then
+            mDragCursor.Dispose()
+            mDragCursor = Nothing
+        End If
     End Sub
 
     Private Sub ZTreeView_AfterCheck(ByVal sender As Object, ByVal e As System.Windows.Forms.TreeViewEventArgs) Handles Me.AfterCheck

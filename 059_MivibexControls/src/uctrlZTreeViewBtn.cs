@@ -20,6 +20,8 @@ namespace Mivibex.Controls
         /// FileName of the Directory Container of all the Cursors
         /// </summary>
         private String strCURSOR_FILE;
+        private System.Windows.Forms.Cursor dragCursor;
+        private String dragCursorFile;
         #endregion Declaration
 
         #region Properties
@@ -568,7 +570,14 @@ namespace Mivibex.Controls
                 e.UseDefaultCursors = false;
                 if (strCURSOR_FILE != "" && System.IO.File.Exists(strCURSOR_FILE))
                 {
-                    System.Windows.Forms.Cursor.Current = new System.Windows.Forms.Cursor(strCURSOR_FILE);
+                    if (dragCursorFile != strCURSOR_FILE)
+                    {
+                        if (dragCursor != null)
+                            dragCursor.Dispose();
+                        dragCursor = new System.Windows.Forms.Cursor(strCURSOR_FILE);
+                        dragCursorFile = strCURSOR_FILE;
+                    }
+                    System.Windows.Forms.Cursor.Current = dragCursor;
                 }
                 else
                 {
@@ -838,6 +847,8 @@ namespace Mivibex.Controls
 				// explicit Dispose.
 				tagFont.Dispose();
 			}
+			if (disposing && dragCursor != null)
+				dragCursor.Dispose();
 			base.Dispose(disposing);
 		}
 
