@@ -59,8 +59,8 @@ Imports System.ComponentModel.Design
             nargs &= "Users:C"
             ' icacls /grant:r replaces any explicit grants Users already has rather than adding to
             ' them.
-            Dim nargs2 As String = sArgs & " /grant:r "
-            nargs2 &= "Users:C"
+            Dim nargs2 As String = sArgs & " /t /grant:r "
+            nargs2 &= "Users:(OI)(CI)C"
             Dim sWinVer As String = getWinVersion()
             Dim nVer As Object = Integer.Parse(sWinVer.Split("."c)(0))
             vCP = 4
@@ -88,9 +88,14 @@ Imports System.ComponentModel.Design
             Dim nProcess As System.Diagnostics.Process
             pSi.WindowStyle = ProcessWindowStyle.Hidden
             nProcess = System.Diagnostics.Process.Start(pSi)
-            ' Waits at most two seconds; Close does not stop a tool that is still running.
-            nProcess.WaitForExit(2000)
+            ' Waits for the tool to finish, however long a large folder tree takes, so the grant
+            ' is in place when the install reports success.
+            nProcess.WaitForExit()
+            Dim nExit As Integer = nProcess.ExitCode
             nProcess.Close()
+            If nExit <> 0 Then
+                Throw New System.Configuration.Install.InstallException("Process exited with code " & nExit)
+            End If
         Catch Ex As Exception
             EventLog.WriteEntry("Grant Privilege", "; run process; source=" & Ex.Source)
             Throw New System.Configuration.Install.InstallException(Ex.Message & "; run process; source=" & Ex.Source)
@@ -102,8 +107,9 @@ Imports System.ComponentModel.Design
 
         Dim oMs As ManagementObjectSearcher = _
             New ManagementObjectSearcher("SELECT * FROM Win32_OperatingSystem")
+        Dim oReturnCollection As ManagementObjectCollection = Nothing
         Try
-            Dim oReturnCollection As ManagementObjectCollection = oMs.Get()
+            oReturnCollection = oMs.Get()
 
             Dim oReturn As ManagementObject
             For Each oReturn In oReturnCollection
@@ -112,12 +118,16 @@ Imports System.ComponentModel.Design
                     getWinVersion = oReturn("Version")
 
                 End If
+                oReturn.Dispose()
             Next oReturn
 
         Catch oException As ManagementException
             EventLog.WriteEntry("Grant Privilege", "; getWinVersion; source=" & oException.Source)
             Throw New System.Configuration.Install.InstallException(oException.Message & "; getWinVersion; source=" & oException.Source)
 
+        Finally
+            If oReturnCollection IsNot Nothing Then oReturnCollection.Dispose()
+            oMs.Dispose()
         End Try
     End Function
 End Class
