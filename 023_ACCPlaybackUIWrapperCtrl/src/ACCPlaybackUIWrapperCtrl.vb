@@ -89,6 +89,7 @@ Public Class ACCPlaybackUIWrapperCtrl
     Dim strShowOverLay As String
     Dim regOptions As RegistryKey
     Dim mbRaisedEndofFileEvent As Boolean
+    Dim mbAwaitingNextTrack As Boolean
     ''' <summary>
     ''' This lock serializes clip-boundary handling in OnFrameDetails.
     ''' </summary>
@@ -316,7 +317,7 @@ Public Class ACCPlaybackUIWrapperCtrl
                 Me.mFileStartTime = oPlayListItem.TrackStartTime
                 Me.mPlayList.Seek(nTrackNum, False)
                 Dim tsOffset As TimeSpan = dtStartTime.Subtract(oPlayListItem.TrackStartTime)
-                StartPlayFromTime(oPlayListItem.GetPlaylistItemName, tsOffset.Seconds)
+                StartPlayFromTime(oPlayListItem.GetPlaylistItemName, CInt(tsOffset.TotalSeconds))
             End If
         End If
 
@@ -476,6 +477,7 @@ Public Class ACCPlaybackUIWrapperCtrl
         mNEvtStateSeqStopPlayback = 0
         StopPlaybackStates(0)
         mbIsPaused = False
+        mbAwaitingNextTrack = False
     End Sub
 
     Public Sub PlayReverse()
@@ -512,6 +514,7 @@ Public Class ACCPlaybackUIWrapperCtrl
 
     Private Sub PlayClipStates(ByVal nSeq As Integer)
         Try
+            mbAwaitingNextTrack = False
             ' EnableControls is reset to 0 after every start so the player's own controls stay
             ' hidden.
             Me.VelnerioPlaybackInteropCtrl.PlayFileAtSpeed(Me.msFileName, SPEED, 1000)
@@ -577,6 +580,7 @@ Public Class ACCPlaybackUIWrapperCtrl
             Me.strShowOverLay = "No"
         Else
             Me.strShowOverLay = Me.regOptions.GetValue("Show_Overlay", "No").ToString
+            Me.regOptions.Close()
         End If
 
         ' Only the exact, case-sensitive value "Yes" turns the overlay on. A missing key or value
@@ -652,7 +656,7 @@ Public Class ACCPlaybackUIWrapperCtrl
                 If Not oPlayListItem Is Nothing Then  ''We found a track within the requested time range
                     Me.mPlayList.Seek(nTrackNum, False)
                     Dim tsOffset As TimeSpan = srchStartDate.Subtract(oPlayListItem.TrackStartTime)
-                    StartPlayFromTime(oPlayListItem.GetPlaylistItemName, tsOffset.Seconds)
+                    StartPlayFromTime(oPlayListItem.GetPlaylistItemName, CInt(tsOffset.TotalSeconds))
                     Return   ''No need to redownload since this is already downloaded to disk
                 End If
             End If
@@ -788,6 +792,8 @@ Public Class ACCPlaybackUIWrapperCtrl
                 SetStatusText(Me.mstrCamName & " - Reverse: " & dtFrameTimeStr)
             End If
 
+            ' A frame shown means playback has moved on from a stop at the end of the last track.
+            mbAwaitingNextTrack = False
             ' End of clip in forward play means either the frame index has reached the last
             ' speed-factor frames or the frame time equals mClipEndTime. For example, 300 frames
             ' at a speed factor of 2 triggers from frame 298 on. The comparison uses the player's
@@ -814,10 +820,12 @@ Public Class ACCPlaybackUIWrapperCtrl
                         RaiseEvent OnClipEndReached(mClipEndTime, Me.msFileName)
                         If mPLAY_DIR_FWD Then
                             ' The next track is started only when one exists. On the last track
-                            ' the player stays stopped and the flag stays clear.
+                            ' the player stays stopped until the next downloaded file is added.
                             If mPlayList.GetNextTrackPos <> -1 And mPlayList.GetNextTrackPos() <= mPlayList.GetNumTracks - 1 Then
                                 mPlayList.PlayNextTrack()
                                 mbRaisedEndofFileEvent = True
+                            Else
+                                mbAwaitingNextTrack = True
                             End If
                         End If
                     End SyncLock
@@ -959,8 +967,11 @@ Public Class ACCPlaybackUIWrapperCtrl
             oPlayListItem.TrackStartTime = getStartTimeFromFileName(fullFilePathStr)
             mPlayList.AddTrack(oPlayListItem)
             ' The first downloaded file starts playback when no track is current; later files are
-            ' only queued.
+            ' queued, or started if forward playback stopped at the end of the last track.
             If mPlayList.GetCurrentTrackPos = -1 Then
+                Me.mPlayList.PlayNextTrack()
+            ElseIf mbAwaitingNextTrack AndAlso mPLAY_DIR_FWD AndAlso Not mbIsPaused Then
+                mbAwaitingNextTrack = False
                 Me.mPlayList.PlayNextTrack()
             End If
         Catch ex As Exception

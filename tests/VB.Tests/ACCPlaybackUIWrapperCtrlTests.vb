@@ -109,6 +109,24 @@ Public Class ACCPlaybackUIWrapperCtrlTests
     End Sub
 
     <Fact>
+    Public Sub PlaybackThatCaughtUpWithTheDownloadGoesOnWithTheNextClipDownloaded()
+        Using nvr As NvrServer = New NvrServer(NvrServer.FreePort(), "admin", "pw").Start()
+            nvr.Camera(1).Codec = "acc"
+            ' The NVR's clock stands a second before a minute, so a second of the first clip is recorded and
+            ' the second clip not yet: its download fails until the user resumes it.
+            Dim minute As DateTime = DateTime.Now.AddMinutes(-2)
+            minute = minute.AddTicks(-(minute.Ticks Mod TimeSpan.TicksPerMinute))
+            nvr.ClockOffset = minute.AddSeconds(-1) - DateTime.Now
+            mCtrl.DownloadAndStartPlayback(nvr.Address, "1", "Camera 2", "NVR", "", "", mFolder, "admin", "pw", "", minute.AddSeconds(-2), minute.AddSeconds(2))
+            WaitFor(Function() Ends().Length = 1)
+            WaitFor(Function() nvr.Now > minute.AddSeconds(2))
+            mCtrl.ResumeDownload()
+            WaitFor(Function() Ends().Length = 2)
+            Assert.Equal("end a1" & minute.ToString("-yyyy-MM-dd-HH_mm_ss") & ".mp4", Ends()(1))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub PlaysAPlayListAcrossClipsAndFromATime()
         Dim clips() As String = {WriteClip(T0, 5, 10), WriteClip(T0.AddSeconds(1), 5, 10), WriteClip(T0.AddSeconds(2), 5, 10)}
         SetPlayList(clips)
