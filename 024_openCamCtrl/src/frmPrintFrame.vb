@@ -45,9 +45,10 @@ Friend Class frmPrintFrame
     ''' image's own size rather than stretched as on screen.
     ''' </summary>
     Private Sub document_PrintPage(ByVal sender As Object, ByVal e As System.Drawing.Printing.PrintPageEventArgs) Handles docToPrint.PrintPage
-        Dim PrintFont As New Font("Arial", 15, _
+        Using PrintFont As New Font("Arial", 15, _
           FontStyle.Regular)
-        e.Graphics.DrawString(mStrDisp, PrintFont, Brushes.Black, 10, 10)
+            e.Graphics.DrawString(mStrDisp, PrintFont, Brushes.Black, 10, 10)
+        End Using
         e.Graphics.DrawImage(picCurrentFrame.Image, 10, 30)
     End Sub
 
@@ -72,11 +73,11 @@ Friend Class frmPrintFrame
             ' together. The format follows the chosen entry, not the typed extension.
             Select Case sfdSaveFrame.FilterIndex
                 Case 1
-                    saveImageToFile(sfdSaveFrame.FileName, Drawing.Imaging.ImageFormat.Jpeg)
+                    If Not saveImageToFile(sfdSaveFrame.FileName, Drawing.Imaging.ImageFormat.Jpeg) Then MessageBox.Show("The frame could not be saved.")
                 Case 2
-                    saveImageToFile(sfdSaveFrame.FileName, Drawing.Imaging.ImageFormat.Bmp)
+                    If Not saveImageToFile(sfdSaveFrame.FileName, Drawing.Imaging.ImageFormat.Bmp) Then MessageBox.Show("The frame could not be saved.")
                 Case 3
-                    saveImageToFile(sfdSaveFrame.FileName, Drawing.Imaging.ImageFormat.Png)
+                    If Not saveImageToFile(sfdSaveFrame.FileName, Drawing.Imaging.ImageFormat.Png) Then MessageBox.Show("The frame could not be saved.")
             End Select
         End If
 
