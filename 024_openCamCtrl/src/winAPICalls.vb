@@ -45,7 +45,7 @@ Module winAPICalls
 	Public Const MOUSEEVENTF_MIDDLEDOWN As Short = &H20S 'middle button down
 	Public Const MOUSEEVENTF_MIDDLEUP As Short = &H40S 'middle button up
 	Public Const MOUSEEVENTF_MOVE As Short = &H1S 'mouse move
-	Public Const MOUSEEVENTF_ABSOLUTE As Short = &H8000S 'absolute move
+	Public Const MOUSEEVENTF_ABSOLUTE As Integer = &H8000 'absolute move
 	Public Const MOUSEEVENTF_RIGHTDOWN As Short = &H8S 'right button down
 	Public Const MOUSEEVENTF_RIGHTUP As Short = &H10S 'right button up
 	Public Const VK_LBUTTON As Short = &H1S
