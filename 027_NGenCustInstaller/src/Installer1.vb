@@ -83,6 +83,7 @@ Imports System.Text
         Catch e As Exception
             ' Wrapping the error as an InstallException makes setup report it as an installation
             ' failure.
+            log.Close()
             Throw New System.Configuration.Install.InstallException(e.Message)
         End Try
     End Sub
