@@ -86,5 +86,5 @@ Module ResourceStrings
     Public Const ERRMSG_NO_RECORDINGS_FOUND As Short = 100 + 34
     Public Const ERRMSG_FOLDER_NOT_FOUND As Short = 100 + 35
 	
-    Public Const MSG_CHECK_FILE_FORMAT As Short = 100 + 35
+    Public Const MSG_CHECK_FILE_FORMAT As Short = 100 + 36
 End Module
