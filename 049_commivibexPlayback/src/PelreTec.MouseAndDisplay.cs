@@ -784,8 +784,8 @@ namespace com.mivibex.Playback
 			bfh.bfType = BMP_MAGIC_COOKIE;
 			bfh.bfReserved1 = 0;
 			bfh.bfReserved2 = 0;
-			bfh.bfOffBits = (int) 54;
-			bfh.bfSize = (int) BMPFILE_HEADERLEN + biSize;
+			bfh.bfOffBits = 54;
+			bfh.bfSize = BMPFILE_HEADERLEN + biSize;
 
 			BinaryWriter bw = new BinaryWriter(ms);
 
@@ -805,7 +805,7 @@ namespace com.mivibex.Playback
 			bfh.bfSize = BMPFILE_HEADERLEN + biSize;
 			bfh.bfReserved1 = 0;
 			bfh.bfReserved2 = 0;
-			bfh.bfOffBits = (int) 54;
+			bfh.bfOffBits = 54;
 
 			FileStream fileBitmap = new FileStream(dstFileName, FileMode.Create);
 			BinaryWriter bw = new BinaryWriter(fileBitmap);
