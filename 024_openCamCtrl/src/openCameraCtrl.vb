@@ -734,7 +734,7 @@ Public Class openCameraCtrl
             ' In VB a Nothing string compares equal to "", so a Nothing address also blanks the
             ' time label.
             If PanelcurrTimeTxt.Visible = True And NVR_IPADDR <> BLANK_STR Then
-                currTime_Txt.Text = CStr(mCurrNvrTime.ToString)
+                currTime_Txt.Text = mCurrNvrTime.ToString
             Else : currTime_Txt.Text = BLANK_STR
             End If
         Catch E As System.Exception
@@ -2516,7 +2516,7 @@ Public Class openCameraCtrl
             ' A hidden panel or a blank NVR address empties the label. That empty label then stops
             ' the clock from advancing on the next tick.
             If PanelcurrTimeTxt.Visible = True And NVR_IPADDR <> BLANK_STR Then
-                currTime_Txt.Text = CStr(mCurrNvrTime.ToString)
+                currTime_Txt.Text = mCurrNvrTime.ToString
             Else : currTime_Txt.Text = BLANK_STR
             End If
         Catch ex As System.Exception
