@@ -107,9 +107,7 @@ Public Class ACCPlaybackUIWrapperCtrl
         ''' This always returns 0.
         ''' </summary>
         Public Overrides Function GetTrackLength() As Integer
-            Dim iTrackLen As Integer
-
-            Return iTrackLen
+            Return 0
         End Function
 
         Public Overrides Sub Pause()
