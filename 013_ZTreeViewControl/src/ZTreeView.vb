@@ -120,11 +120,8 @@ Imports System.Windows.Forms
             e.UseDefaultCursors = False
             ' An empty path or a missing file falls back to the default cursor.
             If Not strCURSOR_FILE = "" And IO.File.Exists(strCURSOR_FILE) Then
-                If mDragCursor Is Nothing OrElse mDragCursorFile <> strCURSOR_FILE Then
-                    If mDragCursor IsNot Nothing Then
-                        mDragCursor.Dispose()
-                        mDragCursor = Nothing
-                    End If
+                If mDragCursorFile <> strCURSOR_FILE Then
+                    If mDragCursor IsNot Nothing Then mDragCursor.Dispose()
                     mDragCursor = New Cursor(strCURSOR_FILE)
                     mDragCursorFile = strCURSOR_FILE
                 End If
