@@ -73,18 +73,18 @@ Friend Class frmPrintFrame
             ' together. The format follows the chosen entry, not the typed extension.
             Select Case sfdSaveFrame.FilterIndex
                 Case 1
-                    If Not saveImageToFile(sfdSaveFrame.FileName, Drawing.Imaging.ImageFormat.Jpeg) Then MessageBox.Show("The frame could not be saved.")
+                    saveImageToFile(sfdSaveFrame.FileName, Drawing.Imaging.ImageFormat.Jpeg)
                 Case 2
-                    If Not saveImageToFile(sfdSaveFrame.FileName, Drawing.Imaging.ImageFormat.Bmp) Then MessageBox.Show("The frame could not be saved.")
+                    saveImageToFile(sfdSaveFrame.FileName, Drawing.Imaging.ImageFormat.Bmp)
                 Case 3
-                    If Not saveImageToFile(sfdSaveFrame.FileName, Drawing.Imaging.ImageFormat.Png) Then MessageBox.Show("The frame could not be saved.")
+                    saveImageToFile(sfdSaveFrame.FileName, Drawing.Imaging.ImageFormat.Png)
             End Select
         End If
 
     End Sub
 
     ''' <summary>
-    ''' Any exception from Save becomes a False result.
+    ''' Any exception from Save shows a message and becomes a False result.
     ''' </summary>
     Private Function saveImageToFile(ByVal sNewFile As String, ByVal saveFormat As Drawing.Imaging.ImageFormat) As Boolean
 
@@ -92,6 +92,7 @@ Friend Class frmPrintFrame
             picCurrentFrame.Image.Save(sNewFile, saveFormat)
             saveImageToFile = True
         Catch
+            MessageBox.Show("The frame could not be saved.")
             saveImageToFile = False
         End Try
 
