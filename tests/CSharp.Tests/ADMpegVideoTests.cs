@@ -357,7 +357,7 @@ namespace CSharp.Tests
                 DateTime first = new DateTime(2020, 5, 17, 13, 45, 0);
                 player.showVideo(CommonLib.PlayerMode.FromFile, Clip(first), null, DateTime.Now, DateTime.Now, "", "");
                 WaitFor(() => Count(seconds) >= 2);
-                Assert.True(Greens(player) > 100);
+                WaitFor(() => Greens(player) > 100);   // a frame is drawn before its text, so a single look can fall between the two
 
                 player.PAUSE = true;
                 Pump(500);
