@@ -156,6 +156,11 @@ namespace CSharp.Tests
             Search(1, false);
             WaitFor(() => { lock (boxes) return boxes.Contains("Search Complete"); });
             Assert.Equal(new[] { Span(20, 39) }, Results());
+            // The search's end plays the first result. It is stopped before the form goes: a playback left running
+            // kept the pictures of later tests' display threads from reaching the screen.
+            var player = Field<com.mivibex.Playback.PelreTec>("mivibexStrPlayback1");
+            WaitFor(() => player.CURR_DISP_TIME >= minute.AddSeconds(20));
+            player.stopPlayback();
         }
 
         [Fact]
