@@ -385,8 +385,10 @@ Public Class ACCPlaybackUIWrapperCtrl
             Exit Sub
         End If
         mNEvtStateSeq = 0
-        PlayClipStates(0)
+        ' A downloaded file starts playback from the download thread, so the flag is cleared
+        ' before the player starts: a pause given once it plays then stands.
         mbIsPaused = False
+        PlayClipStates(0)
     End Sub
 
 
@@ -401,8 +403,8 @@ Public Class ACCPlaybackUIWrapperCtrl
         End If
         ''Set the state machine variables appropriately
         mNEvtStateSeqPlayReverse = 0
-        PlayClipReverseFromEnd(0)
         mbIsPaused = False
+        PlayClipReverseFromEnd(0)
     End Sub
 
     Public Sub StartPlayFromTime(ByVal strFileName As String, ByVal offSetSeconds As Integer)
