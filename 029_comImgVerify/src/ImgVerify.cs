@@ -77,6 +77,7 @@ namespace com.ImgVerify
 						iNumAudioStreams_ = mVDBStream.GetNumStreams(Convert.ToInt32(VDBStreamTypes.eVDBAudioStream));
 						iNumTextStreams_  = mVDBStream.GetNumStreams(Convert.ToInt32(VDBStreamTypes.eVDBTextStream));
 						mVDBStream.GetSiteName( ref csSitename_);
+						getFileInfo(filename);
 						result = true;
 					}
 				}

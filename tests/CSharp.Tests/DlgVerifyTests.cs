@@ -65,6 +65,10 @@ namespace CSharp.Tests
                     "Audio 01|Gate microphone|" + new DateTime(2024, 3, 5, 11, 15, 0, 50) + "|" + new DateTime(2024, 3, 5, 11, 15, 3, 50) + "|4",
                     "Text 01|Barrier log|" + new DateTime(2024, 3, 5, 11, 15, 0, 500) + "|" + new DateTime(2024, 3, 5, 11, 15, 2, 900) + "|2",
                 }, rows);
+                // The opened file's name, folder and size, as ImgVerify tells them.
+                var lib = Field<com.ImgVerify.ImgVerify>(dlg, "mImgVerifyLib");
+                Assert.Equal(new[] { "sample.img", Path.GetDirectoryName(Data("sample.img")), (568 / 1024.0).ToString("F2") + " KB" },
+                    new[] { lib.FileName, lib.FilePath, lib.FileSize });
             }
         }
 
