@@ -604,12 +604,23 @@ namespace Mivibex.Controls
             
 
             // The search text is compiled as a regular expression, so characters such as '(' or
-            // '*' keep their regex meaning. A pattern that does not compile throws here, before
-            // any highlighting is reset.
-            if (matchCase == true)
-                regEx = new Regex(txtStr);
-            else
-                regEx = new Regex(txtStr, RegexOptions.IgnoreCase);
+            // '*' keep their regex meaning. A pattern that does not compile ends the search here,
+            // before any highlighting is reset, with a message when bShowMsgBox is true.
+            try
+            {
+                if (matchCase == true)
+                    regEx = new Regex(txtStr);
+                else
+                    regEx = new Regex(txtStr, RegexOptions.IgnoreCase);
+            }
+            catch (ArgumentException ex)
+            {
+                if (bShowMsgBox.Equals(true))
+                {
+                    System.Windows.Forms.MessageBox.Show(ex.Message, "Search text", System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Warning);
+                }
+                return;
+            }
 
             // When bPreserveOld is false, every node goes back to the tree's font and colour
             // first, so only the new matches remain highlighted.

@@ -83,6 +83,9 @@ namespace CSharp.Tests
                 Assert.Equal(tree.TVCameraView.ForeColor, cams[0].ForeColor);
                 tree.searchTreeView("Yard", true, false, true);
                 Assert.Equal(Color.Red, cams[1].ForeColor);
+                // A pattern that does not compile ends the search and leaves the highlighting as it was.
+                tree.searchTreeView("Yard(", true, false, false);
+                Assert.Equal(Color.Red, cams[1].ForeColor);
                 tree.searchTreeView("", false, false, false);
                 Assert.Equal(tree.TVCameraView.ForeColor, cams[1].ForeColor);
 
