@@ -849,7 +849,7 @@ namespace CreateMapActivex
                 MapCollectionInfo info2 = new MapCollectionInfo();
                 Hashtable mapList = new Hashtable();
                 Hashtable hashtable2 = new Hashtable();
-                IFormatter formatter = new BinaryFormatter();
+                IFormatter formatter = new BinaryFormatter() { Binder = new MapFileBinder() };
                 try
                 {
                     byte[] buffer = new byte[100];

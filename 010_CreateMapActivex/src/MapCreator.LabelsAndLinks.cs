@@ -611,7 +611,7 @@ namespace CreateMapActivex
 						LorlaTra.Map.MapCollectionInfo mapCollectionInfo = new LorlaTra.Map.MapCollectionInfo();
 						Hashtable htLinkedMapList = new Hashtable();
                         LorlaTra.Map.MapInfo mapInfo = new LorlaTra.Map.MapInfo();
-						IFormatter formatter = new System.Runtime.Serialization.Formatters.Binary.BinaryFormatter();
+						IFormatter formatter = new System.Runtime.Serialization.Formatters.Binary.BinaryFormatter() { Binder = new MapFileBinder() };
 						
 						try
 						{

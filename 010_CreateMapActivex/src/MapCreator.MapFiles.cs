@@ -514,6 +514,33 @@ namespace CreateMapActivex
             return ret;
         }
 
+        /// <summary>
+        /// Reads of map files (.TMF, also the old 2.0 format) admit only the types a map holds: the map
+        /// classes of both formats, their devices, the map picture, and the Hashtable and SortedLists that
+        /// hold them with what a SortedList keeps (its comparer, key and value lists); a file that names
+        /// any other type is refused as not a map.
+        /// </summary>
+        private sealed class MapFileBinder : SerializationBinder
+        {
+            private static readonly Type[] arrMapTypes = {
+                typeof(MapCollectionInfo), typeof(MapInfo), typeof(MapLinkInfo), typeof(CameraInfo), typeof(DoorReaderInfo),
+                typeof(Mivibex.Lib.Map.MapCollectionInfo), typeof(Mivibex.Lib.Map.MapInfo), typeof(Mivibex.Lib.Map.MapLinkInfo),
+                typeof(Mivibex.Lib.CamData.CameraInfo), typeof(Bitmap), typeof(System.Drawing.Imaging.Metafile),
+                typeof(Hashtable), typeof(SortedList), typeof(SortedList).GetNestedType("KeyList", System.Reflection.BindingFlags.NonPublic),
+                typeof(SortedList).GetNestedType("ValueList", System.Reflection.BindingFlags.NonPublic), typeof(Comparer),
+                typeof(System.Globalization.CompareInfo), typeof(System.Globalization.SortVersion), typeof(Guid) };
+
+            public override Type BindToType(string assemblyName, string typeName)
+            {
+                foreach (Type objType in arrMapTypes)
+                {
+                    if (objType.FullName == typeName)
+                        return objType;
+                }
+                throw new SerializationException("Not a map file type: " + typeName);
+            }
+        }
+
         #endregion File Functions
 
         #region Camera Tree View Funtions

@@ -216,7 +216,7 @@ namespace CreateMapActivex
                 objMapInfo = null;
                 picMap.Controls.Clear();
 
-                var binFormat = new System.Runtime.Serialization.Formatters.Binary.BinaryFormatter();
+                var binFormat = new System.Runtime.Serialization.Formatters.Binary.BinaryFormatter() { Binder = new MapFileBinder() };
 
                 try
                 {

@@ -6,6 +6,7 @@ using System.Drawing.Imaging;
 using System.IO;
 using System.Linq;
 using System.Reflection;
+using System.Runtime.Serialization;
 using System.Runtime.Serialization.Formatters.Binary;
 using System.Text;
 using System.Threading.Tasks;
@@ -320,6 +321,90 @@ namespace CSharp.Tests
             Label camera = DeviceLabel(Cam(nvr, 0));
             Assert.Equal(new Point(30, 40), camera.Location);
             Assert.Same(F<Image>("imgW_CAMERA"), camera.Image);
+        }
+
+        /// <summary>A type that no map holds; each one read back is counted.</summary>
+        [Serializable]
+        private class NotOfAMap : ISerializable
+        {
+            public static int Read;
+            public NotOfAMap() { }
+            private NotOfAMap(SerializationInfo info, StreamingContext context) { Read++; }
+            public void GetObjectData(SerializationInfo info, StreamingContext context) { }
+        }
+
+        /// <summary>A map file of the given version (2.1.0, or the old 2.0.0) whose map lists a NotOfAMap among its
+        /// devices.</summary>
+        private string MapHoldingAnotherType(string name, string version)
+        {
+            object collection;
+            if (version == "2.0.0")
+            {
+                Mivibex.Lib.Map.MapInfo oldMap = new Mivibex.Lib.Map.MapInfo();
+                oldMap.setMapIdentifier("other-1");
+                oldMap.setMap(new Bitmap(300, 200));
+                oldMap.setCameras(new SortedList { { "other", new NotOfAMap() } });
+                oldMap.setMapLinks(new SortedList());
+                Mivibex.Lib.Map.MapCollectionInfo oldCollection = new Mivibex.Lib.Map.MapCollectionInfo();
+                oldCollection.setMainMapId("other-1");
+                oldCollection.setMapList(new Hashtable { { "other-1", oldMap } });
+                collection = oldCollection;
+            }
+            else
+            {
+                LorlaTra.Map.MapInfo newMap = new LorlaTra.Map.MapInfo();
+                newMap.setMapIdentifier("other-1");
+                newMap.setMap(new Bitmap(300, 200));
+                newMap.setDevices(new SortedList { { "other", new NotOfAMap() } });
+                newMap.setMapLinks(new SortedList());
+                LorlaTra.Map.MapCollectionInfo newCollection = new LorlaTra.Map.MapCollectionInfo();
+                newCollection.setMainMapId("other-1");
+                newCollection.setMapList(new Hashtable { { "other-1", newMap } });
+                collection = newCollection;
+            }
+            string file = Path.Combine(dir, prefix + name);
+            using (FileStream stream = File.Create(file))
+            {
+                stream.Write(Encoding.ASCII.GetBytes(("MivibexClassLibrary:Version:" + version + ":").PadRight(100)), 0, 100);
+                new BinaryFormatter().Serialize(stream, collection);
+            }
+            return file;
+        }
+
+        /// <summary>Loading, converting and linking a map read only the types a map holds: a saved map with a camera,
+        /// a door reader and its device list read by the host loads, a file holding another type is refused.</summary>
+        [Fact]
+        public void MapFilesHoldingAnotherTypeAreRefused()
+        {
+            NotOfAMap.Read = 0;
+            NewMap();
+            Place(Cam(nvr, 0), 50, 60);
+            Place(Controller + "-1", 200, 100);
+            Assert.Equal(2, map.getCameras(map.getCurrentMapId()).Values.Count);
+            string saved = Path.Combine(dir, prefix + "saved.TMF");
+            Assert.True(map.saveMap(saved));
+            map.loadMap(saved);
+            Assert.True(map.isMapLoaded());
+            Assert.Equal(new Point(200, 100), DeviceLabel(Controller + "-1").Location);
+
+            map.loadMap(MapHoldingAnotherType("other.TMF", "2.1.0"));
+            Assert.False(map.isMapLoaded());
+            Assert.Equal("Not a Valid Map File(TMF)", boxes.Last());
+            string old = MapHoldingAnotherType("otherold.TMF", "2.0.0");
+            map.loadMap(old);
+            File.Delete((string)typeof(MapCreator).GetField("AppStartupPath", BindingFlags.NonPublic | BindingFlags.Static).GetValue(null) + "/CopyOfOldMaps/" + Path.GetFileName(old));
+            Assert.False(map.isMapLoaded());
+            Assert.Equal(0, NotOfAMap.Read);
+
+            map.loadMap(saved);
+            PictureBox pic = F<PictureBox>("picMap");
+            Point screen = pic.PointToScreen(new Point(300, 200));
+            Call("picMap_DragDrop", pic, new DragEventArgs(new DataObject(DataFormats.Bitmap, F<PictureBox>("picLink").Image), 0, screen.X, screen.Y, DragDropEffects.Copy, DragDropEffects.Copy));
+            Call("picMapLink_MouseDown", pic.Controls.OfType<PictureBox>().Single(), new MouseEventArgs(MouseButtons.Right, 1, 1, 1, 0));
+            files.Enqueue(MapHoldingAnotherType("linked.TMF", "2.1.0"));
+            Click("mnuLinkMap");
+            Assert.Contains("Not a map file type", boxes.Last());
+            Assert.Equal(0, NotOfAMap.Read);
         }
 
         [Fact]
