@@ -136,26 +136,26 @@ Public Class VZCGIControl
     ''' <returns>cgi response</returns>
     ''' <remarks>cgi response</remarks>
     Public Function doCameraUserAuth() As String
-        Dim lstrUrl As String = PelneMex.CommonLib.ProtocolPrefix & NVRIP & VZ_CGI_DIR & "doCameraUserAuth"
+        Dim lstrUrl As String = PROTOCOL & NVRIP & VZ_CGI_DIR & "doCameraUserAuth"
         doCameraUserAuth = makeHttpWaitRequest(lstrUrl)
     End Function
 
     Public Function getCamList() As String
-        Dim lstrUrl As String = PelneMex.CommonLib.ProtocolPrefix & NVRIP & VZ_CGI_DIR & "getCamList"
+        Dim lstrUrl As String = PROTOCOL & NVRIP & VZ_CGI_DIR & "getCamList"
         getCamList = makeHttpWaitRequest(lstrUrl)
     End Function
 
     ''' <summary>Delete specified camera.</summary>
     ''' <param name="psiCamIndex">Camera index (0 based).</param>
     Public Function deleteCamera(ByVal psiCamIndex As Short) As Boolean
-        Dim lstrUrl As String = PelneMex.CommonLib.ProtocolPrefix & NVRIP & "/admin-cgi/deleteCamera" & "?cameraIndex=" & psiCamIndex
+        Dim lstrUrl As String = PROTOCOL & NVRIP & "/admin-cgi/deleteCamera" & "?cameraIndex=" & psiCamIndex
         deleteCamera = makeHttpRequest(lstrUrl)
     End Function
 
     Public Function findFirstRecording(ByVal psiCamIndex As Short, ByVal psiMonth As Short, _
         ByVal psiDay As Short, ByVal piYear As Integer, ByVal psiStartHour As Short, _
         ByVal psiStartMin As Short, ByVal psiEndHour As Short, ByVal psiEndMin As Short) As String
-        Dim lstrUrl As String = PelneMex.CommonLib.ProtocolPrefix & NVRIP & VZ_CGI_DIR & "findFirstRec" & "?camIndex=" & psiCamIndex & _
+        Dim lstrUrl As String = PROTOCOL & NVRIP & VZ_CGI_DIR & "findFirstRec" & "?camIndex=" & psiCamIndex & _
                                 "&month=" & psiMonth & "&day=" & psiDay & "&year=" & piYear & _
                                 "&sh=" & psiStartHour & "&sm=" & psiStartMin & "&eh=" & _
                                 psiEndHour & "&em=" & psiEndMin
@@ -179,7 +179,7 @@ Public Class VZCGIControl
             Optional ByVal pstrDomain As String = "", _
             Optional ByVal pstrWins As String = "") As String
         If bEncrypted.Equals(True) Then
-            Dim lstrUrl As String = PelneMex.CommonLib.ProtocolPrefix & NVRIP & "/ssl-cgi/admin/setZerverStaticIP" & "?ipAddress=" & NVRIP _
+            Dim lstrUrl As String = PROTOCOL & NVRIP & "/ssl-cgi/admin/setZerverStaticIP" & "?ipAddress=" & NVRIP _
                                     & "&subnetMask=" & pstrSubnetMask & "&broadcast=" & pstrBroadcast _
                                     & "&gateway=" & pstrGateway & "&enabled=" & pstrEnabled
             If (pstrDns <> "") Then lstrUrl &= "&dns=" & pstrDns
@@ -196,7 +196,7 @@ Public Class VZCGIControl
     ''' <param name="psiFrameRate">Frame Rate.</param>
     ''' <param name="psiClientType">Client Type.</param>
     Public Function setFrameRate(ByVal psicamIndex As Short, ByVal psiFrameRate As Short, Optional ByVal psiClientType As Short = 0) As Boolean
-        Dim lstrUrl As String = PelneMex.CommonLib.ProtocolPrefix & NVRIP & "/vz-cgi/setFrameRate?camIndex=" & psicamIndex & "&frameRate=" & psiFrameRate & "&clientType=" & psiClientType
+        Dim lstrUrl As String = PROTOCOL & NVRIP & "/vz-cgi/setFrameRate?camIndex=" & psicamIndex & "&frameRate=" & psiFrameRate & "&clientType=" & psiClientType
         setFrameRate = makeHttpRequest(lstrUrl)
     End Function
     ''' <summary>Sets Frame Rate for camera or all cameras.</summary>
@@ -206,7 +206,7 @@ Public Class VZCGIControl
     ''' <param name="frameRateParam">Frame Rate Param Index.</param>
     ''' <param name="psiClientType">Client Type.</param>
     Public Function setFrameRate(ByVal allCams As Short, ByVal psicamIndex As Short, ByVal psiFrameRate As Short, ByVal frameRateParam As Short, Optional ByVal psiClientType As Short = 0) As Boolean
-        Dim lstrUrl As String = PelneMex.CommonLib.ProtocolPrefix & NVRIP & "/vz-cgi/setFrameRate" & "?"
+        Dim lstrUrl As String = PROTOCOL & NVRIP & "/vz-cgi/setFrameRate" & "?"
         If (allCams = 1) Then
             lstrUrl &= "allCams=" & allCams & "&clientType=" & psiClientType
         Else
@@ -230,7 +230,7 @@ Public Class VZCGIControl
     ''' <param name="psiRecordingRes">Recording Resolution.</param>
     ''' <param name="psiClientType">Client Type.</param>
     Public Function setRecordingResolution(ByVal psicamIndex As Short, ByVal psiRecordingRes As Short, Optional ByVal psiClientType As Short = 0) As String
-        Dim lstrUrl As String = PelneMex.CommonLib.ProtocolPrefix & NVRIP & "/vz-cgi/setRecordingRes?camIndex=" & psicamIndex & "&recordingRes=" & psiRecordingRes & "&clientType=" & psiClientType
+        Dim lstrUrl As String = PROTOCOL & NVRIP & "/vz-cgi/setRecordingRes?camIndex=" & psicamIndex & "&recordingRes=" & psiRecordingRes & "&clientType=" & psiClientType
         setRecordingResolution = makeCGICall(lstrUrl, psiClientType)
     End Function
 
@@ -239,37 +239,37 @@ Public Class VZCGIControl
     ''' <param name="psiRecordingRes">Recording Resolution.</param>
     ''' <param name="psiClientType">Client Type.</param>
     Public Function setAlertRecordingRes(ByVal psicamIndex As Short, ByVal psiRecordingRes As Short, Optional ByVal psiClientType As Short = 0) As String
-        Dim lstrUrl As String = PelneMex.CommonLib.ProtocolPrefix & NVRIP & "/vz-cgi/setAlertResAction?camIndex=" & psicamIndex & "&alertResolution=" & psiRecordingRes & "&clientType=" & psiClientType
+        Dim lstrUrl As String = PROTOCOL & NVRIP & "/vz-cgi/setAlertResAction?camIndex=" & psicamIndex & "&alertResolution=" & psiRecordingRes & "&clientType=" & psiClientType
         setAlertRecordingRes = makeCGICall(lstrUrl, psiClientType)
     End Function
 
     <DescriptionAttribute("Start continuous recording for camera")> _
     Public Function startRecording(ByVal psicamIndex As Short, Optional ByVal psiClientType As Short = 0) As String
-        Dim lstrUrl As String = PelneMex.CommonLib.ProtocolPrefix & NVRIP & "/vz-cgi/startRec" & "?camIndex=" & psicamIndex & "&clientType=" & psiClientType
+        Dim lstrUrl As String = PROTOCOL & NVRIP & "/vz-cgi/startRec" & "?camIndex=" & psicamIndex & "&clientType=" & psiClientType
         startRecording = makeCGICall(lstrUrl, psiClientType)
     End Function
 
     <DescriptionAttribute("Stop recording for camera")> _
     Public Function stopRecording(ByVal psicamindex As Short, Optional ByVal psiClientType As Short = 0) As String
-        Dim lstrUrl As String = PelneMex.CommonLib.ProtocolPrefix & NVRIP & "/vz-cgi/stopRec" & "?camIndex=" & psicamindex & "&clientType=" & psiClientType
+        Dim lstrUrl As String = PROTOCOL & NVRIP & "/vz-cgi/stopRec" & "?camIndex=" & psicamindex & "&clientType=" & psiClientType
         stopRecording = makeCGICall(lstrUrl, psiClientType)
     End Function
 
     <DescriptionAttribute("Start motion detection based recording ")> _
     Public Function startCamMDRecording(ByVal psicamindex As Short, Optional ByVal psiClientType As Short = 0) As String
-        Dim lstrUrl As String = PelneMex.CommonLib.ProtocolPrefix & NVRIP & "/vz-cgi/startCamMD" & "?camIndex=" & psicamindex & "&clientType=" & psiClientType
+        Dim lstrUrl As String = PROTOCOL & NVRIP & "/vz-cgi/startCamMD" & "?camIndex=" & psicamindex & "&clientType=" & psiClientType
         startCamMDRecording = makeCGICall(lstrUrl, psiClientType)
     End Function
 
     <DescriptionAttribute("Start continuous motion detection based recording (24x7, enhanced recording)")> _
     Public Function startContinuousMDRecording(ByVal psicamIndex As Short, Optional ByVal psiClientType As Short = 0) As String
-        Dim lstrUrl As String = PelneMex.CommonLib.ProtocolPrefix & NVRIP & "/vz-cgi/start247RecMD" & "?camIndex=" & psicamIndex & "&clientType= " & psiClientType
+        Dim lstrUrl As String = PROTOCOL & NVRIP & "/vz-cgi/start247RecMD" & "?camIndex=" & psicamIndex & "&clientType= " & psiClientType
         startContinuousMDRecording = makeCGICall(lstrUrl, psiClientType)
     End Function
 
     Public Function getLiveVideoUrl(ByVal psicamIndex As Short, ByVal psiViewFR As Short, ByVal psiWidth As Short, _
             ByVal psiHeight As Short, ByVal psiRemoveMargin As Short, ByVal psiRemoveRefresh As Short) As String
-        Dim lstrUrl As String = PelneMex.CommonLib.ProtocolPrefix & NVRIP & "/vz-cgi/singleCam" & "?camIndex=" & psicamIndex & _
+        Dim lstrUrl As String = PROTOCOL & NVRIP & "/vz-cgi/singleCam" & "?camIndex=" & psicamIndex & _
             "&viewFR=" & psiViewFR & "&width=" & psiWidth & _
             "&height=" & psiHeight & "&removeMargin=" & psiRemoveMargin & _
             "&removeRefresh=" & psiRemoveRefresh
@@ -277,40 +277,40 @@ Public Class VZCGIControl
     End Function
 
     Public Function getLiveMjpgUrl(ByVal psicamIndex As Short, ByVal psiViewFR As Short, ByVal pstrUID As String) As String
-        Dim lstrUrl As String = PelneMex.CommonLib.ProtocolPrefix & NVRIP & "/vz-cgi/livemjpg" & "?camIndex=" & psicamIndex & "&viewFR=" & psiViewFR & "&UID=" & pstrUID
+        Dim lstrUrl As String = PROTOCOL & NVRIP & "/vz-cgi/livemjpg" & "?camIndex=" & psicamIndex & "&viewFR=" & psiViewFR & "&UID=" & pstrUID
         getLiveMjpgUrl = lstrUrl
     End Function
 
     <DescriptionAttribute("call touchLiveUID CGI to keep the video feed alive - be default video stream gets killed every 5 minutes")> _
     Public Function doKeepVideoAlive(ByVal pstrUID As String) As String
-        Dim lstrUrl As String = PelneMex.CommonLib.ProtocolPrefix & NVRIP & "/vz-cgi/touchLiveUID" & "?UID=" & pstrUID
+        Dim lstrUrl As String = PROTOCOL & NVRIP & "/vz-cgi/touchLiveUID" & "?UID=" & pstrUID
         makeHttpRequest(lstrUrl)
         Return "TRUE"
     End Function
 
     <DescriptionAttribute("call discoverCameras cgi to automatically discover all cameras connected to the videozerver")> _
     Public Function discoverAllCams() As String
-        Dim lstrUrl As String = PelneMex.CommonLib.ProtocolPrefix & NVRIP & "/admin-cgi/discoverCameras"
+        Dim lstrUrl As String = PROTOCOL & NVRIP & "/admin-cgi/discoverCameras"
         makeHttpRequest(lstrUrl)
         Return "TRUE"
     End Function
 
     <DescriptionAttribute("Kill a CGI with specified UID running on the videozerver")> _
     Public Function killLiveMjpg(ByVal pstrUID As String) As String
-        Dim lstrUrl As String = PelneMex.CommonLib.ProtocolPrefix & NVRIP & "/vz-cgi/killLiveMjpg" + "?UID=" + pstrUID
+        Dim lstrUrl As String = PROTOCOL & NVRIP & "/vz-cgi/killLiveMjpg" + "?UID=" + pstrUID
         makeHttpRequest(lstrUrl)
         Return "TRUE"
     End Function
 
     <DescriptionAttribute("call getVZTime CGI to retrieve current time of video zerver")> _
     Public Function getZerverTime(ByVal piTimeFormat As Short) As String
-        Dim lstrUrl As String = PelneMex.CommonLib.ProtocolPrefix & NVRIP & "/vz-cgi/getVZTime" & "?format=" & piTimeFormat
+        Dim lstrUrl As String = PROTOCOL & NVRIP & "/vz-cgi/getVZTime" & "?format=" & piTimeFormat
         Return makeHttpWaitRequest(lstrUrl)
     End Function
 
     <DescriptionAttribute("call moveCamBy CGI to move the camera based on Pan and Tilt Parameters")> _
     Public Function moveCamera(ByVal psicamIndex As Short, ByVal piPan As Integer, ByVal piTilt As Integer, Optional ByVal psiClientType As Short = 0) As String
-        Dim lstrUrl As String = PelneMex.CommonLib.ProtocolPrefix & NVRIP & "/vz-cgi/moveCamBy" & "?camIndex=" & psicamIndex _
+        Dim lstrUrl As String = PROTOCOL & NVRIP & "/vz-cgi/moveCamBy" & "?camIndex=" & psicamIndex _
         & "&pan=" & piPan & "&tilt=" & piTilt & "&clientType=" & psiClientType
         If (psiClientType.Equals(NEEDRESPONSE)) Then
             moveCamera = makeHttpWaitRequest(lstrUrl)
@@ -321,7 +321,7 @@ Public Class VZCGIControl
     End Function
 
     Public Function moveCameraToCoord(ByVal psicamIndex As Short, ByVal piPan As Integer, ByVal piTilt As Integer, ByVal piZoom As Integer, Optional ByVal psiClientType As Short = 0) As String
-        Dim lstrUrl As String = PelneMex.CommonLib.ProtocolPrefix & NVRIP & "/vz-cgi/moveCamToCoord" & "?camIndex=" & psicamIndex _
+        Dim lstrUrl As String = PROTOCOL & NVRIP & "/vz-cgi/moveCamToCoord" & "?camIndex=" & psicamIndex _
         & "&pan=" & piPan & "&zoom=" & piZoom & "&tilt=" & piTilt & "&clientType=" & psiClientType
         If (psiClientType.Equals(NEEDRESPONSE)) Then
             moveCameraToCoord = makeHttpWaitRequest(lstrUrl)
@@ -333,7 +333,7 @@ Public Class VZCGIControl
 
     Public Function getQuickPlayUrl(ByVal psicamIndex As Short, Optional ByVal psiShowClose As Short = 0, Optional ByVal psiDoResize As Short = 0, _
             Optional ByVal psiShowSnapshot As Short = 0) As String
-        Dim lstrUrl As String = PelneMex.CommonLib.ProtocolPrefix & NVRIP & "/vz-cgi/quickPlay" & "?camIndex=" & psicamIndex & "&showClose=" & psiShowClose & _
+        Dim lstrUrl As String = PROTOCOL & NVRIP & "/vz-cgi/quickPlay" & "?camIndex=" & psicamIndex & "&showClose=" & psiShowClose & _
             "&doResize=" & psiDoResize & "&showSnapshot=" & psiShowSnapshot
         Return lstrUrl
     End Function
@@ -343,7 +343,7 @@ Public Class VZCGIControl
              ByVal psiStartHour As Short, ByVal psiStartMin As Short, ByVal psiEndHour As Short, ByVal psiEndMin As Short, _
              Optional ByVal psiShowClose As Short = 0, Optional ByVal psiDoResize As Short = 0, _
              Optional ByVal psiShowSnapshot As Short = 0) As String
-        Dim lstrUrl As String = PelneMex.CommonLib.ProtocolPrefix & "" & NVRIP & "/vz-cgi/imgSearchResults" & "?camIndex=" & psicamIndex & "&showClose=" & psiShowClose & _
+        Dim lstrUrl As String = PROTOCOL & "" & NVRIP & "/vz-cgi/imgSearchResults" & "?camIndex=" & psicamIndex & "&showClose=" & psiShowClose & _
             "&day=" & psiDay & "&month=" & psiMonth & _
             "&year=" & piYear & "&sh=" & psiStartHour & _
             "&sm=" & psiStartMin & "&eh=" & psiEndHour & _
@@ -352,41 +352,41 @@ Public Class VZCGIControl
         Return lstrUrl
     End Function
     Public Function setAlertResFPS(ByVal psicamIndex As Short) As Boolean
-        Dim lstrUrl As String = PelneMex.CommonLib.ProtocolPrefix & NVRIP & "/vz-cgi/setAlertResFPS?camIndex=" & psicamIndex
+        Dim lstrUrl As String = PROTOCOL & NVRIP & "/vz-cgi/setAlertResFPS?camIndex=" & psicamIndex
         makeHttpRequest(lstrUrl)
         setAlertResFPS = "TRUE"
     End Function
 
     <DescriptionAttribute("get the URL for showing Reflash Page")> _
     Public Function getReflashUrl(Optional ByVal psiShowMenu As Short = 0) As String
-        Dim lstrUrl As String = PelneMex.CommonLib.ProtocolPrefix & NVRIP & "/admin-cgi/reflash" & "?showMenu=" & psiShowMenu
+        Dim lstrUrl As String = PROTOCOL & NVRIP & "/admin-cgi/reflash" & "?showMenu=" & psiShowMenu
         Return lstrUrl
     End Function
 
     <DescriptionAttribute("get the URL for showing Recording Scheduler")> _
     Public Function getRecSchedulerUrl(Optional ByVal psiShowMenu As Short = 0) As String
-        Dim lstrUrl As String = PelneMex.CommonLib.ProtocolPrefix & NVRIP & "/vz-cgi/recScheduler" & "?showMenu=" & psiShowMenu
+        Dim lstrUrl As String = PROTOCOL & NVRIP & "/vz-cgi/recScheduler" & "?showMenu=" & psiShowMenu
         Return lstrUrl
     End Function
 
     <DescriptionAttribute("get the Version of the Zerver Firmware")> _
     Public Function getVersion() As String
-        Dim lstrUrl As String = PelneMex.CommonLib.ProtocolPrefix & NVRIP & "/cgi-bin/getVersion"
+        Dim lstrUrl As String = PROTOCOL & NVRIP & "/cgi-bin/getVersion"
         Return makeHttpWaitRequest(lstrUrl)
     End Function
 
     <DescriptionAttribute("get the URL for showing Motion Detection Page")> _
     Public Function getShowMotionDetUrl(ByVal psicamIndex As Short, Optional ByVal psiShowMenu As Short = 0, Optional ByVal psiRemoveMargin As Short = 0) As String
-        Dim lstrUrl As String = PelneMex.CommonLib.ProtocolPrefix & NVRIP & "/vz-cgi/showMotDet" & "?camIndex=" & psicamIndex & "&showMenu=" & psiShowMenu & "&removeMargin=" & psiRemoveMargin
+        Dim lstrUrl As String = PROTOCOL & NVRIP & "/vz-cgi/showMotDet" & "?camIndex=" & psicamIndex & "&showMenu=" & psiShowMenu & "&removeMargin=" & psiRemoveMargin
         Return lstrUrl
     End Function
 
     Public Function moveCamera(ByVal psicamIndex As Short, Optional ByVal pstrZsense As String = "", Optional ByVal pstrZdirection As String = "") As String
         Dim lstrUrl As String
         If pstrZsense = "" Then
-            lstrUrl = PelneMex.CommonLib.ProtocolPrefix & NVRIP & "/vz-cgi/camMove" & "?camIndex=" & psicamIndex & "&direction=" & pstrZdirection
+            lstrUrl = PROTOCOL & NVRIP & "/vz-cgi/camMove" & "?camIndex=" & psicamIndex & "&direction=" & pstrZdirection
         Else
-            lstrUrl = PelneMex.CommonLib.ProtocolPrefix & NVRIP & "/vz-cgi/camMove" & "?camIndex=" & psicamIndex & "&zsense=" & pstrZsense
+            lstrUrl = PROTOCOL & NVRIP & "/vz-cgi/camMove" & "?camIndex=" & psicamIndex & "&zsense=" & pstrZsense
         End If
         moveCamera = CStr(makeHttpRequest(lstrUrl))
     End Function
@@ -394,10 +394,10 @@ Public Class VZCGIControl
     Public Function startAxisMove(ByVal piCamIndex As Integer, ByVal strDir As String, ByVal speed As Integer) As Boolean
         Dim lstrURL As String
         If speed >= 0 Then
-            lstrURL = PelneMex.CommonLib.ProtocolPrefix & NVRIP & "/vz-cgi/startAxisContinuousMove?" _
+            lstrURL = PROTOCOL & NVRIP & "/vz-cgi/startAxisContinuousMove?" _
       & "camIndex=" & piCamIndex & "&direction=" & strDir & "&speed=" & speed
         Else
-            lstrURL = PelneMex.CommonLib.ProtocolPrefix & NVRIP & "/vz-cgi/startAxisContinuousMove?" _
+            lstrURL = PROTOCOL & NVRIP & "/vz-cgi/startAxisContinuousMove?" _
          & "camIndex=" & piCamIndex & "&direction=" & strDir
         End If
 
@@ -405,26 +405,26 @@ Public Class VZCGIControl
     End Function
 
     Public Function stopAxisMove(ByVal piCamIndex As Integer) As Boolean
-        Dim lstrURL As String = PelneMex.CommonLib.ProtocolPrefix & NVRIP & "/vz-cgi/stopAxisContinuousMove?" _
+        Dim lstrURL As String = PROTOCOL & NVRIP & "/vz-cgi/stopAxisContinuousMove?" _
       & "camIndex=" & piCamIndex
         Return makeHttpRequest(lstrURL)
     End Function
 
     Public Function setAxisMoveSpeed(ByVal piCamIndex As Integer, ByVal strPTZParam As String, ByVal speed As Integer) As Boolean
-        Dim lstrURL As String = PelneMex.CommonLib.ProtocolPrefix & NVRIP & "/vz-cgi/axisContinuousMoveSpeed?" _
+        Dim lstrURL As String = PROTOCOL & NVRIP & "/vz-cgi/axisContinuousMoveSpeed?" _
    & "camIndex=" & piCamIndex & "&opCode=set" & "&move=" & strPTZParam & "&speed=" & speed
         Return makeHttpRequest(lstrURL)
     End Function
 
     Public Function getAxisMoveSpeed(ByVal piCamIndex As Integer, ByVal strPTZParam As String) As String
-        Dim lstrURL As String = PelneMex.CommonLib.ProtocolPrefix & NVRIP & "/vz-cgi/axisContinuousMoveSpeed?" _
+        Dim lstrURL As String = PROTOCOL & NVRIP & "/vz-cgi/axisContinuousMoveSpeed?" _
   & "camIndex=" & piCamIndex & "&opCode=get" & "&move=" & strPTZParam
         Return makeHttpWaitRequest(lstrURL)
     End Function
 
     Public Function getSnapshotUrl(ByVal psicamIndex As Short, ByVal psiYear As Short, ByVal psiMonth As Short, _
          ByVal psiDay As Short, ByVal psiHour As Short, ByVal psiMin As Short, ByVal psiSecond As Short) As String
-        Dim lstrUrl As String = PelneMex.CommonLib.ProtocolPrefix & NVRIP & "/vz-cgi/snapshot" & "?camIndex=" & psicamIndex & _
+        Dim lstrUrl As String = PROTOCOL & NVRIP & "/vz-cgi/snapshot" & "?camIndex=" & psicamIndex & _
             "&year=" & psiYear & "&month=" & psiMonth & _
             "&day=" & psiDay & "&hour=" & psiHour & _
             "&min=" & psiMin & "&second=" & psiSecond
@@ -434,7 +434,7 @@ Public Class VZCGIControl
     <DescriptionAttribute("gets the Url for the CGI which returns a table of one second snap shots for the camera specified")> _
     Public Function getSnapshotTableUrl(ByVal psicamIndex As Short, ByVal psiYear As Short, ByVal psiMonth As Short, _
          ByVal psiDay As Short, ByVal psiHour As Short, ByVal psiMin As Short, ByVal psiSecond As Short) As String
-        Dim lstrUrl As String = PelneMex.CommonLib.ProtocolPrefix & NVRIP & "/vz-cgi/snapshotTable" & "?camIndex=" & psicamIndex & _
+        Dim lstrUrl As String = PROTOCOL & NVRIP & "/vz-cgi/snapshotTable" & "?camIndex=" & psicamIndex & _
             "&year=" & psiYear & "&month=" & psiMonth & _
             "&day=" & psiDay & "&hour=" & psiHour & _
             "&min=" & psiMin & "&second=" & psiSecond
@@ -443,7 +443,7 @@ Public Class VZCGIControl
 
     Public Function getZoomToFitUrl(ByVal psicamIndex As Short, ByVal psiX1 As Short, ByVal psiY1 As Short, ByVal psiX2 As Short, _
             ByVal psiY2 As Short, ByVal psiFrameWidth As Short, ByVal psiFrameHeight As Short) As String
-        Dim lstrUrl As String = PelneMex.CommonLib.ProtocolPrefix & NVRIP & "/vz-cgi/zoomtoFit" & "?camIndex=" & psicamIndex & _
+        Dim lstrUrl As String = PROTOCOL & NVRIP & "/vz-cgi/zoomtoFit" & "?camIndex=" & psicamIndex & _
             "&x1=" & psiX1 & "&y1=" & psiY1 & _
             "&x2=" & psiX2 & "&y2=" & psiY2 & _
             "&frameWidth=" & psiFrameWidth & "&frameHeight=" & psiFrameHeight
@@ -452,14 +452,14 @@ Public Class VZCGIControl
 
     <DescriptionAttribute("call cameraLockOut CGI to disallow access to the camera")> _
     Public Function cameraLockOut(ByVal psicamIndex As Short, ByVal psiLockout As Short, ByVal psiClientType As Short) As String
-        Dim lstrUrl As String = PelneMex.CommonLib.ProtocolPrefix & NVRIP & "/vz-cgi/cameraLockOut" & "?camIndex=" & psicamIndex & _
+        Dim lstrUrl As String = PROTOCOL & NVRIP & "/vz-cgi/cameraLockOut" & "?camIndex=" & psicamIndex & _
             "&lockout=" & psiLockout & "&clientType=" & psiClientType
         Return makeCGICall(lstrUrl, psiClientType)
     End Function
 
     <DescriptionAttribute("call setPresetRestoreTime CGI ")> _
     Public Function setPresetRestoreTime(ByVal psicamIndex As Short, ByVal psiPresetRestoreTime As Short, ByVal psiClientType As Short) As String
-        Dim lstrUrl As String = PelneMex.CommonLib.ProtocolPrefix & NVRIP & "/vz-cgi/setPresetRestoreTime" & "?camIndex=" & psicamIndex & _
+        Dim lstrUrl As String = PROTOCOL & NVRIP & "/vz-cgi/setPresetRestoreTime" & "?camIndex=" & psicamIndex & _
             "&presetRestoreTime=" & psiPresetRestoreTime & "&clientType=" & psiClientType
         Return makeCGICall(lstrUrl, psiClientType)
     End Function
@@ -467,7 +467,7 @@ Public Class VZCGIControl
     <DescriptionAttribute("call camAlertRRF CGI ")> _
     Public Function camAlertRRF(ByVal psicamIndex As Short, ByVal psiEnableHighRes As Short, ByVal psiEnableHighFPS As Short, _
             ByVal psiClientType As Short) As String
-        Dim lstrUrl As String = PelneMex.CommonLib.ProtocolPrefix & NVRIP & "/vz-cgi/camAlertRRF" & "?camIndex=" & psicamIndex & _
+        Dim lstrUrl As String = PROTOCOL & NVRIP & "/vz-cgi/camAlertRRF" & "?camIndex=" & psicamIndex & _
             "&enableHighRes=" & psiEnableHighRes & "&enableHighFPS=" & psiEnableHighFPS & _
             "&clientType=" & psiClientType
         Return makeCGICall(lstrUrl, psiClientType)
@@ -475,7 +475,7 @@ Public Class VZCGIControl
 
     <DescriptionAttribute("call isUserAdmin CGI ")> _
     Public Function isUserAdmin() As Boolean
-        Dim lstrUrl As String = PelneMex.CommonLib.ProtocolPrefix & NVRIP & "/vz-cgi/isUserAdmin" & "?username=" & strUserName & _
+        Dim lstrUrl As String = PROTOCOL & NVRIP & "/vz-cgi/isUserAdmin" & "?username=" & strUserName & _
             "&password =" & strPassword & ""
         If (makeHttpWaitRequest(lstrUrl).Equals("YES")) Then
             Return True
@@ -509,7 +509,7 @@ Public Class VZCGIControl
 
         Try
             trdZSLLiveVideoUID = lrndLiveVideoUIDGen.Next() + DateTime.UtcNow.TimeOfDay.TotalMilliseconds + piCamIndex
-            lstrUrl = PelneMex.CommonLib.ProtocolPrefix & NVRIP & "/vz-cgi/livemjpg" & "?camIndex=" & piCamIndex & "&viewFR=" & 5 & _
+            lstrUrl = PROTOCOL & NVRIP & "/vz-cgi/livemjpg" & "?camIndex=" & piCamIndex & "&viewFR=" & 5 & _
                 "&UID=" & trdZSLLiveVideoUID.ToString()
 
             lReq_fetchVideoThread = CType(HttpWebRequest.Create(lstrUrl), HttpWebRequest)
@@ -652,7 +652,7 @@ Public Class VZCGIControl
     <DescriptionAttribute("call currentSnapshot CGI and grab the current image from the camera")> _
     Public Function getCurrentSnapshot(ByVal piCamIndex As Integer) As System.Drawing.Image
         Dim lstrCurrentSnapshotUrl As String = ""
-        lstrCurrentSnapshotUrl = PelneMex.CommonLib.ProtocolPrefix + NVRIP + "/vz-cgi/currentSnapshot?camIndex=" & piCamIndex
+        lstrCurrentSnapshotUrl = PROTOCOL + NVRIP + "/vz-cgi/currentSnapshot?camIndex=" & piCamIndex
         Return getImageFromZerver(lstrCurrentSnapshotUrl)
     End Function
 
@@ -664,7 +664,7 @@ Public Class VZCGIControl
             Return Nothing
         End If
 
-        lstrSnapshotUrl = PelneMex.CommonLib.ProtocolPrefix & NVRIP & _
+        lstrSnapshotUrl = PROTOCOL & NVRIP & _
                         "/vz-cgi/snapshot?camIndex=" & _
                         piCamIndex & "&year=" & pdtTime.Year & "&month=" & pdtTime.Month & _
                         "&day=" & pdtTime.Day & "&hour=" & pdtTime.Hour & _
@@ -743,25 +743,25 @@ Public Class VZCGIControl
 
     <DescriptionAttribute("call gotoPreset CGI to move the PTZ camera to a specified preset")> _
     Public Function goToPreset(ByVal piCamIndex As Integer, ByVal piPresetIndex As Integer) As Boolean
-        Dim lstrUrl As String = PelneMex.CommonLib.ProtocolPrefix & NVRIP & "/vz-cgi/gotoPreset" & "?cameraIndex=" & piCamIndex & _
+        Dim lstrUrl As String = PROTOCOL & NVRIP & "/vz-cgi/gotoPreset" & "?cameraIndex=" & piCamIndex & _
          "&retPage=NONE&posnIndex=" & piPresetIndex
         goToPreset = makeHttpRequest(lstrUrl)
     End Function
 
     <DescriptionAttribute("call raiseAlarm CGI to raise a USERPANIC Alert")> _
     Public Function raiseAlarm(ByVal piCamIndex As Integer, ByVal pstrMessage As String) As Boolean
-        Dim lstrUrl As String = PelneMex.CommonLib.ProtocolPrefix & NVRIP & "/vz-cgi/raiseAlarm?" & "camIndex=" & piCamIndex & "&message=" & pstrMessage
+        Dim lstrUrl As String = PROTOCOL & NVRIP & "/vz-cgi/raiseAlarm?" & "camIndex=" & piCamIndex & "&message=" & pstrMessage
         raiseAlarm = makeHttpRequest(lstrUrl)
     End Function
 
     <DescriptionAttribute("call raiseAlarmVizionX CGI to raise a VIZIONX Alert")> _
     Public Function raiseAlarmVizionX(ByVal piCamIndex As Integer, ByVal pstrMessage As String, ByVal pstrDirection As String, ByVal pstrSpeed As String, ByVal piXPos As Integer, ByVal piYPos As Integer, Optional ByVal piWidth As Integer = 0, Optional ByVal piHeight As Integer = 0, Optional ByVal piPplCount As Integer = 0, Optional ByVal piEventType As Integer = -1) As Boolean
-        Dim lstrUrl As String = PelneMex.CommonLib.ProtocolPrefix & NVRIP & "/vz-cgi/raiseAlarmVizionX?" & "camIndex=" & piCamIndex & "&message=" & pstrMessage & "&direction=" & pstrDirection & "&speed=" & pstrSpeed & "&xPosition = " & piXPos & "&yPosition=" & piYPos & "&width=" & piWidth & "&height=" & piHeight & "&peopleCount=" & piPplCount & "&eventType=" & piEventType
+        Dim lstrUrl As String = PROTOCOL & NVRIP & "/vz-cgi/raiseAlarmVizionX?" & "camIndex=" & piCamIndex & "&message=" & pstrMessage & "&direction=" & pstrDirection & "&speed=" & pstrSpeed & "&xPosition = " & piXPos & "&yPosition=" & piYPos & "&width=" & piWidth & "&height=" & piHeight & "&peopleCount=" & piPplCount & "&eventType=" & piEventType
         raiseAlarmVizionX = makeHttpRequest(lstrUrl)
     End Function
 
     Public Function getLiveViewRTSP_URL(ByVal camIndex As Integer) As String
-        Dim lstrUrl As String = PelneMex.CommonLib.ProtocolPrefix & NVRIP & "/vz-cgi/getLiveViewRTSP_URL?" & "cameraIndex=" & camIndex
+        Dim lstrUrl As String = PROTOCOL & NVRIP & "/vz-cgi/getLiveViewRTSP_URL?" & "cameraIndex=" & camIndex
         getLiveViewRTSP_URL = makeHttpWaitRequest(lstrUrl)
     End Function
 

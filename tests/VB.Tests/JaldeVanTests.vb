@@ -78,7 +78,7 @@ Public Class JaldeVanTests
         Using nvr As NvrServer = New NvrServer(NvrServer.FreePort(), "admin", "pw").Start()
             Dim cgi = Connect(nvr)
             PelneMex.CommonLib.Encrypted(True)
-            Assert.Equal("https://" & nvr.Address & "/vz-cgi/livemjpg?camIndex=2&viewFR=5&UID=77", cgi.getLiveMjpgUrl(2S, 5S, "77"))
+            Assert.Equal("https://" & nvr.Address & "/vz-cgi/livemjpg?camIndex=2&viewFR=5&UID=77", New VZCGIControl(nvr.Address).getLiveMjpgUrl(2S, 5S, "77"))
             PelneMex.CommonLib.Encrypted(False)
             Dim t As DateTime = nvr.Now.AddMinutes(-2)
             Dim url = cgi.getSnapshotUrl(1S, CShort(t.Year), CShort(t.Month), CShort(t.Day), CShort(t.Hour), CShort(t.Minute), CShort(t.Second))
@@ -89,6 +89,20 @@ Public Class JaldeVanTests
                     Assert.Equal(352, img.Width)
                 End Using
             End Using
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub EncryptedCallsAndUrlsGoOverHttpsWhateverTheSharedProtocol()
+        Using nvr As NvrServer = New NvrServer(NvrServer.FreePort(), "admin", "pw").Start()
+            Dim cgi = Connect(nvr)
+            cgi.NVRIP = nvr.HttpsAddress
+            cgi.ENCRYPTED = True
+            Assert.Equal("https://" & nvr.HttpsAddress & "/vz-cgi/livemjpg?camIndex=2&viewFR=5&UID=77", cgi.getLiveMjpgUrl(2S, 5S, "77"))
+            Assert.StartsWith("NvrStandIn", cgi.getVersion())
+            Assert.True(cgi.setFrameRate(1S, 10S))
+            Assert.Equal(10, nvr.Camera(1).FrameRate)
+            Assert.NotNull(cgi.getCurrentSnapshot(1))
         End Using
     End Sub
 
@@ -136,6 +150,7 @@ Public Class JaldeVanTests
             Assert.Equal(4, CamLines(cgi).Length)
 
             Assert.StartsWith("Error", cgi.setZerverStaticIP("255.255.255.0", 0S, 0, "Y"c))
+            cgi.NVRIP = nvr.HttpsAddress
             cgi.ENCRYPTED = True
             Assert.Equal("TRUE", cgi.setZerverStaticIP("255.255.255.0", 0S, 0, "Y"c, "127.0.0.53"))
             Assert.Equal("255.255.255.0", nvr.Network("subnetMask"))
