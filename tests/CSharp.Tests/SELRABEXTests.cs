@@ -59,6 +59,29 @@ namespace CSharp.Tests
         }
 
         [Fact]
+        public void AnEncryptedConnectionSendsItsCommandsOverHttps()
+        {
+            using (var nvr = new NvrServer(NvrServer.FreePort(), "admin", "pw").Start())
+            {
+                var cam = nvr.Camera(0);
+                CommonLib.Encrypted(false);
+                var ptz = new VEPTZController();
+                ptz.ConnectPTZ(nvr.HttpsAddress, 0, "axis", CommonLib.EPtzType.Optical, "admin", "pw", CommonLib.VideoCodec.MPEG, null, true);
+                ptz.Move((int)PTZConsts.Direction.RIGHT, 80);
+                Assert.Equal("right", cam.Moving);
+                ptz.StopAll();
+                Assert.Equal("", cam.Moving);
+                ptz.SetPreset(3);
+                Assert.True(cam.Presets.ContainsKey(3));
+
+                ptz.ConnectPTZ(nvr.HttpsAddress, 0, "", CommonLib.EPtzType.Optical, "admin", "pw", CommonLib.VideoCodec.MPEG, null, true);
+                int pan = cam.Pan;
+                Do(ptz, CommonLib.PtzCmd.MoveLeft);
+                Assert.Equal(pan - 10, cam.Pan);
+            }
+        }
+
+        [Fact]
         public void SetPresetStoresThePositionOnTheNvrAndPresetReturnsToIt()
         {
             using (var nvr = new NvrServer(NvrServer.FreePort(), "admin", "pw").Start())

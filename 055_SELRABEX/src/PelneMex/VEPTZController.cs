@@ -140,10 +140,11 @@ namespace PelneMex
             mPTZType = PTZType;
             CameraBrand = Brand;
 
-			// A new CGI controller is created on every connect and takes the same credentials.
+			// A new CGI controller is created on every connect and takes the same credentials and protocol.
 			mObjCgiCtrl = new JaldeVan.VZCGIControl(mstrNVRIp);
 			mObjCgiCtrl.USERNAME = mstrUserName;
 			mObjCgiCtrl.PASSWORD = mstrPassword;
+			mObjCgiCtrl.ENCRYPTED = pbEncrypted;
 
             CurrVideoCodec = Codec;
 			this.Encrypted = pbEncrypted;
@@ -189,8 +190,7 @@ namespace PelneMex
 			{
 				this.pbEncrypted = value;
 
-				// The protocol prefix follows this flag. The CGI URL builders, however, read
-				// CommonLib.ProtocolPrefix.
+				// The protocol prefix follows this flag, and the CGI URL builders read it.
 				if(value.Equals(true))
 				{
 					this.msProtocolPrefix = VEPTZController.HTTPS;
@@ -489,11 +489,11 @@ namespace PelneMex
             // default.
             if (speed >= 0) //if speed is specified
             {
-				strUrl = CommonLib.ProtocolPrefix + mstrNVRIp + VZ_CGI_DIR +  "startAxisContinuousMove?camIndex=" + piCamIndex + "&direction=" + strDir + "&speed=" + speed;
+				strUrl = msProtocolPrefix + mstrNVRIp + VZ_CGI_DIR +  "startAxisContinuousMove?camIndex=" + piCamIndex + "&direction=" + strDir + "&speed=" + speed;
             }
             else
             {
-                strUrl = CommonLib.ProtocolPrefix + mstrNVRIp + VZ_CGI_DIR +  "startAxisContinuousMove?camIndex=" + piCamIndex + "&direction=" + strDir;
+                strUrl = msProtocolPrefix + mstrNVRIp + VZ_CGI_DIR +  "startAxisContinuousMove?camIndex=" + piCamIndex + "&direction=" + strDir;
             }
 
             return makeHttpRequest(strUrl);
@@ -510,7 +510,7 @@ namespace PelneMex
         {
 			// The direction is the one recorded by the last start, and it is empty before any
 			// start.
-			string strUrl = CommonLib.ProtocolPrefix + mstrNVRIp + VZ_CGI_DIR +  "stopAxisContinuousMove?camIndex=" + piCamIndex + "&direction=" + CurrMoveDir;
+			string strUrl = msProtocolPrefix + mstrNVRIp + VZ_CGI_DIR +  "stopAxisContinuousMove?camIndex=" + piCamIndex + "&direction=" + CurrMoveDir;
             return makeHttpRequest(strUrl);
         }
 
@@ -523,7 +523,7 @@ namespace PelneMex
 		[Description("call setPreset CGI to set specified preset for the PTZ camera") ]
         private bool setPreset(int piCamIndex, int piPresetIndex)
         {
-			string strUrl = CommonLib.ProtocolPrefix + mstrNVRIp + VZ_CGI_DIR + "setPreset?cameraIndex=" + piCamIndex + "&retPage=NONE&posnIndex=" + piPresetIndex;
+			string strUrl = msProtocolPrefix + mstrNVRIp + VZ_CGI_DIR + "setPreset?cameraIndex=" + piCamIndex + "&retPage=NONE&posnIndex=" + piPresetIndex;
             return makeHttpRequest(strUrl);
         }
 
