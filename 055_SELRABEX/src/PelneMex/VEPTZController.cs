@@ -948,15 +948,15 @@ namespace PelneMex
                             //if zerver node's name attribute matches the server path
                             if (currZerverNode.Attributes != null && currZerverNode.Attributes.Count > 0 && currZerverNode.Attributes[XMLATTRNAME].Value.Equals(mstrNVRIp))
                             {
-                                //get all camera nodes
-                                ObjCamNodes = currZerverNode.SelectNodes(XPATHCAMERA);
+                                //get the camera nodes of this server whose name is the connected camera's index
+                                ObjCamNodes = currZerverNode.SelectNodes(XMLCAMERA + "[@" + XMLATTRNAME + "='" + miCamIndex + "']");
                                 foreach (XmlNode currCamNode in ObjCamNodes)
                                 {
                                     //create a new hash table
                                     htDigPresets = new Hashtable();
 
                                     //get all preset nodes
-                                    objPresetNodes = currCamNode.SelectNodes(XPATHPRESET);
+                                    objPresetNodes = currCamNode.SelectNodes(XMLPRESET);
 
                                     foreach (XmlNode currPresetNode in objPresetNodes)
                                     {
