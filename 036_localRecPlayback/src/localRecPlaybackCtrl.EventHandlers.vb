@@ -234,9 +234,9 @@ Partial Public Class localRecPlaybackCtrl
                 Me.zbtnSearch.Enabled = False
                 Call BuildPlayListForBaseDir("*.mp4")
                 Me.zbtnStopSearch.Enabled = True
-                ' Playback starts only when the list has more than one track. With zero or one
-                ' track the search shows nothing.
-                If mPlayList.GetNumTracks > 1 Then
+                ' Playback starts only when the list has a track. With none the search shows
+                ' nothing.
+                If mPlayList.GetNumTracks > 0 Then
                     AccPlayback.SetPlayList(mPlayList)
                     ' The ACC player is given only the start time. The end time is passed only to
                     ' the MPEG player.
@@ -248,7 +248,7 @@ Partial Public Class localRecPlaybackCtrl
                 Me.zbtnSearch.Enabled = False
                 Call BuildPlayListForBaseDir("*.mp4")
                 Me.zbtnStopSearch.Enabled = True
-                If mPlayList.GetNumTracks > 1 Then
+                If mPlayList.GetNumTracks > 0 Then
                     ' init runs before setPlayList and showVideo, both here and in Play.
                     AdMpegVideoCtrl.init("", 0, "", "", "", "", False, False, PelneMex.CommonLib.PlayerMode.FromPlaylist, PelneMex.CommonLib.EPtzType.None)
                     AdMpegVideoCtrl.setPlayList(mPlayList)

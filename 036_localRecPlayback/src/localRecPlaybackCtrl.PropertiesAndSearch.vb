@@ -550,9 +550,8 @@ Partial Public Class localRecPlaybackCtrl
                 Select Case mCurrPlayerMode
                     Case ePlayerMode.ACC_Player
                         BuildPlayListForBaseDir("*.mp4")
-                        ' The playlist is handed to the player only when it holds more than one
-                        ' track.
-                        If mPlayList.GetNumTracks > 1 Then
+                        ' The playlist is handed to the player only when it holds a track.
+                        If mPlayList.GetNumTracks > 0 Then
                             AccPlayback.SetPlayList(mPlayList)
                             AccPlayback.StartPlayFromPlayList()
                         End If
@@ -565,7 +564,7 @@ Partial Public Class localRecPlaybackCtrl
 
                     Case ePlayerMode.MPEG_Player
                         BuildPlayListForBaseDir("*.mp4")
-                        If mPlayList.GetNumTracks > 1 Then
+                        If mPlayList.GetNumTracks > 0 Then
                             AdMpegVideoCtrl.init("", 0, "", "", "", "", False, False, PlayerMode.FromPlaylist, EPtzType.None)
                             AdMpegVideoCtrl.setPlayList(mPlayList)
                             AdMpegVideoCtrl.showVideo(PlayerMode.FromPlaylist, "", mPlayList, startDate_DT.Value, endDate_DT.Value, "", "")

@@ -466,6 +466,29 @@ Public Class localRecPlaybackTests
         End Using
     End Sub
 
+    ''' <summary>A tree of one clip: ISO mode plays it on load, and a search over it plays it.</summary>
+    <Fact>
+    Public Sub ASingleMpegRecordingPlaysInIsoModeAndFromASearch()
+        Using tree As New RecordingTree(),
+              form As Form = Show(New localRecPlayback.localRecPlaybackCtrl())
+            WriteClips(tree.Root, "m1", 0)
+            Dim ctrl = CType(form.Controls(0), localRecPlayback.localRecPlaybackCtrl)
+            Dim label As Control = Child(ctrl, "timeStamp_Txt")
+            ctrl.VIDEO_PATH = tree.Root
+            ctrl.ISO_PLAYBACK_MODE = True
+            ctrl.autoTraverseBaseFolder()
+            WaitFor(Function() label.Text.Contains("10:00:03"))
+            Click(ctrl, "zbtnStop")
+
+            ctrl.ISO_PLAYBACK_MODE = False
+            SetRange(ctrl, T0, T0.AddSeconds(10))
+            Click(ctrl, "zbtnSearch")
+            WaitFor(Function() label.Text.Contains("10:00:04"))
+            Click(ctrl, "zbtnStop")
+            Assert.Empty(tree.Messages)
+        End Using
+    End Sub
+
     ''' <summary>Clips of 6 s at 10:00:00 and 10:00:20. A search from inside the first plays it from its start with its own
     ''' seconds, then the next one; Play after Pause plays the list once more, as one playback. The seconds shown go up in
     ''' order.</summary>
