@@ -293,7 +293,7 @@ Partial Public Class localRecPlaybackCtrl
             updateTimeStampLabelForContainerMode(secondsFileName, False)
             ' If the file is missing, FileMode.Open throws. The empty catch below then skips this
             ' second without any message.
-            Dim iFileStream As New FileStream(secondsFileName, FileMode.Open)
+            Dim iFileStream As New FileStream(secondsFileName, FileMode.Open, FileAccess.Read)
             Dim recImgHdr As RecordedImageHeader
             Debug.WriteLine("recImgHdr = " & Marshal.SizeOf(recImgHdr))
             Debug.WriteLine("iFileStream.Length()=" & iFileStream.Length())

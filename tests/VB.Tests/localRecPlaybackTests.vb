@@ -423,6 +423,24 @@ Public Class localRecPlaybackTests
         End Using
     End Sub
 
+    ''' <summary>A second's container file that another reader has open for reading only, as a disc's files are: its
+    ''' frame is read and shown.</summary>
+    <Fact>
+    Public Sub ContainerModeReadsAContainerFileOpenForReadingElsewhere()
+        Using tree As New RecordingTree(),
+              form As Form = Show(New localRecPlayback.localRecPlaybackCtrl())
+            WriteContainer(tree.Root, T0, 200)
+            Dim ctrl = CType(form.Controls(0), localRecPlayback.localRecPlaybackCtrl)
+            ctrl.VIDEO_PATH = tree.Root.Replace("/", "\")
+            ctrl.ISO_PLAYBACK_MODE = True
+            Using reader As New FileStream(Path.Combine(tree.Root, "2026", "12", "15", "10", "00", "r00"), FileMode.Open, FileAccess.Read, FileShare.Read)
+                ctrl.autoTraverseBaseFolder()
+            End Using
+            Assert.InRange(Grey(ctrl), 192, 208)
+            Assert.Empty(tree.Messages)
+        End Using
+    End Sub
+
     ''' <summary>A recording tree root\yyyy\mm\dd\hh of copies of the test clip, named prefix-yyyy-MM-dd-HH_mm_ss.mp4 from the
     ''' given seconds after T0.</summary>
     Private Shared Sub WriteClips(ByVal root As String, ByVal prefix As String, ByVal ParamArray seconds() As Integer)
