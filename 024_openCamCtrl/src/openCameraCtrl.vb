@@ -2175,8 +2175,8 @@ Public Class openCameraCtrl
         Dim switchToLive As Boolean = False
         If enumBtnType.Equals(PelneMex.CommonLib.BtnType.LIVE) Then
             clearPlaybackControl()
-            setViewerType(TRIDENT_VIEWER_INDEX)
             CurrPlayerMode = PelneMex.CommonLib.PlayerMode.LIVE
+            setViewerType(TRIDENT_VIEWER_INDEX)
 
             showVideoOnMJPGActivex()
             switchToLive = True

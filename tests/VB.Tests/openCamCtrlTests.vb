@@ -98,14 +98,19 @@ Public Class openCamCtrlTests
             Init(ctl, nvr, CommonLib.VideoCodec.MJPEG, CommonLib.PlayerMode.Live)
             Assert.Equal(2S, ctl.getViewerType())
             Assert.True(ctl.IsInitialized)
+            ctl.setCurrTimeVisible(True)
             Init(ctl, nvr, CommonLib.VideoCodec.MJPEG, CommonLib.PlayerMode.RecVideo)
             Assert.Equal(3S, ctl.getViewerType())
             Assert.True(Part(ctl, "MJPGPlaybackCtrl").Visible)
+            Assert.False(Part(ctl, "PanelcurrTimeTxt").Visible)
 
+            ' The LIVE button brings back the NVR's clock hidden during playback.
             PlayRecorded(ctl, nvr)
             Press(ctl, "btnLiveVideo")
             Assert.Equal(CommonLib.PlayerMode.Live, ctl.CurrPlayerMode)
             Assert.Equal(2S, ctl.getViewerType())
+            Assert.True(Part(ctl, "PanelcurrTimeTxt").Visible)
+            WaitFor(Function() Part(ctl, "currTime_Txt").Text <> "")
             WaitFor(Function() ctl.getCurrentDispFrame() IsNot Nothing)
             Assert.Single(nvr.LiveUids)
 
