@@ -1979,6 +1979,7 @@ Public Class openCameraCtrl
 
         If mCamCodec = PelneMex.CommonLib.VideoCodec.MJPEG Then
             MJPGLiveVideoCtrl.stopLiveVideo()
+            CurrPlayerMode = PelneMex.CommonLib.PlayerMode.RecVideo
             setViewerType(PLAYBACK_VIEWER_INDEX)
             MJPGPlaybackCtrl.setEndTime(New DateTime(mCurrAlertRecYear, mCurrAlertRecMonth, mCurrAlertRecDay, _
                                                     mCurrAlertEndHr, mCurrAlertEndMin, 59))

@@ -373,6 +373,11 @@ Public Class openCamCtrlTests
             Assert.False(alert.Visible)
             Pause(1300)
             Assert.False(border.Visible)
+
+            ' The host switches back to live from the alert's video.
+            ctl.switchToLive()
+            Assert.Equal(2S, ctl.getViewerType())
+            WaitFor(Function() nvr.LiveUids.Count = 1)
         End Using
     End Sub
 
