@@ -203,28 +203,32 @@ namespace PelneMex.VideoControls
                     System.Drawing.Rectangle rcSource = new Rectangle(0, 0, 0, 0);
                     System.Drawing.Rectangle rcDest = new Rectangle(0, 0, 0, 0);
                     // When paused, no frames arrive, so the current buffer is redrawn here to show
-                    // a zoom or pan at once. With zero zoom both rectangles stay empty.
+                    // a zoom or pan at once. With zero zoom both rectangles stay empty. The display
+                    // thread swaps the buffer under lock(this), so it is drawn under the same lock.
                     if (PAUSE.Equals(true))
                     {
-                        if (CommonLib.EPtzType.Digital == PTZType && 0 < mfDZoomValue)
+                        lock (this)
                         {
+                            if (CommonLib.EPtzType.Digital == PTZType && 0 < mfDZoomValue)
+                            {
 
-                            rcSource.X = (int)mfDZoomRectTLX * mBMImageBuffer.Width / this.Width;
-                            rcSource.Y = (int)mfDZoomRectTLY * mBMImageBuffer.Height / iDrawAreaHeight;
-                            rcSource.Width = (int)mfDZoomRectWidth * mBMImageBuffer.Width / this.Width;
-                            rcSource.Height = (int)mfDZoomRectHeight * mBMImageBuffer.Height / iDrawAreaHeight;
+                                rcSource.X = (int)mfDZoomRectTLX * mBMImageBuffer.Width / this.Width;
+                                rcSource.Y = (int)mfDZoomRectTLY * mBMImageBuffer.Height / iDrawAreaHeight;
+                                rcSource.Width = (int)mfDZoomRectWidth * mBMImageBuffer.Width / this.Width;
+                                rcSource.Height = (int)mfDZoomRectHeight * mBMImageBuffer.Height / iDrawAreaHeight;
 
-                            rcDest.X = 0;
-                            rcDest.Y = 0;
-                            rcDest.Width = this.Width;
-                            rcDest.Height = iDrawAreaHeight;
-                        }
+                                rcDest.X = 0;
+                                rcDest.Y = 0;
+                                rcDest.Width = this.Width;
+                                rcDest.Height = iDrawAreaHeight;
+                            }
 
-                        mGVideoGraphics.DrawImage(mBMImageBuffer, rcDest, rcSource, GraphicsUnit.Pixel);
-                        if (SHOWLIVEVIDEO.Equals(false) && mPicThumbNail != null && mGThumbnailGraphics != null && CommonLib.EPtzType.Digital == PTZType)
-                        {
-                            mGThumbnailGraphics.DrawImage(mBMImageBuffer, new Rectangle(0, 0, mPicThumbNail.Width, mPicThumbNail.Height));
-                            mGThumbnailGraphics.DrawRectangle(mPThumbnailMarkRectPen, mfThumbnailMarkTLX, mfThumbnailMarkTLY, mfThumbnailMarkBRX - mfThumbnailMarkTLX, mfThumbnailMarkBRY - mfThumbnailMarkTLY);
+                            mGVideoGraphics.DrawImage(mBMImageBuffer, rcDest, rcSource, GraphicsUnit.Pixel);
+                            if (SHOWLIVEVIDEO.Equals(false) && mPicThumbNail != null && mGThumbnailGraphics != null && CommonLib.EPtzType.Digital == PTZType)
+                            {
+                                mGThumbnailGraphics.DrawImage(mBMImageBuffer, new Rectangle(0, 0, mPicThumbNail.Width, mPicThumbNail.Height));
+                                mGThumbnailGraphics.DrawRectangle(mPThumbnailMarkRectPen, mfThumbnailMarkTLX, mfThumbnailMarkTLY, mfThumbnailMarkBRX - mfThumbnailMarkTLX, mfThumbnailMarkBRY - mfThumbnailMarkTLY);
+                            }
                         }
                     }
                 }

@@ -927,41 +927,46 @@ namespace PelneMex.VideoControls
                         {
                             if (PelneMex.CommonLib.EPtzType.Digital == PTZType)
                             {
-                                Rectangle rectSrcCopy;
-                                Rectangle rectDestCopy;
-                                rectSrcCopy = new Rectangle(0, 0, 0, 0);
-                                rectDestCopy = new Rectangle(0, 0, 0, 0);
-                                // With no zoom, both rectangles stay empty, so nothing is copied
-                                // from the buffer.
-                                if (0 < mfDZoomValue)
+                                // The display thread swaps the buffer under lock(this), so it is
+                                // drawn under the same lock.
+                                lock (this)
                                 {
-                                    //set for dragging selection area for second display
-                                    rectSrcCopy.X = ((int)mfDZoomRectTLX * mBMImageBuffer.Width) / this.Width;
-                                    rectSrcCopy.Y = ((int)mfDZoomRectTLY * mBMImageBuffer.Height) / iDrawAreaHeight;
-                                    rectSrcCopy.Width = ((int)mfDZoomRectWidth * mBMImageBuffer.Width) / this.Width;
-                                    rectSrcCopy.Height = ((int)mfDZoomRectHeight * mBMImageBuffer.Height) / iDrawAreaHeight;
-                                    rectDestCopy.X = 0;
-                                    rectDestCopy.Y = 0;
-                                    rectDestCopy.Width = this.Width;
-                                    rectDestCopy.Height = iDrawAreaHeight;
-                                }
-                                mGVideoGraphics.DrawImage(mBMImageBuffer, rectDestCopy, rectSrcCopy, GraphicsUnit.Pixel);
-
-                                    int iTLX, iTLY, iBRX, iBRY;
-                                    // The corners are ordered so the rectangle draws correctly for
-                                    // a drag in any direction.
-                                    iTLX = (miDragStartX < miDragEndX) ? miDragStartX : miDragEndX;
-                                    iTLY = (miDragStartY < miDragEndY) ? miDragStartY : miDragEndY;
-                                    iBRX = (miDragStartX > miDragEndX) ? miDragStartX : miDragEndX;
-                                    iBRY = (miDragStartY > miDragEndY) ? miDragStartY : miDragEndY;
-                                    mGVideoGraphics.DrawRectangle(mPDragRectPen, iTLX, iTLY, iBRX - iTLX, iBRY - iTLY);
-
-                                    //When non-Live Stream, the thumbnail should be visible.
-                                    if (SHOWLIVEVIDEO.Equals(false) && mPicThumbNail != null && mGThumbnailGraphics != null)
+                                    Rectangle rectSrcCopy;
+                                    Rectangle rectDestCopy;
+                                    rectSrcCopy = new Rectangle(0, 0, 0, 0);
+                                    rectDestCopy = new Rectangle(0, 0, 0, 0);
+                                    // With no zoom, both rectangles stay empty, so nothing is copied
+                                    // from the buffer.
+                                    if (0 < mfDZoomValue)
                                     {
-                                        mGThumbnailGraphics.DrawImage(mBMImageBuffer, 0, 0, mPicThumbNail.Width, mPicThumbNail.Height);
-                                        mGThumbnailGraphics.DrawRectangle(mPThumbnailMarkRectPen, mfThumbnailMarkTLX, mfThumbnailMarkTLY, mfThumbnailMarkBRX - mfThumbnailMarkTLX, mfThumbnailMarkBRY - mfThumbnailMarkTLY);
+                                        //set for dragging selection area for second display
+                                        rectSrcCopy.X = ((int)mfDZoomRectTLX * mBMImageBuffer.Width) / this.Width;
+                                        rectSrcCopy.Y = ((int)mfDZoomRectTLY * mBMImageBuffer.Height) / iDrawAreaHeight;
+                                        rectSrcCopy.Width = ((int)mfDZoomRectWidth * mBMImageBuffer.Width) / this.Width;
+                                        rectSrcCopy.Height = ((int)mfDZoomRectHeight * mBMImageBuffer.Height) / iDrawAreaHeight;
+                                        rectDestCopy.X = 0;
+                                        rectDestCopy.Y = 0;
+                                        rectDestCopy.Width = this.Width;
+                                        rectDestCopy.Height = iDrawAreaHeight;
                                     }
+                                    mGVideoGraphics.DrawImage(mBMImageBuffer, rectDestCopy, rectSrcCopy, GraphicsUnit.Pixel);
+
+                                        int iTLX, iTLY, iBRX, iBRY;
+                                        // The corners are ordered so the rectangle draws correctly for
+                                        // a drag in any direction.
+                                        iTLX = (miDragStartX < miDragEndX) ? miDragStartX : miDragEndX;
+                                        iTLY = (miDragStartY < miDragEndY) ? miDragStartY : miDragEndY;
+                                        iBRX = (miDragStartX > miDragEndX) ? miDragStartX : miDragEndX;
+                                        iBRY = (miDragStartY > miDragEndY) ? miDragStartY : miDragEndY;
+                                        mGVideoGraphics.DrawRectangle(mPDragRectPen, iTLX, iTLY, iBRX - iTLX, iBRY - iTLY);
+
+                                        //When non-Live Stream, the thumbnail should be visible.
+                                        if (SHOWLIVEVIDEO.Equals(false) && mPicThumbNail != null && mGThumbnailGraphics != null)
+                                        {
+                                            mGThumbnailGraphics.DrawImage(mBMImageBuffer, 0, 0, mPicThumbNail.Width, mPicThumbNail.Height);
+                                            mGThumbnailGraphics.DrawRectangle(mPThumbnailMarkRectPen, mfThumbnailMarkTLX, mfThumbnailMarkTLY, mfThumbnailMarkBRX - mfThumbnailMarkTLX, mfThumbnailMarkBRY - mfThumbnailMarkTLY);
+                                        }
+                                }
                               
                             }
                         }
