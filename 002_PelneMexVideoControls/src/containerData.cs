@@ -207,7 +207,6 @@ namespace PelneMex.VideoControls
             /*StartPtr = Offset in Seconds from start
              * bForward varaible indicates if seek is forward or backward
             */
-            bFetchComplete = false;
             bSeekForward = bForward;
             // A pointer preset by the manager is used once and then reset here. Otherwise the
             // pointer is placed just outside the buffer on the side reads will start from.
@@ -237,6 +236,9 @@ namespace PelneMex.VideoControls
                 mTFetchThread.Join();
             }
             mAbortContainerFetch = false;
+            // Cleared only after the join: the previous thread marks its own fetch complete as it
+            // ends, which must not count for this one.
+            bFetchComplete = false;
 
             // A span lying wholly before second 0 (for example startPtr -10 with BUFFERSIZE 5)
             // starts no thread. bFetchComplete then stays false, and readers wait for this

@@ -264,6 +264,31 @@ namespace CSharp.Tests
         }
 
         [Fact]
+        public void AContainerFetchedAgainWhileItFillsIsCompleteOnlyWhenTheNewFetchIs()
+        {
+            using (var form = new Form())
+            {
+                var player = Show(form, 1, CommonLib.PlayerMode.FromFile);
+                var seconds = Seconds(player);
+                player.showVideo(CommonLib.PlayerMode.FromFile, Clip(new DateTime(2020, 5, 17, 13, 45, 0)), null, DateTime.Now, DateTime.Now, "", "");
+                WaitFor(() => Count(seconds) >= 1);
+                player.PAUSE = true;
+                const BindingFlags inside = BindingFlags.NonPublic | BindingFlags.Instance;
+                object manager = typeof(ADMpegVideo).GetField("mobjContainerMgr", inside).GetValue(player);
+                object container = ((System.Collections.Hashtable)manager.GetType().GetField("htContainers", inside).GetValue(manager))[0];
+                MethodInfo fetch = container.GetType().GetMethod("fetchVideo", inside);
+                PropertyInfo complete = container.GetType().GetProperty("IsFetchComplete");
+                fetch.Invoke(container, new object[] { 0, true });
+                // Fetched again before the first fetch has filled it: the first one's end does not count for the second.
+                fetch.Invoke(container, new object[] { 0, true });
+                Assert.False((bool)complete.GetValue(container));
+                WaitFor(() => (bool)complete.GetValue(container));
+                player.PAUSE = false;
+                player.stopPlayback();
+            }
+        }
+
+        [Fact]
         public void SyncPlaybackShowsEachSecondOnlyWhenReleased()
         {
             using (var form = new Form())
