@@ -1875,30 +1875,39 @@ namespace PelneMex.VideoControls
                         }
 
                         bRetryLimitReached = false;
-                        // The print button is disabled by stopVideo, so it is enabled again here
-                        // for the new stream.
-                        btnPrint.Enabled = true;//since it will be disabled during previous stop
-                        mbWasPreviouslyStarted = true;
-                        showStatus("Connecting...", true);
-
-                        switch (CurrVideoCodec)
+                        // The buttons and the ACC ActiveX control belong to the UI thread, so the
+                        // stream is started there, as showStatus does, while this thread waits.
+                        MethodInvoker startStream = delegate
                         {
-                            case VideoCodec.MPEG:
-                                adMpegCtrl.playLiveVideo(ConnStr);
-                                break;
-                            case VideoCodec.ACC:
-                                ACCLiveVideoCtrl.AddCamera(ConnStr, iPort, 0, 0,
-                                    (short)this.ACCLiveVideoCtrl.Width,
-                                    (short)this.ACCLiveVideoCtrl.Height, 60,
-                                    100, 100);
+                            // The print button is disabled by stopVideo, so it is enabled again here
+                            // for the new stream.
+                            btnPrint.Enabled = true;//since it will be disabled during previous stop
+                            mbWasPreviouslyStarted = true;
+                            showStatus("Connecting...", true);
 
-                                // DirectDraw is turned off before the overlay text is set.
-                                ACCLiveVideoCtrl.DirectDraw = 0;
-                                ACCLiveVideoCtrl.SetVirtualMonitorText(0, CameraName);
-                                this.BackColor = Color.Black;
-                                break;
-                        }
-                        showStatus("", false);
+                            switch (CurrVideoCodec)
+                            {
+                                case VideoCodec.MPEG:
+                                    adMpegCtrl.playLiveVideo(ConnStr);
+                                    break;
+                                case VideoCodec.ACC:
+                                    ACCLiveVideoCtrl.AddCamera(ConnStr, iPort, 0, 0,
+                                        (short)this.ACCLiveVideoCtrl.Width,
+                                        (short)this.ACCLiveVideoCtrl.Height, 60,
+                                        100, 100);
+
+                                    // DirectDraw is turned off before the overlay text is set.
+                                    ACCLiveVideoCtrl.DirectDraw = 0;
+                                    ACCLiveVideoCtrl.SetVirtualMonitorText(0, CameraName);
+                                    this.BackColor = Color.Black;
+                                    break;
+                            }
+                            showStatus("", false);
+                        };
+                        if (InvokeRequired)
+                            Invoke(startStream);
+                        else
+                            startStream();
                     }
                     else
                         showStatus("Error displaying " + CurrVideoCodec.ToString() + " Live Video: Cannot connect to port on NVR");
@@ -1908,21 +1917,34 @@ namespace PelneMex.VideoControls
                 else
                     showStatus("Error displaying " + CurrVideoCodec.ToString() + " Live Video: No NVR Set");
 
-                // The toolbar panels are reset on every path, including the error paths above.
-                if (mbShowToolbar)
+                // The toolbar panels are reset, on the UI thread, on every path but the Unauthorized
+                // returns above, including the other error paths.
+                MethodInvoker resetToolbar = delegate
                 {
-                    panelPTZRecControls.Visible = true;
-                    panelPBToolBar.Visible = false;
-                }
+                    if (mbShowToolbar)
+                    {
+                        panelPTZRecControls.Visible = true;
+                        panelPBToolBar.Visible = false;
+                    }
+                    else
+                    {
+                        panelPTZRecControls.Visible = false;
+                        panelPBToolBar.Visible = false;
+                    }
+                };
+                if (InvokeRequired)
+                    Invoke(resetToolbar);
                 else
-                {
-                    panelPTZRecControls.Visible = false;
-                    panelPBToolBar.Visible = false;
-                }
+                    resetToolbar();
             }
             catch (ThreadAbortException)
             {
                 //thread abort for live video cleanly
+            }
+            catch (Exception ex)
+            {
+                // Nothing above this thread would catch it, and the process would end.
+                CommonLib.logError(ModuleName, "playLiveVideoThread", ex);
             }
         }
 

@@ -91,6 +91,26 @@ namespace CSharp.Tests
         }
 
         [Fact]
+        public void LiveVideoSetsTheViewsButtonsAndToolbarOnTheUiThread()
+        {
+            using (var h = new Host())
+            {
+                var threads = new List<int>();
+                EventHandler seen = (s, e) => { lock (threads) threads.Add(System.Threading.Thread.CurrentThread.ManagedThreadId); };
+                h.Field<Control>("btnPrint").EnabledChanged += seen;
+                h.Field<Control>("panelPTZRecControls").VisibleChanged += seen;
+                h.Init(CommonLib.VideoCodec.MPEG, CommonLib.PlayerMode.Live);
+                h.View.playVideo(CommonLib.PlayerMode.Live);
+                Assert.True(h.Wait(() => h.Field<Control>("btnPrint").Enabled && h.Status == ""), "status " + h.Status);
+                lock (threads)
+                {
+                    Assert.NotEmpty(threads);
+                    Assert.All(threads, t => Assert.Equal(System.Threading.Thread.CurrentThread.ManagedThreadId, t));
+                }
+            }
+        }
+
+        [Fact]
         public void LiveAccDrawsTheCameraInTheActiveXViewAndReportsADroppedConnection()
         {
             using (var h = new Host())
