@@ -738,9 +738,9 @@ namespace PelneMex.VideoControls
 
         ~BelmeTra()
         {
-            // The finalizer runs on the finalizer thread and calls stopVideo, which touches
-            // WinForms controls.
-            stopVideo();
+            // The finalizer thread must not touch WinForms or ActiveX controls, so only what
+            // Dispose(false) releases is released here; stopVideo runs on an explicit Dispose.
+            Dispose(false);
         }
 
         //Applies the digital PTZ position to the mpeg control
