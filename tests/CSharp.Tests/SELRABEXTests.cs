@@ -166,25 +166,7 @@ namespace CSharp.Tests
         }
 
         [Fact]
-        public void DigitalPresetsOfAnotherNvrInTheSameFileAreNotRead()
-        {
-            string file = Path.GetTempFileName();
-            try
-            {
-                var ptz = new VEPTZController();
-                ptz.createDigiPresetXmlFile(file);
-                ptz.AddPresetInXmlFile(file, new DigitalPreset("10.0.0.5", "Gate", 0, 3, 640, 480, 100, 320, 240, 160, 0, 33, 1, 95, 47), false);
-                ptz.AddPresetInXmlFile(file, new DigitalPreset("10.0.0.6", "Yard", 0, 4, 640, 480, 50, 426.5f, 320, 10, 20, 3, 5, 88, 67), false);
-                var presets = new Hashtable();
-                ptz.ConnectPTZ("10.0.0.5", 0, "", CommonLib.EPtzType.Optical, "admin", "pw", CommonLib.VideoCodec.MJPEG, null, false);
-                Assert.True(ptz.readDigitalPresets(ref presets, file));
-                Assert.Equal(new object[] { 3 }, presets.Keys.Cast<object>());
-            }
-            finally { File.Delete(file); }
-        }
-
-        [Fact]
-        public void EachCameraReadsItsOwnDigitalPresetsWhenTwoCamerasShareAPresetNumber()
+        public void EachCameraReadsOnlyItsOwnDigitalPresetsWhenTheFileHoldsOtherCamerasAndNvrs()
         {
             string file = Path.GetTempFileName();
             // The message box of a failed read is closed, so that the read returns.
@@ -197,11 +179,13 @@ namespace CSharp.Tests
                 ptz.createDigiPresetXmlFile(file);
                 ptz.AddPresetInXmlFile(file, new DigitalPreset("10.0.0.5", "Gate", 0, 3, 640, 480, 100, 320, 240, 160, 0, 33, 1, 95, 47), false);
                 ptz.AddPresetInXmlFile(file, new DigitalPreset("10.0.0.5", "Yard", 1, 3, 640, 480, 50, 426.5f, 320, 10, 20, 3, 5, 88, 67), false);
+                ptz.AddPresetInXmlFile(file, new DigitalPreset("10.0.0.6", "Yard", 0, 4, 640, 480, 50, 426.5f, 320, 10, 20, 3, 5, 88, 67), false);
                 foreach (var cam in new[] { 0, 1 })
                 {
                     var presets = new Hashtable();
                     ptz.ConnectPTZ("10.0.0.5", cam, "", CommonLib.EPtzType.Optical, "admin", "pw", CommonLib.VideoCodec.MJPEG, null, false);
                     Assert.True(ptz.readDigitalPresets(ref presets, file));
+                    Assert.Equal(new object[] { 3 }, presets.Keys.Cast<object>());
                     Assert.Equal(cam == 0 ? 100f : 50f, ((DigitalPreset)presets[3]).mfDigPreDZoomValue);
                 }
             }
