@@ -1511,9 +1511,7 @@ namespace com.mivibex.BeltaLin
 	        Args[1] = new Intel.UPNP.UPnPArgument("password", (object)password);
 	        Args[2] = new Intel.UPNP.UPnPArgument("channelNumber", (object)channelNumber);
 	        Args[3] = new Intel.UPNP.UPnPArgument("doorUnitNumber", (object)doorUnitNumber);
-	        // The output slot here is named "returnVal", while most other actions name it
-	        // "return". The name must match what the device declares for this action.
-	        Args[4] = new Intel.UPNP.UPnPArgument("returnVal", (object)"");
+	        Args[4] = new Intel.UPNP.UPnPArgument("return", (object)"");
 	        Args[5] = new Intel.UPNP.UPnPArgument("info0", (object)"");
 	        Args[6] = new Intel.UPNP.UPnPArgument("info1", (object)"");
 

@@ -28,6 +28,8 @@ namespace AccessControllers
         {
             public string Name, Mode;
             public bool Online;
+            /// <summary>What a model 400 answers for the reader's last access (set by a test or example).</summary>
+            public string LastAccess = "";
         }
 
         public readonly string Model, Serial, User, Password, DeviceType, Udn;
@@ -76,6 +78,7 @@ namespace AccessControllers
                 string[] door = { "user", "password", "channelNumber", "doorUnitNumber", "doorNumber" };
                 actions["getAllDoorUnitInfo"] = new[] { channel, new[] { "return" }.Concat(Infos(8)).ToArray() };
                 actions["getReaderInfo"] = new[] { new[] { "user", "password", "channelNumber", "doorUnitNumber" }, new[] { "return", "info0", "info1" } };
+                actions["getReaderLastAccessInfo"] = actions["getReaderInfo"];
                 foreach (string a in new[] { "openDoor", "openDoorSteady", "closeDoorSteady", "resetDoorSteady" })
                     actions[a] = new[] { door, new[] { "return" } };
                 foreach (string a in new[] { "openAllDoors", "openAllDoorsSteady", "closeAllDoorsSteady", "resetAllDoorsSteady" })
@@ -341,7 +344,7 @@ namespace AccessControllers
             return output;
         }
 
-        /// <summary>Model 400: "OK" plus door-unit and reader infos; door commands answer the controller's status text.</summary>
+        /// <summary>Model 400: "OK" plus door-unit and reader infos (and the readers' last access); door commands answer the controller's status text.</summary>
         private Dictionary<string, string> Answer400(string action, Dictionary<string, string> input)
         {
             Dictionary<string, string> output = new Dictionary<string, string>();
@@ -358,12 +361,13 @@ namespace AccessControllers
             bool oneUnit = input.ContainsKey("doorUnitNumber");
             if (status == null && oneUnit && !(int.TryParse(Get(input, "doorUnitNumber"), out unit) && unit >= 0 && unit < units)) status = "DU IS NOT AVAILABLE";
             int.TryParse(Get(input, "doorUnitNumber"), out unit);
-            if (action == "getReaderInfo")
+            if (action == "getReaderInfo" || action == "getReaderLastAccessInfo")
             {
                 for (int r = 0; r < 2; r++)
                 {
                     Reader reader = status == null && 2 * unit + r < Readers.Count ? Readers[2 * unit + r] : null;
-                    output["info" + r] = reader == null ? "" : reader.Name + "," + (reader.Online ? "RUNNING" : "STOPPED") + "," + reader.Mode;
+                    output["info" + r] = reader == null ? "" : action == "getReaderLastAccessInfo" ? reader.LastAccess
+                        : reader.Name + "," + (reader.Online ? "RUNNING" : "STOPPED") + "," + reader.Mode;
                 }
                 output["return"] = status ?? "OK";
                 return output;
