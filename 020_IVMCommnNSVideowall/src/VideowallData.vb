@@ -109,10 +109,10 @@ Public Class camGrpRecIVM
     Public Function addCameraToGroup(ByRef cameraRecord As camRecIVM,
                                      ByRef slotNum As String)
         Try
-            mNUM_CAMERAS = mNUM_CAMERAS + 1
             ' Add throws if this slot key is already present or is Nothing, and the error goes to
-            ' a message box.
+            ' a message box; the camera is then not counted.
             mALL_CAMERA_DETAILS.Add(slotNum, cameraRecord)
+            mNUM_CAMERAS = mNUM_CAMERAS + 1
         Catch ex As Exception
             System.Windows.Forms.MessageBox.Show(Err.Number, Err.Description)
         End Try

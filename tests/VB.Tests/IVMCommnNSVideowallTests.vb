@@ -28,6 +28,13 @@ Public Class IVMCommnNSVideowallTests
     <Fact>
     Public Sub CameraGroupKeepsItsSlotsAndWritesItsLine()
         Dim grp = Lobby()
+        ' A camera added to a filled slot is refused (its message box is closed) and not counted.
+        Using closer As New System.Windows.Forms.Timer With {.Interval = 50}
+            AddHandler closer.Tick, Sub() Array.ForEach(System.Windows.Forms.Application.OpenForms.Cast(Of System.Windows.Forms.Form)().Where(Function(f) f.Modal).ToArray(), Sub(f) f.Close())
+            closer.Start()
+            grp.addCameraToGroup(Cam("1", "Hall"), "1")
+        End Using
+        Assert.Equal(2S, grp.mNUM_CAMERAS)
         Assert.Equal(2S, grp.getNumSlotsFilled())
         Assert.Equal("Desk", grp.getCameraDetailsBySlotNumAsString("1").mCAMERA_NAME)
         Assert.Equal("Desk", grp.getCameraDetailsBySlotNumAsPosition(1S).mCAMERA_NAME)
