@@ -475,8 +475,8 @@ Public Class VZCGIControl
 
     <DescriptionAttribute("call isUserAdmin CGI ")> _
     Public Function isUserAdmin() As Boolean
-        Dim lstrUrl As String = PROTOCOL & NVRIP & "/vz-cgi/isUserAdmin" & "?username=" & strUserName & _
-            "&password =" & strPassword & ""
+        Dim lstrUrl As String = PROTOCOL & NVRIP & "/vz-cgi/isUserAdmin" & "?username=" & System.Web.HttpUtility.UrlEncode(strUserName) & _
+            "&password=" & System.Web.HttpUtility.UrlEncode(strPassword) & ""
         If (makeHttpWaitRequest(lstrUrl).Equals("YES")) Then
             Return True
         Else

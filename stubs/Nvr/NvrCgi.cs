@@ -66,7 +66,7 @@ namespace NvrStandIn
         void GetVersion(NvrRequest r) { r.Reply("NvrStandIn " + GetType().Assembly.GetName().Version); }
 
         [Cgi("/vz-cgi/isUserAdmin")]
-        void IsUserAdmin(NvrRequest r) { r.Reply(r.Query("username") == User ? "YES" : "NO"); }
+        void IsUserAdmin(NvrRequest r) { r.Reply(r.Query("username") == User && r.Query("password") == Password ? "YES" : "NO"); }
 
         /// <summary>Camera N's live stream, served by Rtsp.cs, after a status word and a colon as 003 BelmeTra reads the
         /// reply (it drops what precedes the first colon, and a reply that starts with FAILURE is an error).</summary>

@@ -124,6 +124,9 @@ Public Class JaldeVanTests
             Assert.StartsWith("FAILURE", wrong.doCameraUserAuth())
             Assert.False(wrong.isUserAdmin())
         End Using
+        Using nvr As NvrServer = New NvrServer(NvrServer.FreePort(), "admin", "p&w+1").Start()
+            Assert.True(Connect(nvr, "p&w+1").isUserAdmin())
+        End Using
     End Sub
 
     <Fact>
