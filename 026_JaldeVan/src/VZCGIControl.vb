@@ -750,13 +750,13 @@ Public Class VZCGIControl
 
     <DescriptionAttribute("call raiseAlarm CGI to raise a USERPANIC Alert")> _
     Public Function raiseAlarm(ByVal piCamIndex As Integer, ByVal pstrMessage As String) As Boolean
-        Dim lstrUrl As String = PROTOCOL & NVRIP & "/vz-cgi/raiseAlarm?" & "camIndex=" & piCamIndex & "&message=" & pstrMessage
+        Dim lstrUrl As String = PROTOCOL & NVRIP & "/vz-cgi/raiseAlarm?" & "camIndex=" & piCamIndex & "&message=" & System.Web.HttpUtility.UrlEncode(pstrMessage)
         raiseAlarm = makeHttpRequest(lstrUrl)
     End Function
 
     <DescriptionAttribute("call raiseAlarmVizionX CGI to raise a VIZIONX Alert")> _
     Public Function raiseAlarmVizionX(ByVal piCamIndex As Integer, ByVal pstrMessage As String, ByVal pstrDirection As String, ByVal pstrSpeed As String, ByVal piXPos As Integer, ByVal piYPos As Integer, Optional ByVal piWidth As Integer = 0, Optional ByVal piHeight As Integer = 0, Optional ByVal piPplCount As Integer = 0, Optional ByVal piEventType As Integer = -1) As Boolean
-        Dim lstrUrl As String = PROTOCOL & NVRIP & "/vz-cgi/raiseAlarmVizionX?" & "camIndex=" & piCamIndex & "&message=" & pstrMessage & "&direction=" & pstrDirection & "&speed=" & pstrSpeed & "&xPosition = " & piXPos & "&yPosition=" & piYPos & "&width=" & piWidth & "&height=" & piHeight & "&peopleCount=" & piPplCount & "&eventType=" & piEventType
+        Dim lstrUrl As String = PROTOCOL & NVRIP & "/vz-cgi/raiseAlarmVizionX?" & "camIndex=" & piCamIndex & "&message=" & System.Web.HttpUtility.UrlEncode(pstrMessage) & "&direction=" & pstrDirection & "&speed=" & pstrSpeed & "&xPosition=" & piXPos & "&yPosition=" & piYPos & "&width=" & piWidth & "&height=" & piHeight & "&peopleCount=" & piPplCount & "&eventType=" & piEventType
         raiseAlarmVizionX = makeHttpRequest(lstrUrl)
     End Function
 

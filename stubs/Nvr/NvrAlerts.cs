@@ -101,7 +101,7 @@ namespace NvrStandIn
             if (r.Camera == null) { r.Fail(404, "FAILURE: no such camera"); return; }
             string what = string.Join(" ", new[] { r.Query("message"), r.Query("direction"), r.Query("speed") }.Where(s => !string.IsNullOrEmpty(s)));
             Publish(r.Camera.Index, AlertLine("VIZIONX", r.Camera.Index, what, User,
-                r.Int("xPosition", r.Int("xPosition ", 0)), r.Int("yPosition", 0), r.Int("peopleCount", 0)));
+                r.Int("xPosition", 0), r.Int("yPosition", 0), r.Int("peopleCount", 0)));
             r.Reply("TRUE");
         }
     }

@@ -165,6 +165,9 @@ Public Class JaldeVanTests
             cgi.killLiveMjpg("u1")
             Assert.False(nvr.LiveUids.ContainsKey("u1"))
 
+            Dim raw = WebRequest.Create("http://" & nvr.Address & "/vz-cgi/receiveAlerts?camIndex=2")
+            raw.Credentials = New NetworkCredential("admin", "pw")
+            Dim lines As New StreamReader(raw.GetResponse().GetResponseStream())
             Dim got As New List(Of VZAlert)
             Dim rx As New AlertReceiver(nvr.Address, New Short() {2}, "admin", "pw")
             AddHandler rx.AlertReceived, Sub(a)
@@ -175,20 +178,26 @@ Public Class JaldeVanTests
             rx.startAlerts(False)
             Try
                 For i = 1 To 200
-                    If nvr.AlertListeners > 0 Then Exit For
+                    If nvr.AlertListeners > 1 Then Exit For
                     Thread.Sleep(50)
                 Next
                 Assert.True(cgi.raiseAlarm(2, "Door forced"))
-                Assert.True(cgi.raiseAlarmVizionX(2, "Car", "north", "30", 100, 200))
+                Assert.True(cgi.raiseAlarmVizionX(2, "Car & van", "north", "30", 100, 200))
                 Assert.False(cgi.raiseAlarm(9, "none"))
                 For i = 1 To 200
                     If got.Count >= 2 Then Exit For
                     Thread.Sleep(50)
                 Next
                 Assert.Equal("USERPANIC from admin: Door forced", got(0).getDescription())
-                Assert.Equal("VIZIONX Alert: Car north 30", got(1).getDescription())
+                Assert.Equal("VIZIONX Alert: Car & van north 30", got(1).getDescription())
+                Dim line As String
+                Do
+                    line = lines.ReadLine()
+                Loop Until line.Contains(",VIZIONX:")
+                Assert.EndsWith(":100:200:0", line)   ' x, y and people count
             Finally
                 rx.stopAlerts()
+                lines.Dispose()
             End Try
         End Using
     End Sub
