@@ -548,6 +548,8 @@ Public Class VZCGIControl
 
                 While Not (lsiBoundaryFoundFlag = NEEDRESPONSE)
                     liBytesRead = lstrm_fetchVideoThread.Read(bytImgEncodeBytes, 0, bytImgEncodeBytes.Length)
+                    'If no data was read the stream has ended
+                    If liBytesRead <= 0 Then Return Nothing
                     Try
                         Array.Copy(bytImgEncodeBytes, 0, bytAsciChar, liReadIndex, liBytesRead)
                     Catch ex As ArgumentException
@@ -612,7 +614,9 @@ Public Class VZCGIControl
                 End Try
 
                 While RemainLenToBeCopy > 0
-                    lTotalBytesRead = lTotalBytesRead + lstrm_fetchVideoThread.Read(lDataImageBytes, lTotalBytesRead, RemainLenToBeCopy)
+                    liBytesRead = lstrm_fetchVideoThread.Read(lDataImageBytes, lTotalBytesRead, RemainLenToBeCopy)
+                    If liBytesRead <= 0 Then Return Nothing
+                    lTotalBytesRead = lTotalBytesRead + liBytesRead
                     RemainLenToBeCopy = lImgDataLength - lTotalBytesRead
                 End While
 

@@ -18,6 +18,37 @@ Public Class JaldeVanTests
         Return cgi
     End Function
 
+    Private Class LiveCgi
+        Inherits VZCGIControl
+        Public Sub New(ByVal address As String)
+            MyBase.New(address)
+            USERNAME = "admin"
+            PASSWORD = "pw"
+        End Sub
+        Public Function LiveImage(ByVal camIndex As Integer) As Image
+            Return getLiveJpegImage(camIndex)
+        End Function
+    End Class
+
+    ''' <summary>Answers one request with a live MJPEG stream that ends after body, as when the NVR goes down; its address.</summary>
+    Private Shared Function EndingStream(ByVal body As String) As String
+        Dim l As New Sockets.TcpListener(IPAddress.Loopback, 0)
+        l.Start()
+        Dim t As New Thread(Sub()
+                                Using c = l.AcceptTcpClient(), s = c.GetStream()
+                                    Dim r As New StreamReader(s)
+                                    While r.ReadLine() <> ""
+                                    End While
+                                    Dim b = System.Text.Encoding.ASCII.GetBytes("HTTP/1.0 200 OK" & vbCrLf & "Content-Type: multipart/x-mixed-replace; boundary=myboundary" & vbCrLf & vbCrLf & body)
+                                    s.Write(b, 0, b.Length)
+                                End Using
+                                l.Stop()
+                            End Sub)
+        t.IsBackground = True
+        t.Start()
+        Return "127.0.0.1:" & CType(l.LocalEndpoint, IPEndPoint).Port
+    End Function
+
     Private Shared Function CamLines(ByVal cgi As VZCGIControl) As String()
         Return cgi.getCamList().Split(New Char() {ControlChars.Lf}, StringSplitOptions.RemoveEmptyEntries)
     End Function
@@ -127,6 +158,18 @@ Public Class JaldeVanTests
         Using nvr As NvrServer = New NvrServer(NvrServer.FreePort(), "admin", "p&w+1").Start()
             Assert.True(Connect(nvr, "p&w+1").isUserAdmin())
         End Using
+    End Sub
+
+    <Fact>
+    Public Sub LiveImageOfAStreamThatEndsBeforeItsFrameIsNothing()
+        Dim part = "--myboundary" & vbCrLf & "Content-Type: image/jpeg" & vbCrLf
+        For Each body In New String() {part, part & "Content-Length: 5000" & vbCrLf & vbCrLf & New String("x"c, 100)}
+            PelneMex.CommonLib.Encrypted(False)
+            Dim cgi As New LiveCgi(EndingStream(body))
+            Dim read = Tasks.Task.Run(Function() cgi.LiveImage(0))
+            Assert.True(read.Wait(10000))
+            Assert.Null(read.Result)
+        Next
     End Sub
 
     <Fact>
