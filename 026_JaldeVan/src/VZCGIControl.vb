@@ -648,6 +648,13 @@ Public Class VZCGIControl
         Catch ex_UL_LiveImg3 As Exception
             showError("getLiveJpegImage", ex_UL_LiveImg3)
             Return Nothing
+        Finally
+            If Not lReq_fetchVideoThread Is Nothing Then
+                lReq_fetchVideoThread.Abort()
+            End If
+            If Not lRes_fetchVideoThread Is Nothing Then
+                lRes_fetchVideoThread.Close()
+            End If
         End Try
 
         Return Nothing

@@ -161,6 +161,21 @@ Public Class JaldeVanTests
     End Sub
 
     <Fact>
+    Public Sub LiveImageIsTheCamerasFrameAndItsStreamIsClosed()
+        Using nvr As NvrServer = New NvrServer(NvrServer.FreePort(), "admin", "pw").Start()
+            PelneMex.CommonLib.Encrypted(False)
+            Using img = New LiveCgi(nvr.Address).LiveImage(0)
+                Assert.Equal(New Size(352, 240), img.Size)
+            End Using
+            For i = 1 To 100
+                If nvr.LiveUids.IsEmpty Then Exit For
+                Thread.Sleep(50)
+            Next
+            Assert.Empty(nvr.LiveUids)   ' the NVR's stream ended with the call
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub LiveImageOfAStreamThatEndsBeforeItsFrameIsNothing()
         Dim part = "--myboundary" & vbCrLf & "Content-Type: image/jpeg" & vbCrLf
         For Each body In New String() {part, part & "Content-Length: 5000" & vbCrLf & vbCrLf & New String("x"c, 100)}
