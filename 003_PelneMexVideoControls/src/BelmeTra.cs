@@ -3055,7 +3055,10 @@ namespace PelneMex.VideoControls
                         adMpegCtrl.FORWARD = true;
                     }
                     else if (bIsAcc)
+                    {
+                        ACCPlaybackCtrl.PlayForward();
                         cmbSpeed.SelectedIndex = iSpeedIndex;
+                    }
                     break;
                 case PlaybackCmd.Rewind:
                     if (bIsMpeg)

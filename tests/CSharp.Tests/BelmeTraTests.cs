@@ -214,6 +214,9 @@ namespace CSharp.Tests
                     h.View.issuePlaybackCommand(CommonLib.PlaybackCmd.Rewind, CommonLib.PlaybackSpeed.Speed2x);
                     Assert.False(h.View.IsForward());
                     Assert.Equal(ACCPlaybackUIWrapperCtrl.ACCPlaybackUIWrapperCtrl.ePlayback_Speeds.Rev2X, player.getSpeed());
+                    h.View.issuePlaybackCommand(CommonLib.PlaybackCmd.FastFwd, CommonLib.PlaybackSpeed.Speed4x);
+                    Assert.True(h.View.IsForward());
+                    Assert.Equal(ACCPlaybackUIWrapperCtrl.ACCPlaybackUIWrapperCtrl.ePlayback_Speeds.Fwd4X, player.getSpeed());
                 }
                 finally
                 {
