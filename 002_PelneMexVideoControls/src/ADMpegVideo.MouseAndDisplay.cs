@@ -892,25 +892,44 @@ namespace PelneMex.VideoControls
         }
         
         /// <summary>
-        /// Runs on its own thread and cycles the bar in steps of 5, going back to 0 at 95, so Value
-        /// never goes past 100. It ends when the flag is cleared or the thread is aborted.
+        /// Runs on its own thread and has the UI thread cycle the bar in steps of 5, going back to 0
+        /// at 95, so Value never goes past 100. It ends when the flag is cleared or the thread is aborted.
         /// </summary>
         private void connectionProgressUpdate()
         {            
-            mPBConnectionProgress.Value = 0;
-            mPBConnectionProgress.BringToFront();
+            // The bar belongs to the UI thread, so it is set there, as showStatus does, without
+            // waiting. The control is asked, not the bar: the hidden bar may have no window, and
+            // Mono then answers false for it.
+            Action<MethodInvoker> onUiThread = delegate(MethodInvoker set)
+            {
+                if (this.InvokeRequired)
+                    this.BeginInvoke(set);
+                else
+                    set();
+            };
+            onUiThread(delegate
+            {
+                mPBConnectionProgress.Value = 0;
+                mPBConnectionProgress.BringToFront();
+            });
             while (mbShowProgressUpdate.Equals(true))
             {                
-                if (95 <= mPBConnectionProgress.Value)
+                onUiThread(delegate
                 {
-                    mPBConnectionProgress.Value = 0;
-                }
-                mPBConnectionProgress.Value += 5;
+                    if (95 <= mPBConnectionProgress.Value)
+                    {
+                        mPBConnectionProgress.Value = 0;
+                    }
+                    mPBConnectionProgress.Value += 5;
+                });
                 Thread.Sleep(PTZINTERVAL);
             }
-            mPBConnectionProgress.Visible = false;
-            mPBConnectionProgress.Enabled = false;
-            mPBConnectionProgress.SendToBack();
+            onUiThread(delegate
+            {
+                mPBConnectionProgress.Visible = false;
+                mPBConnectionProgress.Enabled = false;
+                mPBConnectionProgress.SendToBack();
+            });
         }
         private void startConnectionProgressThread()
         {

@@ -469,5 +469,22 @@ namespace CSharp.Tests
                 Assert.False(player.FORWARD);
             }
         }
+
+        [Fact]
+        public void TheConnectionProgressBarIsSetOnTheUiThread()
+        {
+            using (var form = new Form())
+            {
+                var player = Show(form, 1, CommonLib.PlayerMode.Live);
+                var bar = Part<ProgressBar>(player, "mPBConnectionProgress");
+                int ui = Thread.CurrentThread.ManagedThreadId, setOn = 0;
+                bar.EnabledChanged += (s, e) => setOn = Thread.CurrentThread.ManagedThreadId;
+                typeof(ADMpegVideo).GetMethod("startConnectionProgressThread", BindingFlags.NonPublic | BindingFlags.Instance).Invoke(player, null);
+                WaitFor(() => bar.Value > 0);
+                typeof(ADMpegVideo).GetField("mbShowProgressUpdate", BindingFlags.NonPublic | BindingFlags.Instance).SetValue(player, false);
+                WaitFor(() => !bar.Enabled, 3000);
+                Assert.Equal(ui, setOn);
+            }
+        }
     }
 }
