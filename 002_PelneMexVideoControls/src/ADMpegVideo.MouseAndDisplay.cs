@@ -912,24 +912,31 @@ namespace PelneMex.VideoControls
                 mPBConnectionProgress.Value = 0;
                 mPBConnectionProgress.BringToFront();
             });
-            while (mbShowProgressUpdate.Equals(true))
-            {                
+            try
+            {
+                while (mbShowProgressUpdate.Equals(true))
+                {                
+                    onUiThread(delegate
+                    {
+                        if (95 <= mPBConnectionProgress.Value)
+                        {
+                            mPBConnectionProgress.Value = 0;
+                        }
+                        mPBConnectionProgress.Value += 5;
+                    });
+                    Thread.Sleep(PTZINTERVAL);
+                }
+            }
+            finally
+            {
+                // The bar is put away also when stopConnectionProgressThread aborts this thread.
                 onUiThread(delegate
                 {
-                    if (95 <= mPBConnectionProgress.Value)
-                    {
-                        mPBConnectionProgress.Value = 0;
-                    }
-                    mPBConnectionProgress.Value += 5;
+                    mPBConnectionProgress.Visible = false;
+                    mPBConnectionProgress.Enabled = false;
+                    mPBConnectionProgress.SendToBack();
                 });
-                Thread.Sleep(PTZINTERVAL);
             }
-            onUiThread(delegate
-            {
-                mPBConnectionProgress.Visible = false;
-                mPBConnectionProgress.Enabled = false;
-                mPBConnectionProgress.SendToBack();
-            });
         }
         private void startConnectionProgressThread()
         {

@@ -471,7 +471,7 @@ namespace CSharp.Tests
         }
 
         [Fact]
-        public void TheConnectionProgressBarIsSetOnTheUiThread()
+        public void TheConnectionProgressBarIsSetOnTheUiThreadAndPutBackWhenStopped()
         {
             using (var form = new Form())
             {
@@ -479,11 +479,18 @@ namespace CSharp.Tests
                 var bar = Part<ProgressBar>(player, "mPBConnectionProgress");
                 int ui = Thread.CurrentThread.ManagedThreadId, setOn = 0;
                 bar.EnabledChanged += (s, e) => setOn = Thread.CurrentThread.ManagedThreadId;
-                typeof(ADMpegVideo).GetMethod("startConnectionProgressThread", BindingFlags.NonPublic | BindingFlags.Instance).Invoke(player, null);
+                Action<string> call = name => typeof(ADMpegVideo).GetMethod(name, BindingFlags.NonPublic | BindingFlags.Instance).Invoke(player, null);
+                call("startConnectionProgressThread");
                 WaitFor(() => bar.Value > 0);
                 typeof(ADMpegVideo).GetField("mbShowProgressUpdate", BindingFlags.NonPublic | BindingFlags.Instance).SetValue(player, false);
                 WaitFor(() => !bar.Enabled, 3000);
                 Assert.Equal(ui, setOn);
+
+                // Stopped while its thread sleeps, the bar goes behind the picture again.
+                call("startConnectionProgressThread");
+                WaitFor(() => player.Controls.GetChildIndex(bar) == 0);
+                call("stopConnectionProgressThread");
+                WaitFor(() => player.Controls.GetChildIndex(bar) == player.Controls.Count - 1, 3000);
             }
         }
     }
