@@ -1308,13 +1308,16 @@ namespace PelneMex.VideoControls
                         VideoFrame videoFrame = new VideoFrame(timebase, frmBmpClone);
                         // Live frames are capped at two queued frames. Newer frames are not queued
                         // while the queue is full.
-                        if (mVideoFrameQueue.Count < VIDEO_FRAME_QUEUE_MAX_FRAMES)
+                        lock (mVideoFrameQueue)
                         {
-                            mVideoFrameQueue.Enqueue(videoFrame);
-                        }
-                        else
-                        {
-                            frmBmpClone.Dispose();
+                            if (mVideoFrameQueue.Count < VIDEO_FRAME_QUEUE_MAX_FRAMES)
+                            {
+                                mVideoFrameQueue.Enqueue(videoFrame);
+                            }
+                            else
+                            {
+                                frmBmpClone.Dispose();
+                            }
                         }
                         if (bDisplayVideo)
                         {
