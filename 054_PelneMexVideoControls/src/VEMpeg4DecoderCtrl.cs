@@ -1323,6 +1323,8 @@ namespace PelneMex.VideoControls
                         {
                             lock (mLocker)
                             {
+                                // A frame the display has not drawn is replaced by the newer one.
+                                mDisplayFrameBitmap.Dispose();
                                 mDisplayFrameBitmap = frmBmp.Clone() as Bitmap;
                                 mIsDisplayFrameAvailable = true;
                                 Monitor.PulseAll(mLocker);

@@ -234,6 +234,29 @@ namespace CSharp.Tests
         }
 
         [Fact]
+        public void DisplayOffReleasesTheLiveFramesItDoesNotDraw()
+        {
+            using (Form host = new Form())
+            {
+                VEMpeg4DecoderCtrl d = new VEMpeg4DecoderCtrl();
+                host.Controls.Add(d);
+                host.Show();
+                d.init(true, RegPath);
+                d.Controls["txtBoxLiveURL"].Text = nvr.Url;
+                ((Button)d.Controls["btnDisplay"]).PerformClick();
+                ((Button)d.Controls["btnPlay"]).PerformClick();
+                FieldInfo shown = typeof(VEMpeg4DecoderCtrl).GetField("mDisplayFrameBitmap", BindingFlags.NonPublic | BindingFlags.Instance);
+                Assert.True(RtspNvr.WaitFor(() => d.DecodedFrameCtr > 5));
+                Bitmap undrawn = (Bitmap)shown.GetValue(d);
+                bool replaced = RtspNvr.WaitFor(() => shown.GetValue(d) != undrawn);
+                d.stopDecoding();
+                Assert.True(replaced);
+                // Replaced by the next frame, the undrawn one is disposed.
+                Assert.Throws<ArgumentException>(() => undrawn.Width);
+            }
+        }
+
+        [Fact]
         public void PauseAndResumeLoseNoFrameOfAFile()
         {
             using (Form host = new Form())
