@@ -140,6 +140,11 @@ Partial Public Class localRecPlaybackCtrl
     Private Sub handleHours(ByRef hoursFolderName As String)
         Try
             Dim timeStampFolder, anotherChildFolder, CurrHour, thisObjectName, hourFolder As Object
+            ' The month and day folders above this hour tell whether it is on the start or the end
+            ' day, the only days on which the start and end minutes apply.
+            Dim dayParts() As String = Split(hoursFolderName, "\")
+            Dim isStartDay As Boolean = CShort(dayParts(UBound(dayParts) - 2)) = CShort(STARTDATE_MONTH) And CShort(dayParts(UBound(dayParts) - 1)) = CShort(STARTDATE_DAY)
+            Dim isEndDay As Boolean = CShort(dayParts(UBound(dayParts) - 2)) = CShort(ENDDATE_MONTH) And CShort(dayParts(UBound(dayParts) - 1)) = CShort(ENDDATE_DAY)
 
             If STOPSEARCH_PRESSED = True Or PAUSE_PRESSED = True Then
                 Exit Sub
@@ -152,9 +157,9 @@ Partial Public Class localRecPlaybackCtrl
                 For Each anotherChildFolder In thisObjectName
                     System.Windows.Forms.Application.DoEvents()
                     timeStampFolder = anotherChildFolder.Name
-                    ' The start hour takes this branch even when it is also the end hour. The
-                    ' end check below then finishes the scan at ENDTIME_MINS.
-                    If (CShort(CurrHour) = CShort(STARTTIME_HOUR)) = True Then
+                    ' The start hour of the start day takes this branch even when it is also the
+                    ' end hour. The end check below then finishes the scan at ENDTIME_MINS.
+                    If (isStartDay And CShort(CurrHour) = CShort(STARTTIME_HOUR)) = True Then
                         If CShort(timeStampFolder) >= CShort(STARTTIME_MINS) Then
                             If mCurrPlayerMode = ePlayerMode.MJPEG_Player Then
                                 findMJPGRecordingType(hoursFolderName & "\" & timeStampFolder & "\")
@@ -169,12 +174,12 @@ Partial Public Class localRecPlaybackCtrl
                             Sleep(CInt(250 / FRAMES_PER_SEC))
                             System.Windows.Forms.Application.DoEvents()
 
-                            If (CShort(hourFolder.Name) = CShort(ENDTIME_HOUR)) And (CShort(timeStampFolder) = CShort(ENDTIME_MINS)) Then
+                            If isEndDay And (CShort(hourFolder.Name) = CShort(ENDTIME_HOUR)) And (CShort(timeStampFolder) = CShort(ENDTIME_MINS)) Then
                                 SEARCH_COMPLETE = True
                                 Exit Sub
                             End If
                         End If
-                    ElseIf CShort(CurrHour) = CShort(ENDTIME_HOUR) Then
+                    ElseIf isEndDay And CShort(CurrHour) = CShort(ENDTIME_HOUR) Then
                         If CShort(timeStampFolder) <= CShort(ENDTIME_MINS) Then
                             If mIsContainerModeSet = False Then
                                 handleMinutes(hoursFolderName & "\" & timeStampFolder)

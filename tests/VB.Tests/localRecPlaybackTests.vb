@@ -321,6 +321,27 @@ Public Class localRecPlaybackTests
         End Using
     End Sub
 
+    ''' <summary>A search over three days keeps the start time on the first day and the end time on the last; the day
+    ''' between, and the other hours of the first and last day, are searched whole.</summary>
+    <Fact>
+    Public Sub SearchOverSeveralDaysAppliesTheStartAndEndTimesOnTheirOwnDays()
+        Using tree As New RecordingTree(T0.AddMinutes(20), T0.AddMinutes(40), T0.AddHours(2).AddMinutes(40), T0.AddDays(1).AddMinutes(10),
+                                        T0.AddDays(1).AddHours(2).AddMinutes(40), T0.AddDays(2).AddMinutes(10), T0.AddDays(2).AddHours(2).AddMinutes(10),
+                                        T0.AddDays(2).AddHours(2).AddMinutes(20)),
+              form As Form = Show(New localRecPlayback.localRecPlaybackCtrl())
+            Dim ctrl = CType(form.Controls(0), localRecPlayback.localRecPlaybackCtrl)
+            ctrl.VIDEO_PATH = tree.Root
+            ctrl.VZ_MAC_ADDRESS = "00:11"
+            ctrl.CAMERA_INDEX = "1"
+            SetRange(ctrl, T0.AddMinutes(30), T0.AddDays(2).AddHours(2).AddMinutes(15))
+            Click(ctrl, "zbtnSearch")
+            Dim found = CType(Field(ctrl, "SEARCH_RESULTS_COLLECTION"), Collection).Cast(Of String)().Select(Function(f) f.Substring(f.LastIndexOf("\") + 1))
+            Assert.Equal({"c1-12-15-2026-10_40_00_000.jpg", "c1-12-15-2026-12_40_00_000.jpg", "c1-12-16-2026-10_10_00_000.jpg",
+                          "c1-12-16-2026-12_40_00_000.jpg", "c1-12-17-2026-10_10_00_000.jpg", "c1-12-17-2026-12_10_00_000.jpg"}, found)
+            Assert.Empty(tree.Messages)
+        End Using
+    End Sub
+
     <Fact>
     Public Sub PlaysTheFramesFoundForwardAndBackWithPauseAndSpeed()
         Using tree As New RecordingTree(T0, T0.AddSeconds(1), T0.AddSeconds(2), T0.AddSeconds(3), T0.AddSeconds(4), T0.AddSeconds(5)),
