@@ -32,6 +32,7 @@ Partial Public Class localRecPlaybackCtrl
         Dim secondsFolder As String
         Dim secondsStartFolderInt As Integer = secondsStartFolder
         Dim imgFileName As String
+        Dim dayObj As DateTime = startDate_DT.Value.Date
 
         timeStamp_Txt.Text = "Loading.."
         PRE_SEARCH_COMPLETE = False
@@ -42,8 +43,8 @@ Partial Public Class localRecPlaybackCtrl
         ' End is inclusive: the check runs before the increment, so the last name added is the end
         ' second. For example, 10:00:58 to 10:01:01 adds the start second from the line above plus
         ' 10:00:59, 10:01:00 and 10:01:01.
-        While (hourStartFolderInt <= CInt(hourEndFolder))
-            If ((hourStartFolderInt = hourEndFolder) And (minuteStartFolderInt = minuteEndFolder) And (secondsStartFolderInt = secondsEndFolder)) Then
+        While (dayObj < endDate_DT.Value.Date Or hourStartFolderInt <= CInt(hourEndFolder))
+            If (dayObj = endDate_DT.Value.Date And (hourStartFolderInt = hourEndFolder) And (minuteStartFolderInt = minuteEndFolder) And (secondsStartFolderInt = secondsEndFolder)) Then
                 Exit While
             End If
 
@@ -58,6 +59,8 @@ Partial Public Class localRecPlaybackCtrl
                     hourStartFolderInt = hourStartFolderInt + 1
                     If (hourStartFolderInt > 23) Then
                         hourStartFolderInt = 0
+                        dayObj = dayObj.AddDays(1)
+                        startDayPath = VIDEO_RECORDING_PATH & "\" & dayObj.Year & "\" & appendZeroToInteger(dayObj.Month) & "\" & appendZeroToInteger(dayObj.Day)
                     End If
                 End If
             End If
@@ -65,8 +68,8 @@ Partial Public Class localRecPlaybackCtrl
             minuteFolder = appendZeroToInteger(minuteStartFolderInt)
             hourFolder = appendZeroToInteger(hourStartFolderInt)
 
-            ' Every name is built under startDayPath. After hour 23 the hour wraps to 00 of the
-            ' same day folder.
+            ' Each name is built under the day folder of its day. After hour 23 the hour wraps to
+            ' 00 of the next day's folder.
             imgFileName = startDayPath & "\" & hourFolder & "\" & minuteFolder & "\" & secondsFolder
             PRE_SEARCH_COLLECTION.Add(imgFileName, CStr(SECONDS_COUNT))
             SECONDS_COUNT += 1
@@ -213,10 +216,11 @@ Partial Public Class localRecPlaybackCtrl
                     PRE_SEARCH_COLLECTION.Add(sampleFileName, CStr(SECONDS_COUNT))
                     SECONDS_COUNT += 1
                     Dim imgFileName As String
+                    Dim dayObj As DateTime = startSearchDateObj.Date
                     ' From 10:15:00 to 11:40:59 this produces 5160 names, r00 to r59 in each
-                    ' minute folder under the start day.
-                    While (hourStartFolderInt <= endSearchHODir)
-                        If ((hourStartFolderInt = endSearchHODir) And (minuteStartFolderInt = endSearchMIDir) And (secondsStartFolderInt = 59)) Then
+                    ' minute folder, under the day folder of each day the recording spans.
+                    While (dayObj < endSearchDateObj.Date Or hourStartFolderInt <= endSearchHODir)
+                        If (dayObj = endSearchDateObj.Date And (hourStartFolderInt = endSearchHODir) And (minuteStartFolderInt = endSearchMIDir) And (secondsStartFolderInt = 59)) Then
                             Exit While
                         End If
 
@@ -231,6 +235,8 @@ Partial Public Class localRecPlaybackCtrl
                                 hourStartFolderInt = hourStartFolderInt + 1
                                 If (hourStartFolderInt > 23) Then
                                     hourStartFolderInt = 0
+                                    dayObj = dayObj.AddDays(1)
+                                    startSearchDateFilePath = fsContainerPath & "\" & dayObj.Year & "\" & appendZeroToInteger(dayObj.Month) & "\" & appendZeroToInteger(dayObj.Day)
                                 End If
                             End If
                         End If

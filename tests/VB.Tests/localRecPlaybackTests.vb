@@ -444,6 +444,32 @@ Public Class localRecPlaybackTests
         End Using
     End Sub
 
+    ''' <summary>A recording over midnight, of frames or in containers, is played on into the next day's folder, to its
+    ''' last frame.</summary>
+    <Fact>
+    Public Sub IsoModePlaysARecordingOverMidnight()
+        Using tree As New RecordingTree(T0.Date.AddSeconds(-1), T0.Date.AddSeconds(1)),
+              form As Form = Show(New localRecPlayback.localRecPlaybackCtrl())
+            Dim ctrl = CType(form.Controls(0), localRecPlayback.localRecPlaybackCtrl)
+            ctrl.VIDEO_PATH = tree.Root
+            ctrl.ISO_PLAYBACK_MODE = True
+            ctrl.autoTraverseBaseFolder()
+            Assert.InRange(Grey(ctrl), 12, 28)
+            Assert.Contains("12-15-2026 Time: 00:00:01", Child(ctrl, "timeStamp_Txt").Text)
+        End Using
+        Using tree As New RecordingTree(),
+              form As Form = Show(New localRecPlayback.localRecPlaybackCtrl())
+            WriteContainer(tree.Root, T0.Date.AddSeconds(-2), 100)
+            WriteContainer(tree.Root, T0.Date.AddSeconds(1), 200)
+            Dim ctrl = CType(form.Controls(0), localRecPlayback.localRecPlaybackCtrl)
+            ctrl.VIDEO_PATH = tree.Root.Replace("/", "\")
+            ctrl.ISO_PLAYBACK_MODE = True
+            ctrl.autoTraverseBaseFolder()
+            Assert.InRange(Grey(ctrl), 192, 208)
+            Assert.Empty(tree.Messages)
+        End Using
+    End Sub
+
     ''' <summary>A second's container file that another reader has open for reading only, as a disc's files are: its
     ''' frame is read and shown.</summary>
     <Fact>
