@@ -156,7 +156,7 @@ Partial Public Class localRecPlaybackCtrl
                 startSearchDateObj = New DateTime(searchYYYYDir, searchMMDir, searchDDDir, searchHODir, searchMIDir, 0)
 
                 '******************************
-                endSearchYYYYDir = getFirstSubDir(fsContainerPath)
+                endSearchYYYYDir = getLastSubDir(fsContainerPath)
                 subDir1 = fsContainerPath & "\" & endSearchYYYYDir
                 subDir2 = getLastSubDir(subDir1)
                 endSearchMMDir = subDir2

@@ -459,8 +459,9 @@ Public Class localRecPlaybackTests
         End Using
         Using tree As New RecordingTree(),
               form As Form = Show(New localRecPlayback.localRecPlaybackCtrl())
-            WriteContainer(tree.Root, T0.Date.AddSeconds(-2), 100)
-            WriteContainer(tree.Root, T0.Date.AddSeconds(1), 200)
+            ' Over the new year: its end is in the next year's folder.
+            WriteContainer(tree.Root, New DateTime(2027, 1, 1).AddSeconds(-2), 100)
+            WriteContainer(tree.Root, New DateTime(2027, 1, 1).AddSeconds(1), 200)
             Dim ctrl = CType(form.Controls(0), localRecPlayback.localRecPlaybackCtrl)
             ctrl.VIDEO_PATH = tree.Root.Replace("/", "\")
             ctrl.ISO_PLAYBACK_MODE = True
