@@ -352,7 +352,7 @@ Partial Public Class localRecPlaybackCtrl
                 AdMpegVideoCtrl.FORWARD = True
                 AdMpegVideoCtrl.init("", 0, "", "", "", "", False, False, PelneMex.CommonLib.PlayerMode.FromPlaylist, PelneMex.CommonLib.EPtzType.None)
                 AdMpegVideoCtrl.setPlayList(mPlayList)
-                AdMpegVideoCtrl.showVideo(PelneMex.CommonLib.PlayerMode.FromPlaylist, "", mPlayList, startDate_DT.Value, endDate_DT.Value, "", "")
+                AdMpegVideoCtrl.showVideo(PelneMex.CommonLib.PlayerMode.FromPlaylist, "", mPlayList, New DateTime(startDate_DT.Value.Year, startDate_DT.Value.Month, startDate_DT.Value.Day, startTime_DT.Value.Hour, startTime_DT.Value.Minute, startTime_DT.Value.Second), New DateTime(endDate_DT.Value.Year, endDate_DT.Value.Month, endDate_DT.Value.Day, endTime_DT.Value.Hour, endTime_DT.Value.Minute, endTime_DT.Value.Second), "", "")
 
         End Select
 

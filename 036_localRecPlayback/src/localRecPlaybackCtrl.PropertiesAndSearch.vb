@@ -567,7 +567,7 @@ Partial Public Class localRecPlaybackCtrl
                         If mPlayList.GetNumTracks > 0 Then
                             AdMpegVideoCtrl.init("", 0, "", "", "", "", False, False, PlayerMode.FromPlaylist, EPtzType.None)
                             AdMpegVideoCtrl.setPlayList(mPlayList)
-                            AdMpegVideoCtrl.showVideo(PlayerMode.FromPlaylist, "", mPlayList, startDate_DT.Value, endDate_DT.Value, "", "")
+                            AdMpegVideoCtrl.showVideo(PlayerMode.FromPlaylist, "", mPlayList, startTime_DT.Value, endTime_DT.Value, "", "")
 
                         End If
                         SetButtonsStatePostSearch()

@@ -507,7 +507,7 @@ Public Class localRecPlaybackTests
     Public Sub SearchesAndPlaysMpegRecordingsThroughTheMpegPlayer()
         Using tree As New RecordingTree(),
               form As Form = Show(New localRecPlayback.localRecPlaybackCtrl())
-            WriteClips(tree.Root, "m1", 0, 6)
+            WriteClips(tree.Root, "m1", 0, 6, 12)
             Dim ctrl = CType(form.Controls(0), localRecPlayback.localRecPlaybackCtrl)
             Dim label As Control = Child(ctrl, "timeStamp_Txt")
             ctrl.VIDEO_PATH = tree.Root
@@ -515,7 +515,7 @@ Public Class localRecPlaybackTests
             ctrl.autoTraverseBaseFolder()
             Assert.True(Child(ctrl, "AdMpegVideoCtrl").Visible)
             Assert.False(Child(ctrl, "jpegVideo_Picture").Visible)
-            Assert.StartsWith("Duration: 0 Minutes, 6 Seconds", Child(ctrl, "TimeSpan_Lbl").Text)
+            Assert.StartsWith("Duration: 0 Minutes, 12 Seconds", Child(ctrl, "TimeSpan_Lbl").Text)
 
             ' The search plays the playlist from the start time; each second shown is on the label.
             SetRange(ctrl, T0.AddSeconds(4), T0.AddSeconds(12))
@@ -528,6 +528,15 @@ Public Class localRecPlaybackTests
             Click(ctrl, "zbtnPlay")
             WaitFor(Function() label.Text.Contains("10:00:02"))
             Click(ctrl, "zbtnStop")
+
+            ' Play takes its start from the time picker: from 10:00:08 it plays the second clip (10:00:06), not the first.
+            Dim seconds As New Concurrent.ConcurrentQueue(Of DateTime)
+            AddHandler player.FinDisplayingSec, Sub(s, t) seconds.Enqueue(t)
+            SetRange(ctrl, T0.AddSeconds(8), T0.AddSeconds(12))
+            Click(ctrl, "zbtnPlay")
+            WaitFor(Function() seconds.Contains(T0.AddSeconds(9)))
+            Click(ctrl, "zbtnStop")
+            Assert.Equal(T0.AddSeconds(6), seconds.Min())
             Assert.Empty(tree.Messages)
         End Using
     End Sub
