@@ -511,12 +511,11 @@ Partial Public Class localRecPlaybackCtrl
 
 
     Private Sub clearSeachResultsCollection()
-        Dim j As Short
+        Dim j As Integer
         Try
             ' empty or remove all in collection..
             If (RECORDINGS_FOUND) Then 'delete all from start to stop ON FULL playback or go back to zero index on part playback.
                 ' The bound is read once, so removing index 1 Count times empties the collection.
-                ' j is a Short, so more than 32767 entries would overflow.
                 For j = 1 To SEARCH_RESULTS_COLLECTION.Count
                     SEARCH_RESULTS_COLLECTION.Remove(1)
                 Next

@@ -317,6 +317,14 @@ Public Class localRecPlaybackTests
             Assert.Equal(2, found.Count)  ' not 11:00
             Assert.Equal("Searching: Date: 12-15-2026 Time: 10:00:00-500 [C1]", label.Text)
             Assert.InRange(Grey(ctrl), 12, 28)
+
+            ' After a search that found 32767 frames the next one empties the list and numbers its frames from 1.
+            For i As Integer = 3 To 32767
+                found.Add("", CStr(i))
+            Next
+            Click(ctrl, "zbtnSearch")
+            Assert.Equal(2, found.Count)
+            Assert.True(found.Contains("1"))
             Assert.Empty(tree.Messages)
         End Using
     End Sub
