@@ -158,9 +158,10 @@ Partial Public Class localRecPlaybackCtrl
                     System.Windows.Forms.Application.DoEvents()
                     timeStampFolder = anotherChildFolder.Name
                     ' The start hour of the start day takes this branch even when it is also the
-                    ' end hour. The end check below then finishes the scan at ENDTIME_MINS.
+                    ' end hour. Its minutes past ENDTIME_MINS are then left out, and the end check
+                    ' below finishes the scan at ENDTIME_MINS.
                     If (isStartDay And CShort(CurrHour) = CShort(STARTTIME_HOUR)) = True Then
-                        If CShort(timeStampFolder) >= CShort(STARTTIME_MINS) Then
+                        If CShort(timeStampFolder) >= CShort(STARTTIME_MINS) And Not (isEndDay And CShort(CurrHour) = CShort(ENDTIME_HOUR) And CShort(timeStampFolder) > CShort(ENDTIME_MINS)) Then
                             If mCurrPlayerMode = ePlayerMode.MJPEG_Player Then
                                 findMJPGRecordingType(hoursFolderName & "\" & timeStampFolder & "\")
                                 If mIsContainerModeSet = False Then

@@ -295,7 +295,7 @@ Public Class localRecPlaybackTests
 
     <Fact>
     Public Sub SearchShowsEachFrameInTheRangeAndTellsWhenThereIsNone()
-        Using tree As New RecordingTree(T0, T0.AddMilliseconds(500), T0.AddHours(1)),
+        Using tree As New RecordingTree(T0, T0.AddMilliseconds(500), T0.AddHours(1), T0.AddMinutes(45)),
               form As Form = Show(New localRecPlayback.localRecPlaybackCtrl())
             Dim ctrl = CType(form.Controls(0), localRecPlayback.localRecPlaybackCtrl)
             Dim label As Control = Child(ctrl, "timeStamp_Txt")
@@ -314,7 +314,7 @@ Public Class localRecPlaybackTests
             SetRange(ctrl, T0, T0.AddMinutes(30))
             Click(ctrl, "zbtnSearch")
             Dim found = CType(Field(ctrl, "SEARCH_RESULTS_COLLECTION"), Collection)
-            Assert.Equal(2, found.Count)  ' not 11:00
+            Assert.Equal(2, found.Count)  ' not 10:45 nor 11:00
             Assert.Equal("Searching: Date: 12-15-2026 Time: 10:00:00-500 [C1]", label.Text)
             Assert.InRange(Grey(ctrl), 12, 28)
 
