@@ -1945,16 +1945,16 @@ Public Class openCameraCtrl
 
     ''' <summary>
     ''' The alert window is stored as one minute either side, e.g. 14:37 gives start 14:36 and end
-    ''' minute 38. The hour is not carried, so the parts form a valid time only for minutes 1 to 58.
+    ''' minute 38; 15:00 gives start 14:59. The day is that of the start.
     ''' </summary>
     Public Sub setAlertTime(ByVal alertTime As Date)
-        mCurrAlertStartHr = alertTime.Hour
-        mCurrAlertStartMin = CType(alertTime.Minute - 1, Integer)
-        mCurrAlertEndHr = alertTime.Hour
-        mCurrAlertEndMin = CType(alertTime.Minute + 1, Integer)
-        mCurrAlertRecDay = alertTime.Day
-        mCurrAlertRecMonth = alertTime.Month
-        mCurrAlertRecYear = alertTime.Year
+        mCurrAlertStartHr = alertTime.AddMinutes(-1).Hour
+        mCurrAlertStartMin = alertTime.AddMinutes(-1).Minute
+        mCurrAlertEndHr = alertTime.AddMinutes(1).Hour
+        mCurrAlertEndMin = alertTime.AddMinutes(1).Minute
+        mCurrAlertRecDay = alertTime.AddMinutes(-1).Day
+        mCurrAlertRecMonth = alertTime.AddMinutes(-1).Month
+        mCurrAlertRecYear = alertTime.AddMinutes(-1).Year
 
         mAlertTime = alertTime
 
@@ -1982,7 +1982,7 @@ Public Class openCameraCtrl
             CurrPlayerMode = PelneMex.CommonLib.PlayerMode.RecVideo
             setViewerType(PLAYBACK_VIEWER_INDEX)
             MJPGPlaybackCtrl.setEndTime(New DateTime(mCurrAlertRecYear, mCurrAlertRecMonth, mCurrAlertRecDay, _
-                                                    mCurrAlertEndHr, mCurrAlertEndMin, 59))
+                                                    mCurrAlertStartHr, mCurrAlertStartMin, 59).AddMinutes(2))
 
             MJPGPlaybackCtrl.showVideo(mCurrAlertRecYear, mCurrAlertRecMonth, mCurrAlertRecDay, mCurrAlertStartHr, mCurrAlertStartMin, 0)
         Else

@@ -378,6 +378,17 @@ Public Class openCamCtrlTests
             ctl.switchToLive()
             Assert.Equal(2S, ctl.getViewerType())
             WaitFor(Function() nvr.LiveUids.Count = 1)
+
+            ' Alerts in the first and the last minute of an hour (here of a day) play the minutes around them too.
+            nvr.RecordedSince = Date.Today.AddDays(-2)
+            For Each alertAt In New Date() {Date.Today.AddDays(-1).AddSeconds(10), Date.Today.AddSeconds(-50)}
+                ctl.setAlertTime(alertAt)
+                Using OnDialog(Sub(box) box.Close())
+                    alert.ContextMenu.MenuItems(0).PerformClick()
+                End Using
+                WaitFor(Function() ctl.getCurrPlaybackTime() > alertAt.AddMinutes(-1).AddSeconds(-8) AndAlso ctl.getCurrPlaybackTime() < alertAt.AddMinutes(1))
+                ctl.switchToLive()
+            Next
         End Using
     End Sub
 
