@@ -108,9 +108,7 @@ Partial Public Class localRecPlaybackCtrl
     End Sub
 
     Private Sub frames_Slider_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles frames_Slider.MouseUp
-        ' The slider value must fit in a Short (at most 32767); CType raises an OverflowException
-        ' above that.
-        START_FRAME = CType(frames_Slider.Value, Short)
+        START_FRAME = CType(frames_Slider.Value, Integer)
 
     End Sub
 

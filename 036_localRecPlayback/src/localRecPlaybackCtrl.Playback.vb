@@ -222,9 +222,7 @@ Partial Public Class localRecPlaybackCtrl
 
     Private Sub doPlayVideo()
         On Error GoTo PLAYBACK_ERROR
-        ' A Short counter caps the frame index at 32,767. A larger count overflows and lands in
-        ' PLAYBACK_ERROR.
-        Dim SN As Short
+        Dim SN As Integer
 
         Dim f As IO.FileInfo
         Dim picPath As String
@@ -275,7 +273,7 @@ PLAYBACK_ERROR:
 
     Private Sub doPlayVideoForContainerMode()
         On Error GoTo PLAYBACK_ERROR
-        Dim SN As Short
+        Dim SN As Integer
 
         Dim f As IO.FileInfo
         Dim picPath As String

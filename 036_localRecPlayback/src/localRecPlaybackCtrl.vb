@@ -157,22 +157,16 @@ Partial Public Class localRecPlaybackCtrl
     Dim PAUSE_PRESSED As Boolean
 
     Dim PLAY_DIR As Short
-    ''' <summary>
-    ''' As Short, frame positions stop at 32,767. A frame number past that overflows on assignment.
-    ''' </summary>
-    Dim START_FRAME As Short
-    Dim STOP_FRAME As Short
+    Dim START_FRAME As Integer
+    Dim STOP_FRAME As Integer
 
     Private mIsContainerModeSet As Boolean
 
     Dim SEARCH_RESULTS_COLLECTION As Collection
     Dim PRE_SEARCH_COLLECTION As Collection
 
-    ''' <summary>
-    ''' Short caps the frame count at 32,767, which is about 18 minutes at 30 frames per second.
-    ''' </summary>
-    Dim FRAME_COUNT As Short
-    Dim SECONDS_COUNT As Short
+    Dim FRAME_COUNT As Integer
+    Dim SECONDS_COUNT As Integer
 
     Const mkCenterIndex As Integer = 0
     Const mkStretchIndex As Integer = 1

@@ -430,6 +430,22 @@ Public Class localRecPlaybackTests
             Assert.Contains(shown, Function(t) t.Contains("10:00:00"))
             Assert.Empty(tree.Messages)
         End Using
+        ' A recording of 9.5 hours (34201 seconds): paused at its first frame, a step from the second last shows its last.
+        Using tree As New RecordingTree(T0, T0.AddHours(9.5)),
+              form As Form = Show(New localRecPlayback.localRecPlaybackCtrl())
+            Dim ctrl = CType(form.Controls(0), localRecPlayback.localRecPlaybackCtrl)
+            AddHandler Child(ctrl, "timeStamp_Txt").TextChanged, Sub(s, e) If CType(s, Control).Text.EndsWith("10:00:00-000 [C1]") Then Click(ctrl, "zbtnPause")
+            ctrl.VIDEO_PATH = tree.Root
+            ctrl.ISO_PLAYBACK_MODE = True
+            ctrl.autoTraverseBaseFolder()
+            Dim slider = CType(Child(ctrl, "frames_Slider"), TrackBar)
+            Assert.Equal(34201, slider.Maximum)
+            slider.Value = 34200
+            Click(ctrl, "zBtnSingleStep")
+            Assert.Contains("12-15-2026 Time: 19:30:00", Child(ctrl, "timeStamp_Txt").Text)
+            Assert.InRange(Grey(ctrl), 12, 28)
+            Assert.Empty(tree.Messages)
+        End Using
     End Sub
 
     <Fact>
