@@ -1948,13 +1948,14 @@ Public Class openCameraCtrl
     ''' minute 38; 15:00 gives start 14:59. The day is that of the start.
     ''' </summary>
     Public Sub setAlertTime(ByVal alertTime As Date)
-        mCurrAlertStartHr = alertTime.AddMinutes(-1).Hour
-        mCurrAlertStartMin = alertTime.AddMinutes(-1).Minute
+        Dim windowStart As Date = alertTime.AddMinutes(-1)
+        mCurrAlertStartHr = windowStart.Hour
+        mCurrAlertStartMin = windowStart.Minute
         mCurrAlertEndHr = alertTime.AddMinutes(1).Hour
         mCurrAlertEndMin = alertTime.AddMinutes(1).Minute
-        mCurrAlertRecDay = alertTime.AddMinutes(-1).Day
-        mCurrAlertRecMonth = alertTime.AddMinutes(-1).Month
-        mCurrAlertRecYear = alertTime.AddMinutes(-1).Year
+        mCurrAlertRecDay = windowStart.Day
+        mCurrAlertRecMonth = windowStart.Month
+        mCurrAlertRecYear = windowStart.Year
 
         mAlertTime = alertTime
 
